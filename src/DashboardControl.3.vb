@@ -1,0 +1,668 @@
+Imports System.Threading
+Imports System.IO
+Imports DevExpress.XtraTreeList
+Imports DevExpress.XtraTreeList.Nodes
+Imports DevExpress.XtraTreeList.Menu
+Imports DevExpress.XtraBars.Ribbon
+Imports DevExpress.Utils.Menu
+
+Partial Public NotInheritable Class DashboardControl
+    Inherits UserControl
+
+    Public Declare Function SetParent Lib "user32.dll" (ByVal p0 As IntPtr, ByVal p1 As IntPtr) As Integer
+
+    Public Declare Auto Function BitBlt Lib "GDI32.DLL" (ByVal hdcDest As IntPtr, ByVal xDest As Integer, ByVal yDest As Integer, ByVal width As Integer, ByVal height As Integer, ByVal hdcSource As IntPtr, ByVal xSource As Integer, ByVal ySource As Integer, ByVal rasterOp As Integer) As Boolean
+
+    ''' <summary>
+    ''' Writes the search text, limit, sort and view, one flag per known group-combo item, then the
+    ''' download-all flag. All values go to the same section.
+    ''' </summary>
+    Public Sub SaveSettings()
+
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673458), GetSearchBox().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673411), GetLimitSpin().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673425), GetSortCombo().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672992), GetViewCombo().Text)
+
+        Dim i As Integer = 0
+
+        While (i < GetGroupCombo().CheckBoxItems.Count)
+
+            ' Each of the ten known item texts maps to its own key. A checked item writes one
+            ' value and an unchecked item the other. Items whose text matches none of them are not
+            ' written.
+            If CType(GetGroupCombo().CheckBoxItems(i), PresentationControls.CheckBoxComboBoxItem).CheckState = CheckState.Checked Then
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673009), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672965), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673067), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673087), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673026), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673046), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673124), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673103), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673107), StringTable.GetString(2053699101))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673191), StringTable.GetString(2053699101))
+                End If
+
+            Else
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673009), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672965), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673067), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673087), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673026), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673046), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673124), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673103), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673107), StringTable.GetString(2053699146))
+                End If
+
+                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
+                    AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673191), StringTable.GetString(2053699146))
+                End If
+
+            End If
+
+            i = i + 1
+
+        End While
+
+        If _downloadAllItem.Checked Then
+            AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673163), StringTable.GetString(2053699101))
+        Else
+            AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673163), StringTable.GetString(2053699146))
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Called from the resize, size-changed and layout handlers so the split follows the container.
+    ''' </summary>
+    Public Sub UpdateSplitterPosition()
+
+        ' A zero-height toolbar leaves the splitter where it is.
+        If GetToolbarLayout().Height = 0 Then Return
+
+        ' Example: toolbar 300 and footer 60 give 240 * 1.666666 = 399.99984, which CInt rounds to
+        ' 400.
+        GetDetailSplitter().SplitterPosition = CInt((GetToolbarLayout().Height - GetFooterLayout().Height) * 1.666666)
+
+    End Sub
+
+    Private Sub OnContainerResize(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        UpdateSplitterPosition()
+
+    End Sub
+
+    Private Sub OnContainerSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        UpdateSplitterPosition()
+
+    End Sub
+
+    Private Sub OnContainerLayout(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        UpdateSplitterPosition()
+
+    End Sub
+
+    'load image
+
+    Private Sub LoadThumbnail(ByVal e As Object)
+
+        ' Any failure while fetching or decoding leaves the picture box with no image on the black
+        ' background set in DisplayNode.
+        Try
+            Dim imageUrl As String = CStr(e)
+            Dim webClient As New System.Net.WebClient()
+            Dim bytes As Byte() = webClient.DownloadData(imageUrl)
+            Dim ms As New System.IO.MemoryStream(bytes)
+            Dim original As New System.Drawing.Bitmap(ms)
+
+            Dim resizer As ImageResizer = New ImageResizer
+            ' The image is redrawn to the picture box's current size with a corner radius of 5.
+            Dim img As Bitmap = resizer.CreateRoundedCorners(original, GetLogoPictureBox().Width, GetLogoPictureBox().Height, 5)
+
+            GetLogoPictureBox().Image = img
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnSelectionPlay(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        If GetNavigationTree().Selection.Count = 0 Then : Return : End If
+        PlayCurrentVideo()
+
+    End Sub
+
+    ''' <summary>
+    ''' Each tick moves the panel left by a tenth of its width. Once it passes its own width it
+    ''' wraps to the right and slides back, snapping to 0 and filling within 10 px. Example: width
+    ''' 500 gives a step of 50, so 0 to -500, wrap to 500, then 450 down to 0.
+    ''' </summary>
+    Private Sub AnimatePanelSlide(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        ' The timer is re-enabled on every tick and only turned off by the snap below.
+        GetRefreshTimer().Enabled = True
+
+        Dim a As Integer = CInt(GetDetailSplitter().Width / 10)
+
+        GetDetailSplitter().Left -= a
+        If (GetDetailSplitter().Left) <= (GetDetailSplitter().Width * -1) Then
+            GetDetailSplitter().Left = GetDetailSplitter().Width
+            _isPanelOpen = False
+        End If
+
+        If (_isPanelOpen = False) Then
+            If GetDetailSplitter().Left <= 10 Then
+                GetDetailSplitter().Left = 0
+                GetDetailSplitter().Dock = DockStyle.Fill
+                GetRefreshTimer().Enabled = False
+
+            End If
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Only root nodes are searched. All of them are deselected first, so when no column 7 value
+    ''' equals e nothing stays selected and the details are left unchanged.
+    ''' </summary>
+    Public Sub SelectNodeByTag(ByVal e As String)
+
+        If GetNavigationTree() Is Nothing Then : Return : End If
+        If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+
+        Dim i As Integer = 0
+
+        While (i < GetNavigationTree().Nodes.Count)
+            GetNavigationTree().Nodes.Item(i).Selected = False
+            i = i + 1
+        End While
+
+        Dim j As Integer = 0
+
+        While (j < GetNavigationTree().Nodes.Count)
+
+            If GetNavigationTree().Nodes.Item(j).Item(7) = e Then
+
+                DisplayNode(GetNavigationTree().Nodes.Item(j))
+
+                ' Leaving the loop here keeps j at the match. j equal to Nodes.Count below means
+                ' no match.
+                Exit While
+            End If
+
+            j = j + 1
+        End While
+
+        If j < GetNavigationTree().Nodes.Count Then
+            GetNavigationTree().Nodes.Item(j).Selected = True
+            GetNavigationTree().MakeNodeVisible(GetNavigationTree().Nodes.Item(j))
+        End If
+
+    End Sub
+
+    Public Sub DisplayNode(ByVal e As TreeListNode)
+
+        Try
+
+            ' The panel is sized to Panel2 and undocked before the timer starts. Moving Left has
+            ' no effect while Dock is Fill.
+            If NativeNetwork.UseProxy = True Then
+
+                _isPanelOpen = True
+
+                GetDetailSplitter().Width = GetMainSplitter().Panel2.Width
+                GetDetailSplitter().Height = GetMainSplitter().Panel2.Height
+
+                GetDetailSplitter().Dock = DockStyle.None
+
+                GetRefreshTimer().Enabled = True
+
+            End If
+
+            If GetNavigationTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
+            If e Is Nothing Then : ClearDetails() : Return : End If
+
+            Dim link As String
+
+            If e.Item(5).ToString = "S" Then
+                If e.Item(6).ToString.Substring(0, 2) = "!!" Then
+
+                    link = "old://" & e.Item(6).ToString
+
+                Else
+
+                    link = e.Item(6).ToString
+
+                End If
+            Else
+                link = e.Item(6).ToString
+            End If
+
+            _playerPanel.ResetPlayer()
+            GetLogoPictureBox().Visible = True
+
+            _playerPanel.Visible = False
+            GetLogoPictureBox().Image = Nothing
+            GetLogoPictureBox().BackColor = Color.Black
+            ' Column 7 is kept in the picture box Tag. PlayCurrentVideo and
+            ' OnDownloadCurrentClicked read it from there rather than from the node.
+            GetLogoPictureBox().Tag = e.Item(7).ToString
+
+            ' The thumbnail is fetched off the UI thread so selection does not wait on the
+            ' network. A new thread starts on every call, and the field only keeps the latest one.
+            _loadThread = New Thread(AddressOf LoadThumbnail)
+            _loadThread.Name = "THUMBNAIL"
+            _loadThread.Start(link)
+
+            GetFilterLabel().Text = e.Item(0).ToString
+            GetFilterLabel().Tag = e.Item(5).ToString
+            GetSizeBox().Tag = e.Item(8).ToString
+            GetErrorLabel().Text = e.Item(2).ToString
+            GetSummaryLabel().Text = e.Item(3).ToString
+            GetCountLabel().Text = e.Item(1).ToString
+
+            GetSizeLabel().Visible = True
+            GetHintLabel().Visible = True
+            GetDateLabel().Visible = True
+            GetSizeBox().Visible = True
+            GetCloseButton().Visible = True
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnFocusedNodeChanged(ByVal sender As Object, ByVal e As FocusedNodeChangedEventArgs)
+
+        ' An empty list clears the details instead of showing the focused node.
+        If GetNavigationTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
+        DisplayNode(e.Node)
+
+    End Sub
+
+    Private Sub OnFormShown(ByVal sender As Object, ByVal e As System.EventArgs)
+
+
+    End Sub
+
+    Private Sub OnTreeMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+
+        If e.Button = MouseButtons.Right Then
+
+            Dim NodeCurent As TreeListNode = Nothing
+            ' The menu acts on the first selected node, not the node under the cursor. Every menu
+            ' item carries that node in its Tag.
+            NodeCurent = GetNavigationTree().Selection.Item(0)
+            If NodeCurent Is Nothing Then : Exit Sub : End If
+
+            Dim menu As New TreeListMenu(TryCast(sender, TreeList))
+
+            Dim btn_remove As New DXMenuItem(Localization.RemoveItemText)
+            btn_remove.Tag = NodeCurent
+            btn_remove.Image = ImageResources.GetBitmap55()
+            AddHandler btn_remove.Click, AddressOf OnDeleteClicked
+            menu.Items.Add(btn_remove)
+
+            Dim btn_supp_tout As New DXMenuItem(Localization.ClearAllText)
+            btn_supp_tout.Tag = NodeCurent
+            btn_supp_tout.Image = ImageResources.GetBitmap26()
+            AddHandler btn_supp_tout.Click, AddressOf OnClearClicked
+            menu.Items.Add(btn_supp_tout)
+
+            Dim dmenu1 As New DXMenuItem(Localization.CheckAllText)
+            dmenu1.Tag = NodeCurent
+            dmenu1.BeginGroup = True
+            dmenu1.Image = ImageResources.GetBitmap22()
+            AddHandler dmenu1.Click, AddressOf OnCheckAllClicked
+            menu.Items.Add(dmenu1)
+
+            Dim dmenu8 As New DXMenuItem(Localization.UncheckAllText)
+            dmenu8.Tag = NodeCurent
+            dmenu8.Image = ImageResources.GetBitmap64()
+            AddHandler dmenu8.Click, AddressOf OnUncheckAllClicked
+            menu.Items.Add(dmenu8)
+
+            Dim dmenu2 As New DXMenuItem(Localization.ChangeGroupText)
+            dmenu2.Tag = NodeCurent
+            dmenu2.Image = ImageResources.GetBitmap67()
+            dmenu2.BeginGroup = True
+            AddHandler dmenu2.Click, AddressOf OnChangeGroupClicked
+            menu.Items.Add(dmenu2)
+
+            Dim dmenu3 As New DXMenuItem(Localization.DownloadText)
+            dmenu3.Tag = NodeCurent
+            dmenu3.Image = ImageResources.GetBitmap25()
+            AddHandler dmenu3.Click, AddressOf OnDownloadClicked
+            menu.Items.Add(dmenu3)
+
+            menu.Show(e.Location)
+
+        End If
+
+    End Sub
+
+    Private Sub OnDeleteClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Dim item As DXMenuItem = TryCast(sender, DXMenuItem)
+        If item Is Nothing Then
+            Return
+        End If
+
+        Dim node As TreeListNode = TryCast(item.Tag, TreeListNode)
+        If node Is Nothing Then
+            Return
+        End If
+
+        node.TreeList.DeleteNode(node)
+        ' The status text is rebuilt from the root-node count left after the delete.
+        AppShell.GetInstance().GetMainForm().changestatusNbVideoText(GetNavigationTree().Nodes.Count.ToString & StringTable.GetString(2053693600) & Localization.VideoCountSuffix)
+
+    End Sub
+
+    Private Sub OnChangeGroupClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Try
+
+            Dim item As DXMenuItem = TryCast(sender, DXMenuItem)
+            If item Is Nothing Then : Return : End If
+
+            Dim node As TreeListNode = TryCast(item.Tag, TreeListNode)
+            If node Is Nothing Then : Return : End If
+
+            ' The group is switched before the search so the search runs against the new group.
+            AppShell.GetInstance().GetMainForm().changeGroup(StringTable.GetString(2053688705))
+
+            AppGlobals._browserPanel.SearchVideo(node(7).ToString)
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnDownloadClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Dim item As DXMenuItem = TryCast(sender, DXMenuItem)
+        If item Is Nothing Then : Return : End If
+
+        Dim node As TreeListNode = TryCast(item.Tag, TreeListNode)
+        If node Is Nothing Then : Return : End If
+
+        ' The cap counts rows already in the download list, so five queued rows block a sixth.
+        ' While NativeNetwork.IsUpdating is True no cap applies.
+        If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
+            MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+            Return
+        End If
+
+        ' Column 0 and column 7 of the node are passed, matching the picture box Tag and filter
+        ' label used by OnDownloadCurrentClicked.
+        AppGlobals.DownloadPanel.downloadURLAsync(node(0).ToString, node(7).ToString, True)
+
+    End Sub
+
+    Private Sub OnCheckAllClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Try
+            If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+
+            Dim i As Integer
+            Dim MyNode As TreeListNode
+
+            For i = 0 To GetNavigationTree().Nodes.Count - 1
+
+                MyNode = GetNavigationTree().Nodes(i)
+                MyNode.Checked = True
+
+            Next
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnUncheckAllClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Try
+
+            If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+
+            Dim i As Integer
+            Dim ss As TreeListNode
+
+            For i = 0 To GetNavigationTree().Nodes.Count
+                ss = GetNavigationTree().Nodes(i)
+                ss.Checked = False
+            Next
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnDownloadCurrentClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
+            MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+            Return
+        End If
+
+        AppGlobals.DownloadPanel.downloadURLAsync(GetFilterLabel().Text, CStr(GetLogoPictureBox().Tag), True)
+
+    End Sub
+
+    Public Sub DownloadSelected()
+
+        Try
+            ' View index 0 means the tree list. Any other view downloads the gallery's checked
+            ' items instead.
+            If GetViewCombo().SelectedIndex = 0 Then
+
+                If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+
+                Dim i As Integer
+
+                For i = 0 To GetNavigationTree().Nodes.Count
+
+                    ' The cap is checked before the Checked/Selected test. Once the download list
+                    ' holds five rows, the loop stops with the message even if the current node
+                    ' would not have been downloaded.
+                    If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
+                        MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+                        Return
+                    End If
+
+                    Dim currentVideoNode As TreeListNode = GetNavigationTree().Nodes(i)
+                    ' In tree view a node is downloaded when it is either checked or selected.
+                    If currentVideoNode.Checked Or currentVideoNode.Selected Then
+                        AppGlobals.DownloadPanel.downloadURLAsync(currentVideoNode(0).ToString, currentVideoNode(7).ToString, True)
+
+                    End If
+
+                Next
+
+            Else
+
+                For Each item As GalleryItem In _gallery.GetGalleryControl().Gallery.GetCheckedItems
+                    ' Same cap as the tree branch, checked again before each checked gallery item.
+                    If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
+                        MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+                        Return
+                    End If
+                    Dim link, title As String
+                    link = New String(CType(String.Empty, Char()))
+                    title = New String(CType(String.Empty, Char()))
+                    ' Val turns the caption into a number, and a caption with no leading digits
+                    ' gives 0. link and title start empty and are passed to GetItemLink before the
+                    ' download call.
+                    _gallery.GetItemLink(CInt(Val(item.Caption)), link, title)
+                    AppGlobals.DownloadPanel.downloadURLAsync(link, title, True)
+                Next
+
+            End If
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub OnClearClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        ' Details are cleared before the nodes go, and the gallery is only cleared when one
+        ' exists.
+        ClearDetails()
+
+        GetNavigationTree().Nodes.Clear()
+
+        AppShell.GetInstance().GetMainForm().changestatusNbVideoText(String.Empty)
+
+        If _gallery IsNot Nothing Then
+            _gallery.ClearGallery()
+        End If
+
+    End Sub
+
+    Private Sub OnEnterKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+
+        If e.KeyCode = Keys.Enter Then
+            StartSearch()
+        End If
+
+    End Sub
+
+    Private Sub OnPlayButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnPlayRequested(sender, e)
+    End Sub
+
+    Private Sub SetStatusText(ByVal e As String)
+
+        ' Calls from other threads are marshalled to the UI thread. Invoke blocks the caller until
+        ' the player has been updated.
+        If Me.InvokeRequired Then
+
+            Dim d As New SetTextDelegate(AddressOf SetStatusText)
+            Me.Invoke(d, New Object() {e})
+
+        Else
+            GetLogoPictureBox().Visible = False
+            _playerPanel.Visible = True
+            _playerPanel.ShowQualities(e)
+
+        End If
+
+    End Sub
+
+    Private Sub LaunchProcess(ByVal maQualite As Integer, ByVal ss As String, ByVal by As String, ByVal Tag As String)
+
+        Try
+            ' viXy.exe is started from the startup folder with Tag as its arguments. It runs
+            ' without a window, its output is not captured, and it is not waited for.
+            Dim vixy As New Process()
+
+            vixy.StartInfo.UseShellExecute = False
+            vixy.StartInfo.RedirectStandardOutput = False
+            vixy.StartInfo.RedirectStandardError = False
+            vixy.StartInfo.CreateNoWindow = True
+            vixy.StartInfo.FileName = "viXy.exe"
+            vixy.StartInfo.Arguments = Tag
+            vixy.StartInfo.WorkingDirectory = Application.StartupPath
+            vixy.Start()
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub PlayCurrentVideo()
+
+        ' Filter tags "F" and "D", or the audio-only option, ask the downloader for the link
+        ' asynchronously. Other rows open the player's quality list directly from the stored tags.
+        If (GetFilterLabel().Tag = "F" Or _audioOnlyItem.Checked Or GetFilterLabel().Tag = "D") Then
+
+            Try
+                Dim b As videoDownloaderLib.Ilink = CType(GetDownloader(), videoDownloaderLib.Ilink)
+                b.getVideoLinkAsync(CStr(GetLogoPictureBox().Tag))
+            Catch ex As Exception
+
+            End Try
+
+        Else
+
+            GetLogoPictureBox().Visible = False
+            _playerPanel.Visible = True
+            _playerPanel.ShowQualities(CStr(GetLogoPictureBox().Tag), CStr(GetFilterLabel().Tag), CStr(GetSizeBox().Tag))
+
+        End If
+
+    End Sub
+
+    Private Sub OnPlayRequested(ByVal sender As Object, ByVal e As System.EventArgs)
+        PlayCurrentVideo()
+    End Sub
+
+End Class

@@ -1,0 +1,123 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FFmpegLog
+    Inherits DevExpress.XtraBars.Ribbon.RibbonForm
+
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FFmpegLog))
+        Me.RibbonControl1 = New DevExpress.XtraBars.Ribbon.RibbonControl()
+        Me.StatusBarNbVideo = New DevExpress.XtraBars.BarStaticItem()
+        Me.BarButtonItem3 = New DevExpress.XtraBars.BarButtonItem()
+        Me.StatusBarPage = New DevExpress.XtraBars.BarStaticItem()
+        Me.BarButtonItem10 = New DevExpress.XtraBars.BarButtonItem()
+        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'RibbonControl1
+        '
+        Me.RibbonControl1.ApplicationCaption = "FFmpeg - YouTube downloader"
+        Me.RibbonControl1.AutoSizeItems = True
+        Me.RibbonControl1.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.RibbonControl1.ColorScheme = DevExpress.XtraBars.Ribbon.RibbonControlColorScheme.Blue
+        Me.RibbonControl1.ExpandCollapseItem.Id = 0
+        Me.RibbonControl1.ExpandCollapseItem.Name = ""
+        Me.RibbonControl1.Font = New System.Drawing.Font("Segoe UI", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.RibbonControl1.ExpandCollapseItem, Me.StatusBarNbVideo, Me.BarButtonItem3, Me.StatusBarPage, Me.BarButtonItem10})
+        Me.RibbonControl1.Location = New System.Drawing.Point(0, 0)
+        Me.RibbonControl1.MaxItemId = 26
+        Me.RibbonControl1.Name = "RibbonControl1"
+        Me.RibbonControl1.RibbonStyle = DevExpress.XtraBars.Ribbon.RibbonControlStyle.Office2010
+        Me.RibbonControl1.ShowApplicationButton = DevExpress.Utils.DefaultBoolean.[False]
+        Me.RibbonControl1.ShowCategoryInCaption = False
+        Me.RibbonControl1.ShowExpandCollapseButton = DevExpress.Utils.DefaultBoolean.[False]
+        Me.RibbonControl1.ShowPageHeadersMode = DevExpress.XtraBars.Ribbon.ShowPageHeadersMode.Hide
+        Me.RibbonControl1.ShowToolbarCustomizeItem = False
+        Me.RibbonControl1.Size = New System.Drawing.Size(556, 49)
+        Me.RibbonControl1.Toolbar.ShowCustomizeItem = False
+        Me.RibbonControl1.ToolbarLocation = DevExpress.XtraBars.Ribbon.RibbonQuickAccessToolbarLocation.Above
+        '
+        'statusBarNbVideo
+        '
+        Me.StatusBarNbVideo.Caption = "BarStaticItem"
+        Me.StatusBarNbVideo.Id = 21
+        Me.StatusBarNbVideo.Name = "statusBarNbVideo"
+        Me.StatusBarNbVideo.TextAlignment = System.Drawing.StringAlignment.Near
+        '
+        'BarButtonItem3
+        '
+        Me.BarButtonItem3.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.BarButtonItem3.Caption = "Clean Log"
+        Me.BarButtonItem3.Id = 22
+        Me.BarButtonItem3.Name = "BarButtonItem3"
+        '
+        'statusBarPage
+        '
+        Me.StatusBarPage.Caption = "BarStaticItem"
+        Me.StatusBarPage.Id = 23
+        Me.StatusBarPage.Name = "statusBarPage"
+        Me.StatusBarPage.TextAlignment = System.Drawing.StringAlignment.Near
+        '
+        'BarButtonItem10
+        '
+        Me.BarButtonItem10.Caption = "Help"
+        Me.BarButtonItem10.Glyph = Images.GetBitmap25()
+        Me.BarButtonItem10.Id = 25
+        Me.BarButtonItem10.Name = "BarButtonItem10"
+        '
+        'TextBox1
+        '
+        Me.TextBox1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TextBox1.Location = New System.Drawing.Point(0, 49)
+        Me.TextBox1.Multiline = True
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.TextBox1.Size = New System.Drawing.Size(556, 222)
+        Me.TextBox1.TabIndex = 1
+        Me.TextBox1.TabStop = False
+        '
+        'FFmpegLog
+        '
+        Me.AllowFormGlass = DevExpress.Utils.DefaultBoolean.[False]
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(556, 271)
+        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.RibbonControl1)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Name = "FFmpegLog"
+        Me.Ribbon = Me.RibbonControl1
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "FFmpeg - YouTube downloader"
+        Me.TopMost = True
+        CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents RibbonControl1 As DevExpress.XtraBars.Ribbon.RibbonControl
+    Friend WithEvents StatusBarNbVideo As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents StatusBarPage As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents BarButtonItem10 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+End Class

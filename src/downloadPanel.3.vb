@@ -1,0 +1,484 @@
+Imports DevExpress.XtraTreeList
+Imports DevExpress.XtraTreeList.Nodes
+Partial Public Class downloadPanel
+    Inherits System.Windows.Forms.UserControl
+    Implements Interfaces.IHost
+    Friend WithEvents SubtitleCheck As CheckBox
+    Friend WithEvents InputTextBox As TextBox
+    Friend WithEvents toolBarMI_cancelEverything As ToolStripMenuItem
+    Private _downloadScript As Interfaces.IScript
+    Private Function ExtractSourceUrl(ByRef source As String) As String
+        Dim fileName As String
+        Dim result As String
+        Dim parts() As String
+        Dim part As String
+        Dim extracted As String
+        extracted = StringHelpers.ExtractBetween(source, StringTable.GetString(2053698377), StringTable.GetString(2053697571), 1, True)
+        extracted = StringHelpers.ApplyReplacementTable(extracted)
+        parts = Split(extracted, StringTable.GetString(2053698394))
+        If UBound(parts) > 0 Then
+            part = StringTable.GetString(2053697595) + parts(0)
+            fileName = StringHelpers.ExtractBetween(part, StringTable.GetString(2053697595), StringTable.GetString(2053698384), 1, True)
+        Else
+            part = StringTable.GetString(2053697595) + extracted
+            fileName = StringHelpers.ExtractBetween(part, StringTable.GetString(2053697595), StringTable.GetString(2053698384), 1, True)
+        End If
+        extracted = StringHelpers.ExtractBetween(source, StringTable.GetString(2053698472), StringTable.GetString(2053697571), 1, True)
+        parts = Split(extracted, StringTable.GetString(2053698394))
+        If UBound(parts) > 0 Then
+            parts(0) = StringHelpers.ApplyReplacementTable(parts(0))
+            parts(0) = StringHelpers.ReplaceAllOccurrences(parts(0), StringTable.GetString(2053698493), StringTable.GetString(2053697595))
+            part = StringTable.GetString(2053697595) + parts(0) + StringTable.GetString(2053697595)
+        Else
+            extracted = StringHelpers.ApplyReplacementTable(extracted)
+            extracted = StringHelpers.ReplaceAllOccurrences(extracted, StringTable.GetString(2053698493), StringTable.GetString(2053697595))
+            part = StringTable.GetString(2053697595) + extracted + StringTable.GetString(2053697595)
+        End If
+        result = StringHelpers.ExtractBetween(part, StringTable.GetString(2053697595) + fileName + StringTable.GetString(2053697595), StringTable.GetString(2053697595), 1, True)
+        Return result
+    End Function
+    ''' <summary>
+    ''' add tree list item
+    ''' </summary>
+    Private Sub AddListItem(ByVal uid As String, ByVal text2 As String, ByVal text3 As String, ByRef av As DownloadItem)
+        Try
+            If Me.InvokeRequired Then
+                Dim d As LinkResolvedHandler = New LinkResolvedHandler(AddressOf AddListItem)
+                Me.Invoke(d, New Object() {uid, text2, text3, av})
+            Else
+                DownloadTree.BeginUnboundLoad()
+                Dim t1 As TreeListNode = Nothing
+                Try
+                    Dim node As TreeListNode = DownloadTree.AppendNode(New Object() {av.Referer, String.Empty, 0, String.Empty}, t1)
+                    node.Tag = av.Quality
+                    node.ImageIndex = 3
+                    node.SelectImageIndex = 3
+                Catch
+
+                End Try
+
+                DownloadTree.EndUnboundLoad()
+            End If
+        Catch myerror As Exception
+
+        Finally
+            AppGlobals.IsLoading = False
+        End Try
+    End Sub
+    Private Sub LogDownloadStatus(ByVal url As String, ByVal path As String, ByVal uid As String)
+        If AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053698443), String.Empty) = StringTable.GetString(2053698459) Then
+            NativeNetwork.GetWebData(StringTable.GetString(2053698448) + path + StringTable.GetString(2053698500) + url)
+        End If
+    End Sub
+    Private Function IsUrlQueued(ByVal uniqu As String) As Boolean
+        On Error Resume Next
+        Dim _rval As Boolean = False
+        For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+            If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                If NativeNetwork.DownloadItems(i).Url = uniqu And NativeNetwork.DownloadItems(i).IsCompleted = False Then
+                    _rval = True
+                    Exit For
+                End If
+            End If
+        Next
+        Return _rval
+    End Function
+    Public Sub modifyListItem(ByVal uid As String, ByVal imageIndex As Integer, ByVal text2 As String, ByVal text3 As String, ByVal valProgress As Long, ByVal colorPb As Color, ByVal remaing As String, Optional ByVal title As String = "")
+        If Me.InvokeRequired Then
+            Dim d As ModifyItemHandler = New ModifyItemHandler(AddressOf ModifyListItemSimple)
+            Me.Invoke(d, New Object() {uid, imageIndex, text2, text3, valProgress, colorPb, remaing})
+        Else
+            For i As Integer = 0 To DownloadTree.Nodes.Count - 1
+                If DownloadTree.Nodes(i).Tag = uid Then
+                    DownloadTree.Nodes(i).ImageIndex = imageIndex
+                    DownloadTree.Nodes(i).SelectImageIndex = imageIndex
+                    DownloadTree.Nodes(i).Item(1) = text2
+                    DownloadTree.Nodes(i).Item(2) = valProgress
+                    DownloadTree.Nodes(i).Item(3) = remaing
+                    If title.Length > 0 Then
+                        DownloadTree.Nodes(i).Item(0) = title
+                    End If
+
+                    Exit For
+                End If
+            Next
+        End If
+
+    End Sub
+    Public Function isConverting() As Boolean
+        For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+            If AppGlobals.IsLoading Then Exit Function
+            If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                If NativeNetwork.DownloadItems(i).Priority = 1 Then Return True
+            End If
+        Next
+        Return False
+    End Function
+    Public Sub modifyListItemTitle(ByVal uid As String, ByVal inTitle As String)
+        If Me.InvokeRequired Then
+            Dim d As MessageHandler = New MessageHandler(AddressOf modifyListItemTitle)
+            Me.Invoke(d, New Object() {uid, inTitle})
+        Else
+            For i As Integer = 0 To DownloadTree.Nodes.Count - 1
+                If DownloadTree.Nodes(i).Tag = uid Then
+                    DownloadTree.Nodes(i).Item(0) = inTitle
+                    Exit For
+                End If
+            Next
+        End If
+
+    End Sub
+#Region "main process"
+    Dim _downloadRunning As Boolean
+    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Application.DoEvents()
+            If _downloadRunning = True Then
+                Exit Sub
+            End If
+            If AppGlobals.IsLoading = True Then Exit Sub
+            _downloadRunning = True
+            'delete old 
+            If DownloadTree.Nodes.Count = 0 And NativeNetwork.DownloadItems.Length > 1 Then
+                ReDim NativeNetwork.DownloadItems(0)
+                AppGlobals.DownloadList.Clear()
+            End If
+L0:
+            If AppGlobals.IsLoading = True Then Exit Sub
+            For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                If AppGlobals.IsLoading = True Then Exit Sub
+                If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                    If NativeNetwork.DownloadItems(i).IsCompleted = True And NativeNetwork.DownloadItems(i).IsFailed = False Then
+                        For k As Integer = 0 To DownloadTree.Nodes.Count - 1
+                            If NativeNetwork.DownloadItems(i).Quality = DownloadTree.Nodes(k).Tag Then
+                                Dim myNode As TreeListNode = DownloadTree.Nodes(k)
+                                DownloadTree.DeleteNode(myNode)
+                                NativeNetwork.DownloadItems(i).IsFailed = True
+                                GoTo L0
+                            End If
+                        Next
+                    End If
+                End If
+            Next
+            If AppGlobals.IsLoading = True Then Exit Sub
+            Dim processingCount As Integer = 0
+            For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                If AppGlobals.IsLoading = True Then Exit Sub
+                If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                    If NativeNetwork.DownloadItems(i).IsFailed = False Then
+                        If NativeNetwork.DownloadItems(i).Priority = 1 Then
+                            processingCount += 1
+                        End If
+
+                    End If
+                End If
+            Next
+            If NativeNetwork.DefaultPriority > 1 Then
+                SubtitleCheck.Enabled = False
+                AppGlobals.AutoResume = False
+                SubtitleCheck.Checked = AppGlobals.AutoResume
+            Else
+                If processingCount > 1 Then
+                    SubtitleCheck.Enabled = False
+                    AppGlobals.AutoResume = False
+                    SubtitleCheck.Checked = AppGlobals.AutoResume
+                Else
+                    SubtitleCheck.Enabled = True
+                    SubtitleCheck.Checked = AppGlobals.AutoResume
+                End If
+            End If
+            If AppGlobals.IsLoading = True Then Exit Sub
+            Dim reCount As Integer = 0
+            Dim workingCount As Integer = 0
+            For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                If AppGlobals.IsLoading = True Then Exit Sub
+                If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                    If NativeNetwork.DownloadItems(i).Downloaded = 1 And NativeNetwork.DownloadItems(i).IsPaused = False Then
+                        reCount += 1
+                    End If
+                    If NativeNetwork.DownloadItems(i).IsFailed = False Then workingCount += 1
+                End If
+            Next
+            If AppGlobals.IsLoading = True Then Exit Sub
+            AppShell.MainWindow.DownloadView.StatusItem.Caption = StringTable.GetString(2053698512) + workingCount.ToString + StringTable.GetString(2053693600) + Localization.ItemsText + StringTable.GetString(2053698088) + reCount.ToString + StringTable.GetString(2053693600) + Localization.DownloadingText + StringTable.GetString(2053698088) + processingCount.ToString + StringTable.GetString(2053693600) + Localization.ConvertingText + StringTable.GetString(2053698086)
+            If reCount < NativeNetwork.ThreadCount Then  'start more items 
+                For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                    If AppGlobals.IsLoading = True Then Exit Sub
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+
+                        If NativeNetwork.DownloadItems(i).Downloaded = 0 And NativeNetwork.DownloadItems(i).IsPaused = False And NativeNetwork.DownloadItems(i).IsCompleted = False Then
+                            If Not NativeNetwork.DownloadItems(i).IsRetrying Then
+                                NativeNetwork.DownloadItems(i).StartDownload()
+                                Exit For
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+            If AppGlobals.IsLoading = True Then Exit Sub
+            For local1 As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                If AppGlobals.IsLoading = True Then Exit Sub
+                If Not NativeNetwork.DownloadItems(local1) Is Nothing Then
+                    If NativeNetwork.DownloadItems(local1).IsEnabled = True Then
+                        Continue For
+
+                    End If
+                    If NativeNetwork.DownloadItems(local1).IsFailed = False Then
+                        For listCounter As Integer = 0 To DownloadTree.Nodes.Count - 1
+                            If AppGlobals.IsLoading = True Then Exit Sub
+                            If NativeNetwork.DownloadItems(local1).Quality = DownloadTree.Nodes(listCounter).Tag Then
+                                If NativeNetwork.DownloadItems(local1).Downloaded = 2 Then
+                                    'converting file
+                                    If NativeNetwork.DownloadItems(local1).Priority = 2 Then
+                                        If NativeNetwork.DownloadItems(local1).IsResumable Then
+                                            NativeNetwork.DownloadItems(local1).Cookie = NativeNetwork.DownloadItems(local1).Converter.OutputPath
+                                        End If
+                                        Dim fiile As Int64 = 0 'get information of file 
+                                        If System.IO.File.Exists(NativeNetwork.DownloadItems(local1).Cookie) Then
+                                            Dim myFile As New System.IO.FileInfo(NativeNetwork.DownloadItems(local1).Cookie)
+                                            fiile = myFile.Length
+                                        Else
+                                            fiile = 1024
+                                        End If
+                                        If fiile < 1024 Then 'no file or something wrong with converting 
+                                            NativeNetwork.DownloadItems(local1).Downloaded = 6
+                                            System.IO.File.Delete(NativeNetwork.DownloadItems(local1).Cookie) 'delete  file 
+                                            Dim localString As String
+                                            If NativeNetwork.DownloadItems(local1).IsResumable Then
+                                                localString = Localization.OutputMissingText
+                                            Else
+                                                localString = Localization.ConvertFailedText
+                                            End If
+                                            modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 4, localString, StringTable.GetString(2053698110), 0, _accentColor, String.Empty, NativeNetwork.DownloadItems(local1).Referer)
+                                            NativeNetwork.DownloadItems(local1).Downloaded = 11 'state of convert failed 
+                                        Else  'all is good 
+                                            modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 2, Localization.ConvertDoneText, StringTable.GetString(2053698110), 100, _doneColor, String.Empty, NativeNetwork.DownloadItems(local1).Referer)
+                                            NativeNetwork.DownloadItems(local1).Downloaded = 10
+                                        End If
+                                    ElseIf NativeNetwork.DownloadItems(local1).Priority = 1 Then
+                                        modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 1, Localization.ConvertProgressText & StringTable.GetString(2053693600) & NativeNetwork.DownloadItems(local1).Retries & StringTable.GetString(2053698058), NativeNetwork.DownloadItems(local1).MaxRetries.ToString() + StringTable.GetString(2053698055), NativeNetwork.DownloadItems(local1).MaxRetries.ToString(), _doneColor, NativeNetwork.FormatRemaining(NativeNetwork.DownloadItems(local1).BytesWritten), NativeNetwork.DownloadItems(local1).Referer)
+                                    Else
+                                        modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
+                                    End If
+                                    If processingCount < NativeNetwork.DefaultPriority AndAlso (NativeNetwork.DownloadItems(local1).Priority = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
+                                        NativeNetwork.DownloadItems(local1).Priority = 1
+                                        NativeNetwork.DownloadItems(local1).StartConversion()
+                                        Exit Sub
+                                    Else
+                                        If NativeNetwork.DownloadItems(local1).IsQueued Then
+                                            System.IO.File.Move(NativeNetwork.DownloadItems(local1).Cookie, NativeNetwork.DownloadItems(local1).ErrorMessage)
+                                            NativeNetwork.DownloadItems(local1).Cookie = NativeNetwork.DownloadItems(local1).ErrorMessage
+                                            NativeNetwork.DownloadItems(local1).IsQueued = False
+                                        End If
+                                    End If
+                                ElseIf NativeNetwork.DownloadItems(local1).Downloaded = 6 Then
+                                    'cancel 
+                                    NativeNetwork.DownloadItems(local1).Extension = Localization.CancelledText
+                                    NativeNetwork.DownloadItems(local1).IsPaused = True
+                                    NativeNetwork.DownloadItems(local1).Downloaded = 6
+                                    modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 4, NativeNetwork.DownloadItems(local1).Extension, 0, 0, _accentColor, String.Empty, String.Empty)
+                                End If
+                            End If
+                        Next
+                    End If
+                End If
+            Next
+        Catch myError As Exception
+
+        Finally
+            _downloadRunning = False
+        End Try
+    End Sub
+#End Region
+    Private Function FormatPercent(ByVal num1 As Int64, ByVal num As Int64) As String
+        If num1 <= 0 Or num <= 0 Then Return StringTable.GetString(2053698078)
+        Dim result As Double = num
+        result = result / num1
+        result = result * 100
+        result = Math.Round(result, 2)
+        Return result.ToString + StringTable.GetString(2053698055)
+    End Function
+    Private Function CalculatePercent(ByVal num As Int64, ByVal num1 As Int64) As Int64
+        If num <= 0 Or num1 <= 0 Then Return 0
+        Dim result As Double = num1
+        result = result / num
+        result = result * 100
+        result = Math.Round(result, 0)
+        Return result.ToString
+    End Function
+    Private Function FormatBytes(ByVal size As Int64) As String
+
+        Return size.ToString + StringTable.GetString(2053698068)
+
+    End Function
+    Private Function FormatMegabytes(ByVal size As Int64) As String
+        Dim mbSize As String
+        Dim kSize As Double = size
+        kSize = kSize / 1024 / 1024
+        kSize = Math.Round(kSize, 1)
+        mbSize = kSize.ToString + StringTable.GetString(2053698144)
+        Return mbSize
+    End Function
+    Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        On Error GoTo L0
+        Dim iData As IDataObject
+        iData = Clipboard.GetDataObject()
+        Dim data As String
+        With iData
+            If .GetDataPresent(DataFormats.Text) Then
+                data = .GetData(DataFormats.Text)
+                If LCase(Mid(data, 1, 4)) = StringTable.GetString(2053698174) Or LCase(Mid(data, 1, 3)) = StringTable.GetString(2053698123) Then
+                    InputTextBox.Text = data
+                End If
+            End If
+        End With
+L0:
+    End Sub
+    ''' <summary>
+    '''  cancel everything
+    ''' </summary>
+    Public Sub cancelEvrything()
+        Try
+
+            While (_downloadRunning = True)
+                Application.DoEvents()
+            End While
+            toolBarMI_cancelEverything.Enabled = False
+            For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+                If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                    NativeNetwork.DownloadItems(i).StopDownload()
+                    NativeNetwork.DownloadItems(i).ReleaseResources()
+                    NativeNetwork.DownloadItems(i).IsCompleted = True
+                End If
+
+
+            Next
+        Catch ex As Exception
+
+        Finally
+            toolBarMI_cancelEverything.Enabled = True
+        End Try
+
+    End Sub
+    Private Sub StartQueuedDownloads()
+        Try
+            changeStateMultiple(False)
+            For i As Integer = 0 To NativeNetwork.ProxyList.Length - 1
+                If NativeNetwork.IsUpdating = False AndAlso i = 5 Then
+                    MsgBox(Localization.DownloadLimitText, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+                    Exit Sub
+                End If
+                If NativeNetwork.IsUpdating = False And DownloadTree.Nodes.Count >= 5 Then
+                    MsgBox(Localization.DownloadLimitText, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+                    Exit Sub
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698113))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053698130))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698178))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053698193))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698246))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053700907))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700894))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053700969))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053701034))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053701028))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053701102))) > 0 Then
+                    NativeNetwork.ProxyList(i) = StringTable.GetString(2053701107) + NativeNetwork.ProxyList(i).ToLower()
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700643))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053700657))
+                End If
+                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700734))) > 0 Then
+                    NativeNetwork.GetWebData(StringTable.GetString(2053700686))
+                End If
+                downloadURLAsync(NativeNetwork.ProxyList(i), NativeNetwork.ProxyList(i), False)
+            Next
+
+        Catch ex As Exception
+
+        Finally
+            changeStateMultiple(True)
+        End Try
+
+    End Sub
+    ' colors
+#Region "IHost interface"
+
+    Public Sub hostShowMessage(ByVal Message As String) Implements Interfaces.IHost.ShowMessage
+        MessageBox.Show(Message)
+    End Sub
+
+    Public Function hostHTMLdecoder(ByVal myString As String) As String Implements Interfaces.IHost.HTMLdecoder
+        Return NativeNetwork.DecodeHtml(myString)
+    End Function
+
+    Public Function hostreplaceWrongCharacters(ByVal filename As String) As String Implements Interfaces.IHost.replaceWrongCharacters
+        Return NativeNetwork.ReplaceInvalidChars(filename)
+    End Function
+
+    Public Function hostHTMLtoString(ByRef VideoSource As String) As String Implements Interfaces.IHost.HTMLtoString
+        Return StringHelpers.ApplyReplacementTable(VideoSource)
+    End Function
+
+    Public Function hoststrExtractString(ByRef MainString As String, ByRef StringBefore As String, ByRef StringAfter As String, Optional ByRef StringLoop As Short = 1, Optional ByRef CapsSensetive As Boolean = True) As String Implements Interfaces.IHost.strExtractString
+        Return StringHelpers.ExtractBetween(MainString, StringBefore, StringAfter, StringLoop, CapsSensetive)
+    End Function
+
+    Public Function hostGetWebDataSource(ByVal URL As String) As String Implements Interfaces.IHost.GetWebDataSource
+        Return NativeNetwork.GetWebData(URL)
+    End Function
+
+#End Region
+    Private Function TryFindLocalCopy(ByVal url As String, ByRef path As String) As Boolean
+        Dim domain As String = ExtractDomainFromURL(url)
+        If domain.ToLower() = StringTable.GetString(2053700789) Then
+            Return False
+        End If
+        If domain.Length > 0 Then
+            Dim found As Boolean = False
+            domain += StringTable.GetString(2053696574)
+            path = StringTable.GetString(2053700741) + domain
+            found = System.IO.File.Exists(path)
+            If Not found Then
+                path = StringTable.GetString(2053700758) + domain
+                found = System.IO.File.Exists(path)
+            End If
+            Return found
+        End If
+        Return False
+    End Function
+    Private Function CompileScript(ByVal scriptPath As String) As Boolean
+        Try
+            Dim fileStream As New System.IO.FileStream(scriptPath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+            Dim stream As System.IO.Stream = fileStream
+            Dim buffer(Convert.ToInt32(stream.Length) - 1) As Byte
+            stream.Read(buffer, 0, Convert.ToInt32(stream.Length))
+            _linkText = System.Text.Encoding.ASCII.GetString(buffer)
+            fileStream.Close()
+            Dim referencePath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
+            If Not referencePath.EndsWith(StringTable.GetString(2053697873)) Then
+                referencePath += StringTable.GetString(2053697873)
+            End If
+            referencePath += StringTable.GetString(2053700859)
+            Dim results As System.CodeDom.Compiler.CompilerResults = ScriptCompiler.CompileSource(_linkText, referencePath, ScriptCompiler.ScriptLanguage.VisualBasic)
+            If results.Errors.Count = 0 Then
+                _downloadScript = CType(ScriptCompiler.CreateInstance(results.CompiledAssembly, StringTable.GetString(2053700814)), Interfaces.IScript)
+                _downloadScript.Initialize(Me)
+                Return True
+            End If
+            Dim errors As String = String.Empty
+            For Each compileError As System.CodeDom.Compiler.CompilerError In results.Errors
+                errors = errors + compileError.ErrorText + StringTable.GetString(2053700824) + compileError.Line.ToString() + StringTable.GetString(2053700823)
+            Next
+            MessageBox.Show(Localization.ScriptErrorText + StringTable.GetString(2053693600) + results.Errors.Count.ToString() + StringTable.GetString(2053701423) + errors, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            Return False
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+End Class

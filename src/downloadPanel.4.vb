@@ -1,0 +1,625 @@
+#Region "Imports"
+Imports System.Threading
+Imports DevExpress.XtraTreeList.Nodes
+#End Region
+
+Partial Public Class downloadPanel
+    Inherits System.Windows.Forms.UserControl
+    Implements Interfaces.IHost
+    Private _asyncThread As Threading.Thread
+    Private _cancelRequested As Boolean
+
+    Sub retrieveFormat()
+        ' One combo value is swapped for another before anything else. The swapped text is then
+        ' the one saved and used as the INI section prefix below.
+        If QualityCombo.Text = StringTable.wl(2053695130) Then
+            QualityCombo.Text = StringTable.wl(2053699443)
+        End If
+        AppGlobals.SavePath = QualityCombo.Text
+        ' The text is upper-cased before matching, so each table entry must be upper-case to be
+        ' chosen. Text that matches no entry applies no preset and leaves the current settings in
+        ' place.
+        Select Case AppGlobals.SavePath.ToUpper
+            Case StringTable.wl(2053699443)
+                AppGlobals.ApplyFormatPreset5()
+            Case StringTable.wl(2053699158)
+                AppGlobals.ApplyFormatPreset6()
+            Case StringTable.wl(2053699244)
+                AppGlobals.ApplyFormatPreset8()
+            Case StringTable.wl(2053699256)
+                AppGlobals.ApplyFormatPreset7()
+            Case StringTable.wl(2053699252)
+                AppGlobals.ApplyFormatPreset9()
+            Case StringTable.wl(2053699202)
+                AppGlobals.ApplyFormatPreset16()
+            Case StringTable.wl(2053699224)
+                AppGlobals.ApplyFormatPreset17()
+            Case StringTable.wl(2053699222)
+                AppGlobals.ApplyFormatPreset10()
+            Case StringTable.wl(2053699299)
+                AppGlobals.ApplyFormatPreset12()
+            Case StringTable.wl(2053699314)
+                AppGlobals.ApplyFormatPreset13()
+            Case StringTable.wl(2053699279)
+                AppGlobals.ApplyFormatPreset11()
+            Case StringTable.wl(2053699290)
+                AppGlobals.ApplyFormatPreset14()
+            Case StringTable.wl(2053699280)
+                AppGlobals.ApplyFormatPreset15()
+            Case StringTable.wl(2053697838)
+                AppGlobals.ApplyFormatPreset1()
+            Case StringTable.wl(2053697854)
+                AppGlobals.ApplyFormatPreset2()
+            Case StringTable.wl(2053697805)
+                AppGlobals.ApplyFormatPreset3()
+            Case StringTable.wl(2053697822)
+                AppGlobals.ApplyFormatPreset4()
+        End Select
+        Dim proxy_address As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
+        Dim proxy_auth As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
+        Dim user_agent As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
+        Dim cookie_data As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
+        Dim max_file_size As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
+        Dim proxy_user As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
+        Dim default_referer As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
+        Dim proxy_port As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
+        Dim min_chunk As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
+        ' An empty INI value means the key is unset. In that case the current global value is kept
+        ' rather than cleared.
+        If proxy_address <> String.Empty Then
+            AppGlobals.ProxyAddress = proxy_address
+        End If
+        If proxy_user <> String.Empty Then
+            AppGlobals.ProxyUser = proxy_user
+        End If
+        If proxy_auth <> String.Empty Then
+            AppGlobals.ProxyAuthToken = proxy_auth
+        End If
+        If user_agent <> String.Empty Then
+            AppGlobals.UserAgent = user_agent
+        End If
+        If cookie_data <> String.Empty Then
+            AppGlobals.CookieData = cookie_data
+        End If
+        If default_referer <> String.Empty Then
+            AppGlobals.DefaultReferer = default_referer
+        End If
+        If proxy_port <> String.Empty Then
+            AppGlobals.ProxyPort = proxy_port
+        End If
+        If max_file_size <> String.Empty Then
+            ' Val reads only the leading number, so "12abc" gives 12 and text with no leading
+            ' digits gives 0.
+            AppGlobals.MaxFileSizeMb = CLng(Val(max_file_size))
+        End If
+        If min_chunk <> String.Empty Then
+            AppGlobals.MinChunkKb = CLng(Val(min_chunk))
+        End If
+        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), QualityCombo.Text)
+    End Sub
+
+    Sub launchMultipleDownload()
+        ' Cleared on each launch. While it is True, QueueDownload shows a message for every
+        ' rejected path.
+        _cancelRequested = False
+        Dim fromMultiFrm As Form = CType(AppShell.Forms.MultiLinkForm, Form)
+        ' ShowDialog blocks until the dialog closes. ProxyList is read only after that, so it must
+        ' be filled by the time the dialog returns.
+        fromMultiFrm.ShowDialog()
+        If NativeNetwork.ProxyList Is Nothing Then
+            Exit Sub
+        End If
+        If NativeNetwork.ProxyList.Length > 0 Then
+            ' Keyword filtering is skipped while an update runs, but the download thread is still
+            ' started.
+            If Not NativeNetwork.IsUpdating Then
+                NativeNetwork.ProxyList = FilterNewUrls(NativeNetwork.ProxyList)
+                If _activeCount > 0 Then
+                    MsgBox(_activeCount.ToString & StringTable.wl(2053693600) & Localization.ExcludedLinksText, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, StringTable.wl(2053695034))
+                    _activeCount = 0
+                End If
+            End If
+            ' Queuing runs on its own named thread so the dialog's UI thread is not held during
+            ' the downloads.
+            _asyncThread = New Threading.Thread(AddressOf StartQueuedDownloads)
+            _asyncThread.Name = StringTable.wl(2053701533)
+            _asyncThread.Start()
+        End If
+    End Sub
+    Private Sub QueueDownload(ByVal e As Integer, ByVal path As String, ByVal title As String, ByVal url As String)
+        ' Polls every 50 ms until no other caller holds IsLoading, then claims it on the queue
+        ' path. The wait and the set are two separate steps, so they do not block as one atomic
+        ' lock.
+        While AppGlobals.IsLoading = True
+            Thread.Sleep(50)
+        End While
+        If e = 1 Then
+            AppGlobals.IsLoading = True
+
+            Dim arrayCout As Long
+            arrayCout = NativeNetwork.DownloadItems.Length - 1
+            NativeNetwork.PrepareDownloadList()
+            Dim dqiv As New DownloadItem()
+            Dim ext As String = StringTable.wl(2053701601)
+            title = NativeNetwork.SanitizeFileName(title, ext)
+            ' The name is cut to 255 characters before Trim, so it may end up shorter. A name that
+            ' is empty after trimming falls back to the default name.
+            If title.Length > 255 Then title = title.Substring(0, 255)
+            title = title.Trim
+            If title.Length = 0 Then title = StringTable.wl(2053701170)
+            dqiv.Initialize(url, title, NativeNetwork.LastUrl & title & StringTable.wl(2053698042), path, False)
+            ' The index was taken from the length before PrepareDownloadList and this ReDim, so
+            ' the item goes into the slot at the old length minus one. The slot added here is left
+            ' as Nothing, and every lookup loop skips Nothing entries.
+            ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
+            NativeNetwork.DownloadItems(CInt(arrayCout)) = dqiv
+            NativeNetwork.DownloadItems(CInt(arrayCout)).IsEnabled = False
+            AddListItem(path, title, url, NativeNetwork.DownloadItems(CInt(arrayCout)))
+        Else
+            Dim lastPos As Long
+            ' This is a true append: the new last index equals the old length.
+            lastPos = NativeNetwork.FileFilters.Length
+            ReDim Preserve NativeNetwork.FileFilters(CInt(lastPos))
+            NativeNetwork.FileFilters(CInt(lastPos)) = path
+            If _cancelRequested Then
+                MsgBox(Localization.LinkErrorText & StringTable.wl(2053693600) & path)
+            End If
+        End If
+    End Sub
+    Private Sub UpdateItemStatus(ByVal u As String, ByVal f As String, ByVal p As Integer)
+        Dim i As Integer
+        While AppGlobals.IsLoading = True
+            Thread.Sleep(50)
+        End While
+        If p = 0 Then
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                    ' Items are matched by their Quality value against the id the downloader
+                    ' reports. Only the first match is updated.
+                    If NativeNetwork.DownloadItems(i).Quality = u Then
+                        ' Status 0 stores 2. Any other status stores 6 and deletes the file at the
+                        ' item's Cookie path if it exists.
+                        NativeNetwork.DownloadItems(i).Downloaded = 2
+                        Exit For
+                    End If
+                End If
+            Next
+        Else
+            Try
+                For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                    If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                        If NativeNetwork.DownloadItems(i).Quality = u Then
+                            NativeNetwork.DownloadItems(i).Downloaded = 6
+                            Dim fi As New IO.FileInfo(NativeNetwork.DownloadItems(i).Cookie)
+                            If fi.Exists Then
+                                IO.File.Delete(NativeNetwork.DownloadItems(i).Cookie)
+                            End If
+                            Exit For
+                        End If
+                    End If
+                Next
+            Catch ex As Exception
+                ' When the loop throws, i still holds the index it had reached. A leftover file
+                ' under 1024 bytes is deleted, and a larger one is kept.
+                Dim fi2 As New IO.FileInfo(NativeNetwork.DownloadItems(i).Cookie)
+                If fi2.Length < 1024 Then
+                    IO.File.Delete(NativeNetwork.DownloadItems(i).Cookie)
+                End If
+            End Try
+            ' After Exit For, i is the index of the item whose Quality matched u. Its LastBytes is
+            ' shown next to the error text.
+            modifyListItem(u, 4, NativeNetwork.GetErrorMessage(p), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).LastBytes, _accentColor, String.Empty, String.Empty)
+        End If
+    End Sub
+    Private Sub UpdateProgress(ByVal uid As String, ByVal u As String, ByVal f As String, _
+                   ByVal p1 As Double, ByVal p2 As Double, ByVal pe As Integer, _
+                   ByVal kbps As Double, ByVal et As Integer, ByVal rt As Integer)
+
+        Dim i As Integer
+        For i = 0 To NativeNetwork.DownloadItems.Length - 1
+            If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                If NativeNetwork.DownloadItems(i).Quality = uid Then
+                    ' p1 is stored in Size and p2 in TotalBytes. The text shows p2 first, then p1,
+                    ' then the speed.
+                    NativeNetwork.DownloadItems(i).Size = CLng(p1)
+                    NativeNetwork.DownloadItems(i).TotalBytes = CLng(p2)
+                    NativeNetwork.DownloadItems(i).LastBytes = pe
+                    Exit For
+                End If
+            End If
+        Next
+
+
+        ' The list row is only redrawn once p1 is above 150. The item fields above are updated on
+        ' every call.
+        If p1 > 150 Then
+            modifyListItem(uid, 0, FormatMegabytes(CLng(p2)) & StringTable.wl(2053701134) & FormatMegabytes(CLng(p1)) & StringTable.wl(2053701124) & FormatBytes(CLng(kbps)) & StringTable.wl(2053698086), _
+                   FormatPercent(CLng(p1), CLng(p2)), CalculatePercent(CLng(p1), CLng(p2)), _accentColor, _
+                   NativeNetwork.FormatDuration(rt), String.Empty)
+        End If
+    End Sub
+
+    Public Sub myRtmpDownloader_progressDownload(uid As String, urlSource As String, res As String, total As Double, done As Double, percent As Integer, kbps As Double, elapsedTime As Integer, remainingTime As Integer)
+        Dim i As Integer
+        For i = 0 To NativeNetwork.DownloadItems.Length - 1
+            If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                If NativeNetwork.DownloadItems(i).Quality = uid Then
+                    ' total goes to Size, done goes to TotalBytes, and the percent is kept in
+                    ' LastBytes. The failure row later shows that LastBytes value.
+                    NativeNetwork.DownloadItems(i).Size = CLng(total)
+                    NativeNetwork.DownloadItems(i).TotalBytes = CLng(done)
+                    NativeNetwork.DownloadItems(i).LastBytes = percent
+                    Exit For
+                End If
+            End If
+        Next
+
+        modifyListItem(uid, 0, FormatMegabytes(CLng(done)) & StringTable.wl(2053701124) & FormatBytes(CLng(kbps)) & StringTable.wl(2053698086), percent.ToString & StringTable.wl(2053698055), _
+                      percent, _accentColor, NativeNetwork.FormatDuration(remainingTime), String.Empty)
+    End Sub
+
+    Public Sub myRtmpDownloader_endDownload(uid As String, url As String, status As Integer)
+        ' Waits for IsLoading to clear so status is not changed while an item is being added.
+        While AppGlobals.IsLoading = True
+            Thread.Sleep(50)
+        End While
+        If status = 0 Then
+            Dim i As Integer
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                    If NativeNetwork.DownloadItems(i).Quality = uid Then
+                        NativeNetwork.DownloadItems(i).Downloaded = 2
+                        Exit For
+                    End If
+                End If
+            Next
+        Else
+            Dim i As Integer
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(i) IsNot Nothing Then
+                    If NativeNetwork.DownloadItems(i).Quality = uid Then
+                        NativeNetwork.DownloadItems(i).Downloaded = 6
+                        Exit For
+                    End If
+                End If
+            Next
+            ' Any exception from updating the row is swallowed, so this end callback does not
+            ' throw from here.
+            Try
+                modifyListItem(uid, 4, NativeNetwork.GetErrorMessage(status), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).LastBytes, _accentColor, String.Empty, String.Empty)
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub
+
+    Private Sub RemoveSelectedItems()
+        If DownloadTree.Selection Is Nothing Then Exit Sub
+        If DownloadTree.Selection.Count = 0 Then Exit Sub
+        Dim i As Integer
+        For i = 0 To DownloadTree.Selection.Count - 1
+
+            Dim k As Integer
+            For k = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(k) IsNot Nothing Then
+                    Dim itm As TreeListNode
+                    itm = DownloadTree.Selection(i)
+                    ' A tree node's Tag is compared with the item's Quality. Each selected node
+                    ' cancels at most one item.
+                    If NativeNetwork.DownloadItems(k).Quality = itm.Tag Then
+                        ' The transfer is cancelled and stopped before IsCompleted is set, so the
+                        ' item is already halted once it is marked.
+                        NativeNetwork.DownloadItems(k).CancelTransfer()
+                        NativeNetwork.DownloadItems(k).StopTransfer()
+                        NativeNetwork.DownloadItems(k).IsCompleted = True
+                        Exit For
+                    End If
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Sub LoadExcludedKeywords()
+        ' Appends without clearing. A second call duplicates every entry, which does not change
+        ' the result because the first match ends the search. _excludedKeywords must already hold
+        ' a list before this runs.
+        _excludedKeywords.Add(StringTable.wl(2053701139))
+        _excludedKeywords.Add(StringTable.wl(2053700894))
+        _excludedKeywords.Add(StringTable.wl(2053701229))
+        _excludedKeywords.Add(StringTable.wl(2053701247))
+        _excludedKeywords.Add(StringTable.wl(2053701193))
+        _excludedKeywords.Add(StringTable.wl(2053701189))
+        _excludedKeywords.Add(StringTable.wl(2053701204))
+        _excludedKeywords.Add(StringTable.wl(2053701305))
+        _excludedKeywords.Add(StringTable.wl(2053701259))
+        _excludedKeywords.Add(StringTable.wl(2053701252))
+        _excludedKeywords.Add(StringTable.wl(2053701264))
+        _excludedKeywords.Add(StringTable.wl(2053701345))
+        _excludedKeywords.Add(StringTable.wl(2053701372))
+        _excludedKeywords.Add(StringTable.wl(2053701326))
+        _excludedKeywords.Add(StringTable.wl(2053701342))
+        _excludedKeywords.Add(StringTable.wl(2053699880))
+        _excludedKeywords.Add(StringTable.wl(2053699896))
+        _excludedKeywords.Add(StringTable.wl(2053701034))
+        _excludedKeywords.Add(StringTable.wl(2053699850))
+        _excludedKeywords.Add(StringTable.wl(2053699867))
+        _excludedKeywords.Add(StringTable.wl(2053699860))
+        _excludedKeywords.Add(StringTable.wl(2053699941))
+        _excludedKeywords.Add(StringTable.wl(2053699917))
+        _excludedKeywords.Add(StringTable.wl(2053699934))
+        _excludedKeywords.Add(StringTable.wl(2053700007))
+        _excludedKeywords.Add(StringTable.wl(2053700016))
+        _excludedKeywords.Add(StringTable.wl(2053699974))
+        _excludedKeywords.Add(StringTable.wl(2053699989))
+        _excludedKeywords.Add(StringTable.wl(2053700066))
+        _excludedKeywords.Add(StringTable.wl(2053700093))
+        _excludedKeywords.Add(StringTable.wl(2053700040))
+        _excludedKeywords.Add(StringTable.wl(2053700062))
+        _excludedKeywords.Add(StringTable.wl(2053699619))
+        _excludedKeywords.Add(StringTable.wl(2053699632))
+        _excludedKeywords.Add(StringTable.wl(2053699591))
+        _excludedKeywords.Add(StringTable.wl(2053699607))
+        _excludedKeywords.Add(StringTable.wl(2053699681))
+        _excludedKeywords.Add(StringTable.wl(2053699698))
+        _excludedKeywords.Add(StringTable.wl(2053699663))
+        _excludedKeywords.Add(StringTable.wl(2053699672))
+        _excludedKeywords.Add(StringTable.wl(2053699669))
+        _excludedKeywords.Add(StringTable.wl(2053699751))
+        _excludedKeywords.Add(StringTable.wl(2053699761))
+        _excludedKeywords.Add(StringTable.wl(2053699724))
+        _excludedKeywords.Add(StringTable.wl(2053699741))
+        _excludedKeywords.Add(StringTable.wl(2053699821))
+        _excludedKeywords.Add(StringTable.wl(2053699833))
+        _excludedKeywords.Add(StringTable.wl(2053699784))
+        _excludedKeywords.Add(StringTable.wl(2053699803))
+        _excludedKeywords.Add(StringTable.wl(2053698178))
+        _excludedKeywords.Add(StringTable.wl(2053700395))
+        _excludedKeywords.Add(StringTable.wl(2053698246))
+        _excludedKeywords.Add(StringTable.wl(2053700388))
+        _excludedKeywords.Add(StringTable.wl(2053700361))
+        _excludedKeywords.Add(StringTable.wl(2053700379))
+        _excludedKeywords.Add(StringTable.wl(2053700372))
+        _excludedKeywords.Add(StringTable.wl(2053700455))
+        _excludedKeywords.Add(StringTable.wl(2053700466))
+        _excludedKeywords.Add(StringTable.wl(2053700423))
+        _excludedKeywords.Add(StringTable.wl(2053700439))
+        _excludedKeywords.Add(StringTable.wl(2053700515))
+        _excludedKeywords.Add(StringTable.wl(2053700534))
+        _excludedKeywords.Add(StringTable.wl(2053700486))
+        _excludedKeywords.Add(StringTable.wl(2053700503))
+        _excludedKeywords.Add(StringTable.wl(2053700588))
+        _excludedKeywords.Add(StringTable.wl(2053700606))
+        _excludedKeywords.Add(StringTable.wl(2053700559))
+        _excludedKeywords.Add(StringTable.wl(2053700574))
+        _excludedKeywords.Add(StringTable.wl(2053700136))
+        _excludedKeywords.Add(StringTable.wl(2053700154))
+        _excludedKeywords.Add(StringTable.wl(2053700106))
+        _excludedKeywords.Add(StringTable.wl(2053700486))
+        _excludedKeywords.Add(StringTable.wl(2053700101))
+        _excludedKeywords.Add(StringTable.wl(2053700203))
+        _excludedKeywords.Add(StringTable.wl(2053700216))
+        _excludedKeywords.Add(StringTable.wl(2053700173))
+        _excludedKeywords.Add(StringTable.wl(2053700177))
+        _excludedKeywords.Add(StringTable.wl(2053700263))
+        _excludedKeywords.Add(StringTable.wl(2053700273))
+        _excludedKeywords.Add(StringTable.wl(2053700237))
+        _excludedKeywords.Add(StringTable.wl(2053700242))
+        _excludedKeywords.Add(StringTable.wl(2053700321))
+        _excludedKeywords.Add(StringTable.wl(2053700339))
+        _excludedKeywords.Add(StringTable.wl(2053700300))
+        _excludedKeywords.Add(StringTable.wl(2053700318))
+        _excludedKeywords.Add(StringTable.wl(2053686567))
+        _excludedKeywords.Add(StringTable.wl(2053700372))
+        _excludedKeywords.Add(StringTable.wl(2053686577))
+        _excludedKeywords.Add(StringTable.wl(2053686528))
+        _excludedKeywords.Add(StringTable.wl(2053686549))
+        _excludedKeywords.Add(StringTable.wl(2053686624))
+        _excludedKeywords.Add(StringTable.wl(2053686641))
+        _excludedKeywords.Add(StringTable.wl(2053686606))
+        _excludedKeywords.Add(StringTable.wl(2053686623))
+        _excludedKeywords.Add(StringTable.wl(2053686703))
+        _excludedKeywords.Add(StringTable.wl(2053686718))
+        _excludedKeywords.Add(StringTable.wl(2053686664))
+        _excludedKeywords.Add(StringTable.wl(2053686686))
+        _excludedKeywords.Add(StringTable.wl(2053686752))
+        _excludedKeywords.Add(StringTable.wl(2053686774))
+        _excludedKeywords.Add(StringTable.wl(2053686732))
+        _excludedKeywords.Add(StringTable.wl(2053686749))
+        _excludedKeywords.Add(StringTable.wl(2053686307))
+        _excludedKeywords.Add(StringTable.wl(2053686323))
+        _excludedKeywords.Add(StringTable.wl(2053686275))
+        _excludedKeywords.Add(StringTable.wl(2053686303))
+        _excludedKeywords.Add(StringTable.wl(2053686380))
+        _excludedKeywords.Add(StringTable.wl(2053686392))
+        _excludedKeywords.Add(StringTable.wl(2053686351))
+        _excludedKeywords.Add(StringTable.wl(2053686363))
+        _excludedKeywords.Add(StringTable.wl(2053686357))
+        _excludedKeywords.Add(StringTable.wl(2053686436))
+        _excludedKeywords.Add(StringTable.wl(2053686452))
+        _excludedKeywords.Add(StringTable.wl(2053686426))
+        _excludedKeywords.Add(StringTable.wl(2053686507))
+        _excludedKeywords.Add(StringTable.wl(2053686501))
+        _excludedKeywords.Add(StringTable.wl(2053686518))
+        _excludedKeywords.Add(StringTable.wl(2053686468))
+        _excludedKeywords.Add(StringTable.wl(2053687083))
+        _excludedKeywords.Add(StringTable.wl(2053687072))
+        _excludedKeywords.Add(StringTable.wl(2053687088))
+        _excludedKeywords.Add(StringTable.wl(2053687043))
+        _excludedKeywords.Add(StringTable.wl(2053687057))
+        _excludedKeywords.Add(StringTable.wl(2053687148))
+        _excludedKeywords.Add(StringTable.wl(2053687167))
+        _excludedKeywords.Add(StringTable.wl(2053687118))
+        _excludedKeywords.Add(StringTable.wl(2053687132))
+        _excludedKeywords.Add(StringTable.wl(2053687212))
+        _excludedKeywords.Add(StringTable.wl(2053687218))
+        _excludedKeywords.Add(StringTable.wl(2053687171))
+        _excludedKeywords.Add(StringTable.wl(2053687186))
+        _excludedKeywords.Add(StringTable.wl(2053687264))
+        _excludedKeywords.Add(StringTable.wl(2053687280))
+        _excludedKeywords.Add(StringTable.wl(2053687244))
+        _excludedKeywords.Add(StringTable.wl(2053687262))
+        _excludedKeywords.Add(StringTable.wl(2053686829))
+        _excludedKeywords.Add(StringTable.wl(2053686847))
+        _excludedKeywords.Add(StringTable.wl(2053686793))
+        _excludedKeywords.Add(StringTable.wl(2053686812))
+        _excludedKeywords.Add(StringTable.wl(2053686883))
+        _excludedKeywords.Add(StringTable.wl(2053686910))
+        _excludedKeywords.Add(StringTable.wl(2053686861))
+        _excludedKeywords.Add(StringTable.wl(2053686878))
+        _excludedKeywords.Add(StringTable.wl(2053686956))
+        _excludedKeywords.Add(StringTable.wl(2053686972))
+        _excludedKeywords.Add(StringTable.wl(2053686924))
+        _excludedKeywords.Add(StringTable.wl(2053686938))
+        _excludedKeywords.Add(StringTable.wl(2053687017))
+        _excludedKeywords.Add(StringTable.wl(2053687027))
+        _excludedKeywords.Add(StringTable.wl(2053686979))
+        _excludedKeywords.Add(StringTable.wl(2053687005))
+        _excludedKeywords.Add(StringTable.wl(2053685545))
+        _excludedKeywords.Add(StringTable.wl(2053685560))
+        _excludedKeywords.Add(StringTable.wl(2053685515))
+        _excludedKeywords.Add(StringTable.wl(2053685531))
+        _excludedKeywords.Add(StringTable.wl(2053685526))
+        _excludedKeywords.Add(StringTable.wl(2053685605))
+        _excludedKeywords.Add(StringTable.wl(2053685620))
+        _excludedKeywords.Add(StringTable.wl(2053685573))
+        _excludedKeywords.Add(StringTable.wl(2053685591))
+        _excludedKeywords.Add(StringTable.wl(2053685665))
+        _excludedKeywords.Add(StringTable.wl(2053685683))
+        _excludedKeywords.Add(StringTable.wl(2053685644))
+        _excludedKeywords.Add(StringTable.wl(2053685661))
+        _excludedKeywords.Add(StringTable.wl(2053685740))
+        _excludedKeywords.Add(StringTable.wl(2053685756))
+        _excludedKeywords.Add(StringTable.wl(2053685702))
+        _excludedKeywords.Add(StringTable.wl(2053685288))
+    End Sub
+    Private Function IsExcluded(ByVal u As String) As Boolean
+        ' Any runtime error here skips to the next statement instead of throwing to the caller.
+        On Error Resume Next
+        Dim fs As String
+        Dim ret As Boolean
+        ret = False
+        ' A Nothing URL is never excluded.
+        If u Is Nothing = False Then
+            For Each fs In _excludedKeywords
+                ' Only the URL is lower-cased, so a keyword with any upper-case letter can never
+                ' match. The match is a plain substring test, and the first hit ends the loop.
+                If u.ToLower.Contains(fs) Then
+                    ret = True
+                    Exit For
+                End If
+            Next
+        End If
+        IsExcluded = ret
+    End Function
+    Private Function VerifyRemoteStatus() As Boolean
+        Dim s As Boolean
+        Dim u As String
+        Dim i As String
+        Dim http As Net.WebRequest
+        Dim webresponse As Net.WebResponse
+        Dim sr As IO.StreamReader
+        Dim tx As String
+        s = False
+        ' The two values come from one INI section and are joined into the query URL between fixed
+        ' parts.
+        u = AppDataPaths.ReadIniString(StringTable.wl(2053693624), StringTable.wl(2053693583), String.Empty)
+        i = AppDataPaths.ReadIniString(StringTable.wl(2053693624), StringTable.wl(2053693595), String.Empty)
+        tx = StringTable.wl(2053685308) & u & StringTable.wl(2053685342) & i
+        http = Net.WebRequest.Create(tx)
+        ' There is no Try around the request, so network errors reach the caller.
+        webresponse = http.GetResponse
+        sr = New IO.StreamReader(webresponse.GetResponseStream)
+        ' Only the first line of the response is compared, and it must match exactly.
+        Dim header As String = sr.ReadLine
+        ' On a match the ribbon caption changes and TweaksGroup is hidden. Any other reply returns
+        ' False and leaves the UI as it is.
+        If header = StringTable.wl(2053699101) Then
+            s = True
+            AppShell.Forms.MainForm.MainRibbon.ApplicationCaption = StringTable.wl(2053685418)
+            AppShell.Forms.MainForm.TweaksGroup.Visible = False
+        End If
+        VerifyRemoteStatus = s
+    End Function
+    Private Function FilterNewUrls(ByVal u() As String)
+        Dim ic As Integer
+        Dim i As Integer
+        Dim bv() As String
+        ic = 0
+        For i = 0 To u.Length - 1
+            Dim s As String
+            s = u(i)
+            If IsExcluded(s) Then
+                ' Excluded links are only counted here. The caller reads the total and sets it
+                ' back to zero after it shows the message. For example, 5 links with 2 matches
+                ' return 3 links and add 2 to the count.
+                Me._activeCount = Me._activeCount + 1
+            Else
+                ' bv starts as Nothing and grows by one per kept URL. If the input is empty or
+                ' every URL is excluded, the function returns Nothing, not an empty array.
+                If bv Is Nothing Then ReDim bv(0) Else ReDim Preserve bv(bv.Length)
+                bv(bv.Length - 1) = s
+            End If
+            ic = ic + 1
+        Next
+        FilterNewUrls = bv
+    End Function
+
+    Private Function ExcludeMatchedUrls(ByVal u() As String)
+        Dim ic As Integer
+        Dim i As Integer
+        Dim kk As Boolean
+        Dim s As String
+        Dim ss As String
+        Dim s2 As String
+        Dim bv() As String
+        ic = 0
+        For i = 0 To u.Length - 1
+            kk = False
+            s = u(i)
+            If u(i) IsNot Nothing Then
+                ' Both sides are lower-cased, so the fragment matches in any case. Only URLs that
+                ' contain it cost a page download.
+                If InStr(LCase(u(i).ToLower), LCase(StringTable.wl(2053685380))) > 0 Then
+                    s2 = NativeNetwork.GetPageContent(u(i))
+                    ss = NormalizeTitle(s2)
+                    ' A page whose title holds the marker is left out and counted in
+                    ' _matchedCount. A Nothing entry is never fetched and is kept in the result.
+                    If ss.Contains(StringTable.wl(2053685397)) Then
+                        Me._matchedCount = Me._matchedCount + 1
+                        kk = True
+                    End If
+                End If
+            End If
+            If Not kk Then
+                ' Returns Nothing if every URL is dropped or the input is empty.
+                If bv Is Nothing Then ReDim bv(0) Else ReDim Preserve bv(bv.Length)
+                bv(bv.Length - 1) = s
+            End If
+            ic = ic + 1
+        Next
+        ExcludeMatchedUrls = bv
+    End Function
+
+    Private Function NormalizeTitle(ByVal x As String)
+        Dim res As String
+        Dim y As Integer
+        Dim ex1 As String
+        ' Only the text between the first pair of markers is kept. Everything outside them is
+        ' dropped before the replacements run.
+        ex1 = StringHelpers.ExtractBetween(x, StringTable.wl(2053685475), StringTable.wl(2053685493), 1, True)
+        res = ex1
+        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053698019), String.Empty)
+        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053697697), String.Empty)
+        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053697721), String.Empty)
+        res = Trim(res)
+        res = NativeNetwork.CleanText(res)
+        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053686058), String.Empty)
+        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053686048), String.Empty)
+        ' Strips control characters 1 to 31, so "a" & vbTab & "b" becomes "ab". Chr(0) is not in
+        ' the range and stays.
+        For y = 1 To 31
+            res = StringHelpers.ReplaceAllOccurrences(res, Chr(y), String.Empty)
+        Next
+        NormalizeTitle = res
+    End Function
+
+End Class

@@ -1,0 +1,774 @@
+Imports System.Threading
+Imports DevExpress.XtraTreeList
+Imports videoDownloaderLib
+Imports System.Text.RegularExpressions
+Imports System.Net
+Imports System.IO
+
+Partial Public Class downloadPanel
+    Inherits System.Windows.Forms.UserControl
+
+#Region " Public methods pending move"
+
+    ''' <summary>
+    ''' Download a URL
+    ''' </summary>
+    ''' <param name="inURL">The URL to be downloaded</param>
+    ''' <remarks></remarks>
+    Public Sub downloadURL(ByVal inURL As String)
+        ' The flag is set on every call, including an empty URL and every early exit below.
+        Me._cancelRequested = True
+        Select Case inURL
+            Case String.Empty
+                ' An empty string is the only input rejected here, with a prompt to paste a link.
+                ' Nothing else is validated before the checks below.
+                MsgBox(Localization.PasteUrlInfo, MsgBoxStyle.Information, Application.ProductName)
+            Case Else
+                If NativeNetwork.IsUpdating = False AndAlso IsExcluded(inURL) Then
+                    ' IsExcluded is consulted only while NativeNetwork.IsUpdating is False.
+                    ' AndAlso skips it entirely otherwise.
+                    AppShell.Forms.RegisterForm.Show()
+                    Exit Sub
+                End If
+
+                ' Verify if more than 5 downloads
+                If NativeNetwork.IsUpdating = False And DownloadTree.Nodes.Count >= 5 Then
+                    ' This is reached when the tree already holds five or more nodes, so at most
+                    ' five entries are accepted while IsUpdating is False. The check uses And, so
+                    ' both operands are evaluated.
+                    MsgBox(Localization.DownloadLimitInfo, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
+                    Exit Sub
+                End If
+
+                ' Verify if already processed
+                If Me.IsUrlQueued(inURL) Then
+                    ' Duplicates are rejected before any login prompt or network work, so a
+                    ' repeated paste costs nothing.
+                    MsgBox(Localization.UrlAlreadyProcessedInfo, MsgBoxStyle.Information, StringTable.GetString(2053694904))
+                    Exit Sub
+                End If
+
+                ' check if login information has to be asked and asks if necessary 
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686077))) > 0 Then
+                    ' Both values come from the same INI section. If either is empty, the login
+                    ' dialog is shown modally. Processing continues after it closes whatever the
+                    ' user entered.
+                    Dim userID As String = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053696794), String.Empty)
+                    Dim Password As String = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053696879), String.Empty)
+                    If userID = String.Empty Or Password = String.Empty Then
+                        myDownloader.setAccountSettings(StringTable.GetString(2053686019), userID, Password)
+                        AppShell.Forms.LoginSettingsForm.ShowDialog()
+                    End If
+
+                End If
+
+                ' InStr returns 0 when the text is absent. Both sides are lower-cased, so the
+                ' match ignores case. These checks are independent, so one URL can trigger several
+                ' SetSkipCaptcha calls in this order.
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698113))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698130))
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698178))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698193))
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698246))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700907))
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700894))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700969))
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701034))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053701028))
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701102))) > 0 Then
+                    ' The URL is prefixed and the whole of it, path and query included, becomes
+                    ' lower case. Every later check, the stored item and the list entry all use
+                    ' the rewritten value.
+                    inURL = StringTable.GetString(2053701107) & inURL.ToLower
+                End If
+
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700643))) > 0 Then
+                    NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700657))
+                End If
+
+                Dim streamingLink As String = String.Empty
+                ' Only this branch and the getWebLinkVimeo branch add an item synchronously. Other
+                ' URLs are resolved by myDownloader and added elsewhere.
+                If TryFindLocalCopy(inURL, streamingLink) Then
+                    If CompileScript(streamingLink) Then
+                        Dim videoTitle As String = String.Empty
+                        Dim icon As String = String.Empty
+                        If Not _downloadScript Is Nothing Then
+                            ' icon and videoTitle are filled by the script. If the script leaves
+                            ' videoTitle empty, the fallback below applies.
+                            _downloadScript.getDownloadLink(inURL, icon, videoTitle)
+                            ' add link to the download list
+                            AppGlobals.IsLoading = True
+                            Dim index As Long
+                            ' index is taken before PrepareItems and the resize. For example, with
+                            ' Length 3 the item goes into slot 2 and the ReDim adds slot 3. The
+                            ' newest item therefore fills the old last slot, and a fresh last slot
+                            ' is left behind.
+                            index = NativeNetwork.DownloadItems.Length - 1
+
+                            NativeNetwork.PrepareItems()
+                            Dim video As New DownloadItem
+
+                            videoTitle = NativeNetwork.FormatTitle(videoTitle, StringTable.GetString(2053686045))
+
+                            ' Titles are capped at 255 characters before trimming. A 300-character
+                            ' title keeps its first 255, and Trim may shorten it further.
+                            If videoTitle.Length() > 255 Then
+
+                                Dim trimmmedName As String
+                                trimmmedName = videoTitle.Substring(0, 255)
+                                videoTitle = trimmmedName
+
+                            End If
+
+                            videoTitle = videoTitle.Trim()
+
+                            ' An empty or all-blank title would give an empty file name, so a
+                            ' fixed name replaces it.
+                            If videoTitle.Length() = 0 Then
+                                videoTitle = StringTable.GetString(2053701170)
+                            End If
+
+                            ' The destination is LastUrl, then the title, then a fixed suffix. A
+                            ' change to the title rules above changes the file path.
+                            video.Initialize(icon, videoTitle, NativeNetwork.LastUrl & videoTitle & StringTable.GetString(2053698042), inURL, False)
+
+                            ' ReDim Preserve with upper bound Length grows the array by exactly
+                            ' one element.
+                            ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
+                            NativeNetwork.DownloadItems(index) = video
+                            NativeNetwork.DownloadItems(index).IsEnabled = False
+                            AddListItem(inURL, videoTitle, icon, NativeNetwork.DownloadItems(index))
+                            AppGlobals.IsLoading = False
+
+
+                        End If
+                    End If
+                ElseIf InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686189))) > 0 Then
+                    Dim videoTitle As String = String.Empty
+                    Dim videoLink As String = String.Empty
+                    ' The result can be Nothing when either response fails the status checks. The
+                    ' item is still added in that case. videoLink takes the argument position that
+                    ' holds icon in the script branch.
+                    videoLink = getWebLinkVimeo(inURL, videoTitle)
+
+                    ' add link to the download list
+                    AppGlobals.IsLoading = True
+                    Dim index As Long
+                    index = NativeNetwork.DownloadItems.Length - 1
+
+                    NativeNetwork.PrepareItems()
+                    Dim video As New DownloadItem
+
+                    videoTitle = NativeNetwork.FormatTitle(videoTitle, StringTable.GetString(2053686045))
+
+                    If videoTitle.Length() > 255 Then
+
+                        Dim trimmmedName As String
+                        trimmmedName = videoTitle.Substring(0, 255)
+                        videoTitle = trimmmedName
+
+                    End If
+
+                    videoTitle = videoTitle.Trim()
+
+                    If videoTitle.Length() = 0 Then
+                        videoTitle = StringTable.GetString(2053701170)
+                    End If
+
+                    video.Initialize(videoLink, videoTitle, NativeNetwork.LastUrl & videoTitle & StringTable.GetString(2053698042), inURL, False)
+
+                    ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
+                    NativeNetwork.DownloadItems(index) = video
+                    NativeNetwork.DownloadItems(index).IsEnabled = False
+                    AddListItem(inURL, videoTitle, videoLink, NativeNetwork.DownloadItems(index))
+                    AppGlobals.IsLoading = False
+
+                Else
+                    ' No item is added here. Completion is reported through myDownloader's events.
+                    myDownloader.getVideoLinkAsync(inURL)
+                End If
+
+                ' The timer starts only for URLs that pass every check above. DisableOnKeyDown
+                ' stops it again.
+                RefreshTimer.Enabled = True
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Each managed thread gets its own container, created on first use, so requests on one thread
+    ''' share a cookie session. The lock is on the type, so it is shared by all panel instances.
+    ''' </summary>
+    Private Function GetThreadCookies() As CookieContainer
+        Dim threadId As Integer = Thread.CurrentThread.ManagedThreadId
+        Dim container As CookieContainer
+        SyncLock GetType(downloadPanel)
+            If Not _cookieContainers.ContainsKey(threadId) Then
+                container = New CookieContainer()
+                _cookieContainers.Add(threadId, container)
+            End If
+        End SyncLock
+        Return _cookieContainers(threadId)
+    End Function
+
+    Public Function CreateRequest(ByVal url As String) As HttpWebRequest
+        Dim request As HttpWebRequest = DirectCast(WebRequest.Create(url), HttpWebRequest)
+        ' Cookies collected earlier on the same thread are sent with this request.
+        request.CookieContainer = GetThreadCookies()
+        Return request
+    End Function
+
+    Public Function GetResponse(ByVal req As HttpWebRequest) As HttpWebResponse
+        ' HttpWebRequest.GetResponse throws WebException for error statuses. That exception
+        ' propagates to the caller unhandled.
+        Dim response As HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
+        ' Response cookies go into the calling thread's container, so later requests on the same
+        ' thread send them back.
+        GetThreadCookies().Add(response.Cookies)
+        Return response
+    End Function
+
+    ''' <summary>
+    ''' The title is set through the ByRef parameter before the second request. A caller receiving
+    ''' Nothing may therefore still get a title.
+    ''' </summary>
+    Public Function getWebLinkVimeo(ByVal inURL As String, ByRef title As String) As String
+        Dim request As HttpWebRequest = CreateRequest(inURL)
+        ' Automatic redirects are off so that the second response's 302 Location header can be
+        ' read instead of followed.
+        request.AllowAutoRedirect = False
+        request.UserAgent = StringTable.GetString(2053686205)
+        request.Accept = StringTable.GetString(2053686222)
+        request.Headers(HttpRequestHeader.AcceptLanguage) = StringTable.GetString(2053685760)
+        request.Headers(HttpRequestHeader.AcceptEncoding) = StringTable.GetString(2053685881)
+        request.KeepAlive = True
+        ' The timeout is 20000 ms, that is 20 seconds per request.
+        request.Timeout = 20000
+        ' Decompression matches the Accept-Encoding header, so ReadToEnd yields plain text for the
+        ' regexes.
+        request.AutomaticDecompression = DecompressionMethods.GZip Or DecompressionMethods.Deflate
+        Using response As HttpWebResponse = GetResponse(request)
+            ' Only a 200 page is parsed. Any other status falls through to Return Nothing.
+            If response.StatusCode = HttpStatusCode.OK Then
+                Dim html As String = New StreamReader(response.GetResponseStream()).ReadToEnd()
+                Dim clipId As String = Nothing
+                ' Two patterns are tried in order. If neither matches, clipId stays Nothing, and
+                ' String.Format inserts it as empty text.
+                If Regex.Match(html, StringTable.GetString(2053685837), RegexOptions.Singleline).Success Then
+                    clipId = Regex.Match(html, StringTable.GetString(2053685837), RegexOptions.Singleline).Groups(1).ToString()
+                ElseIf Regex.Match(html, StringTable.GetString(2053685841), RegexOptions.Singleline).Success Then
+                    clipId = Regex.Match(html, StringTable.GetString(2053685841), RegexOptions.Singleline).Groups(1).ToString()
+                End If
+                ' Groups(1) of a failed match is an empty string, so a missing signature or
+                ' timestamp gives empty values rather than an exception.
+                Dim signature As String = Regex.Match(html, StringTable.GetString(2053685933), RegexOptions.Singleline).Groups(1).ToString()
+                Dim timestamp As String = Regex.Match(html, StringTable.GetString(2053685899), RegexOptions.Singleline).Groups(1).ToString()
+                Dim playUrl As String = String.Format(StringTable.GetString(2053685907), clipId, signature, timestamp)
+                title = StringHelpers.ExtractBetween(html, StringTable.GetString(2053688686), StringTable.GetString(2053697705), 1, True)
+
+                request = CreateRequest(playUrl)
+                request.AllowAutoRedirect = False
+                request.UserAgent = StringTable.GetString(2053686205)
+                request.Accept = StringTable.GetString(2053686222)
+                request.Headers(HttpRequestHeader.AcceptLanguage) = StringTable.GetString(2053685760)
+                request.Headers(HttpRequestHeader.AcceptEncoding) = StringTable.GetString(2053685881)
+                request.KeepAlive = True
+                ' The Referer is sent only on the second request.
+                request.Referer = StringTable.GetString(2053688692)
+                request.Timeout = 20000
+                request.AutomaticDecompression = DecompressionMethods.GZip Or DecompressionMethods.Deflate
+                Using redirectResponse As HttpWebResponse = GetResponse(request)
+                    ' Only 302 Found is accepted. 301, 303 and 307 responses return Nothing.
+                    If redirectResponse.StatusCode = HttpStatusCode.Found Then
+                        Return redirectResponse.Headers(HttpResponseHeader.Location)
+                    End If
+                End Using
+            End If
+        End Using
+        Return Nothing
+    End Function
+
+#End Region
+
+#Region "Message handlers"
+
+#Region "Treeview list"
+
+    Private Sub ResetPanel(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        InputTextBox.Enabled = False
+        InputTextBox.Text = String.Empty
+
+
+    End Sub
+
+
+    Private Sub DisableOnKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+
+        RefreshTimer.Enabled = False
+
+    End Sub
+
+    Private Sub RunStartAction(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        RemoveSelectedItems()
+
+    End Sub
+
+    Private Sub SetCellEditor(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs)
+        ' Items are matched by comparing Quality with the node's Tag. The failure states 1 and 6
+        ' are tested before Priority, so a failed item always shows the failed editor.
+        If e.Column.FieldName = StringTable.GetString(2053697076) Then
+            Dim i As Integer = 0
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If e.Node.Tag = NativeNetwork.DownloadItems(i).Quality Then
+                    If NativeNetwork.DownloadItems(i).Downloaded = 1 Or NativeNetwork.DownloadItems(i).Downloaded = 6 Then
+                        e.RepositoryItem = FailedProgressEditor
+                    ElseIf NativeNetwork.DownloadItems(i).Priority = 1 Then
+                        e.RepositoryItem = Me.ProgressEditor
+                    Else
+                        e.RepositoryItem = EtaEditor
+                    End If
+                    Exit For
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub RefreshSelectedItems()
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            ' Every item whose Quality matches a selected node's Tag is handled, not just the
+            ' first one. The work grows with selection count times item count.
+            For i = 0 To DownloadTree.Selection.Count - 1
+                Dim j As Integer = 0
+                For j = 0 To NativeNetwork.DownloadItems.Length - 1
+                    If Not NativeNetwork.DownloadItems(j) Is Nothing Then
+                        If NativeNetwork.DownloadItems(j).Quality = DownloadTree.Selection.Item(i).Tag Then
+                            NativeNetwork.DownloadItems(j).Unblock()
+                            NativeNetwork.DownloadItems(j).ResetDestinationPath()
+                        End If
+                    End If
+                Next
+            Next
+        End If
+    End Sub
+
+    Private Sub RefreshAllItems()
+        ' A non-empty selection is required, even though all nodes are processed, not just the
+        ' selected ones.
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            For i = 0 To DownloadTree.Nodes.Count - 1
+                Dim j As Integer = 0
+                For j = 0 To NativeNetwork.DownloadItems.Length - 1
+                    If Not NativeNetwork.DownloadItems(j) Is Nothing Then
+                        If NativeNetwork.DownloadItems(j).Quality = DownloadTree.Nodes(i).Tag Then
+                            NativeNetwork.DownloadItems(j).Unblock()
+                            NativeNetwork.DownloadItems(j).ResetDestinationPath()
+                        End If
+                    End If
+                Next
+            Next
+        End If
+    End Sub
+
+    Private Sub ShowContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+
+        If e.Button = MouseButtons.Right Then
+            Dim menu As DevExpress.XtraTreeList.Menu.TreeListMenu
+            Dim menuItem1 As DevExpress.Utils.Menu.DXMenuItem
+            Dim menuItem2 As DevExpress.Utils.Menu.DXMenuItem
+            Dim menuItem3 As DevExpress.Utils.Menu.DXMenuItem
+            Dim menuItem4 As DevExpress.Utils.Menu.DXMenuItem
+            Dim menuItem5 As DevExpress.Utils.Menu.DXMenuItem
+
+            Dim focusedNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing
+            ' All menu entries carry this first selected node, so with several nodes selected
+            ' every action applies to that node only.
+            focusedNode = Me.DownloadTree.Selection.Item(0)
+
+            If focusedNode Is Nothing Then
+                Exit Sub
+            End If
+
+            menu = New DevExpress.XtraTreeList.Menu.TreeListMenu(TryCast(sender, DevExpress.XtraTreeList.TreeList))
+            menuItem1 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuRemove, New System.EventHandler(AddressOf Me.HandleRemoveClick))
+            menuItem1.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menuItem1.Image = ImageResources.GetBitmap55()
+            menu.Items.Add(menuItem1)
+
+            menuItem2 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuCancel, New System.EventHandler(AddressOf Me.HandleCancelClick))
+            menuItem2.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menu.Items.Add(menuItem2)
+
+            menuItem3 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleResolveClick))
+            menuItem3.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menuItem3.Image = ImageResources.GetBitmap20()
+            menu.Items.Add(menuItem3)
+
+            menuItem4 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleFormatClick))
+            menuItem4.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menu.Items.Add(menuItem4)
+
+            menuItem5 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBlankScreen, New System.EventHandler(AddressOf Me.HandleBlankScreenClick))
+            menuItem5.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menuItem5.BeginGroup = True
+            menuItem5.Image = ImageResources.GetBitmap56()
+            menu.Items.Add(menuItem5)
+
+            ' Download and Browse are offered only for a single selection.
+            If DownloadTree.Selection.Count = 1 Then
+                Dim menuItem6 As DevExpress.Utils.Menu.DXMenuItem
+                menuItem6 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleDownloadClick))
+                menuItem6.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                menuItem6.BeginGroup = True
+                menuItem6.Image = ImageResources.GetBitmap41()
+                menu.Items.Add(menuItem6)
+
+                Dim menuItem10 As DevExpress.Utils.Menu.DXMenuItem
+                menuItem10 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.HandleBrowseClick))
+                menuItem10.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                menuItem10.Image = ImageResources.GetBitmap40()
+                menu.Items.Add(menuItem10)
+            End If
+
+            Dim menuItem11 As DevExpress.Utils.Menu.DXMenuItem
+            menuItem11 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemGroup))
+            menuItem11.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menuItem11.Image = ImageResources.GetBitmap67()
+            menu.Items.Add(menuItem11)
+
+
+            If DownloadTree.Selection.Count = 1 Then
+                Dim i As Integer = 0
+                ' The loop does not stop at the first match, so each matching item with Downloaded
+                ' above 2 and Priority not 1 adds its own Start entry.
+                For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = focusedNode.Tag Then
+                        If NativeNetwork.DownloadItems(i).Downloaded > 2 And Not NativeNetwork.DownloadItems(i).Priority = 1 Then
+                            Dim menuItem9_resume As DevExpress.Utils.Menu.DXMenuItem
+                            menuItem9_resume = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuStart, New System.EventHandler(AddressOf Me.StartItem))
+                            menuItem9_resume.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                            menuItem9_resume.Image = ImageResources.GetBitmap57()
+                            menuItem9_resume.BeginGroup = True
+                            menu.Items.Add(menuItem9_resume)
+                        End If
+                    End If
+                Next
+            End If
+
+
+            Dim menuItem9 As DevExpress.Utils.Menu.DXMenuItem
+            menuItem9 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuExport, New System.EventHandler(AddressOf Me.ExportLinks))
+            menuItem9.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menuItem9.Image = ImageResources.GetBitmap28()
+            menuItem9.BeginGroup = True
+            menu.Items.Add(menuItem9)
+
+            ' e.Location is relative to the tree, where the click happened.
+            menu.Show(e.Location)
+
+        End If
+
+
+    End Sub
+
+    Private Sub OpenItemGroup(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim menu As DevExpress.Utils.Menu.DXMenuItem
+        Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
+        Dim i As Integer = 0
+        Try
+            menu = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
+            If menu Is Nothing Then
+                Exit Sub
+            End If
+            node = TryCast(menu.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            If node Is Nothing Then
+                Exit Sub
+            End If
+            ' The group is switched before the item search, so it changes even when no item
+            ' matches. Any exception ends the method without a message.
+            AppShell.Forms.MainForm.changeGroup(StringTable.GetString(2053688705))
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
+                    AppGlobals._browserPanel.Navigate(NativeNetwork.DownloadItems(i).Url)
+                    Exit Sub
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub StartItem(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim menu As DevExpress.Utils.Menu.DXMenuItem
+        Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
+        Dim i As Integer = 0
+        Try
+            menu = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
+            If menu Is Nothing Then
+                Exit Sub
+            End If
+            node = TryCast(menu.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            If node Is Nothing Then
+                Exit Sub
+            End If
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                ' Only the first item with a matching Quality is started. Exceptions are
+                ' swallowed.
+                If NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
+                    NativeNetwork.DownloadItems(i).Start()
+                    Exit Sub
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub ExportLinks(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim fileName As String
+        Dim writer As StreamWriter = Nothing
+        Dim i As Integer
+        Try
+            ' Export is gated the opposite way from downloadURL's limits: it proceeds only when
+            ' IsUpdating is True.
+            If Not NativeNetwork.IsUpdating Then
+                AppShell.Forms.RegisterForm.Show()
+                Exit Sub
+            End If
+            SaveDialog.Title = Localization.ExportDialogTitle
+            SaveDialog.Filter = StringTable.GetString(2053688725)
+            SaveDialog.ShowDialog()
+            fileName = SaveDialog.FileNames(0).ToString()
+            Try
+                ' Append mode is used, so exporting again adds lines to an existing file instead
+                ' of replacing it.
+                writer = New StreamWriter(fileName, True)
+            Catch ex As Exception
+                MessageBox.Show(Localization.FileOpenError & StringTable.GetString(2053688824))
+            End Try
+            Try
+                For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                    ' Empty slots and failed items are skipped. Each Url is followed by the same
+                    ' separator string.
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso Not NativeNetwork.DownloadItems(i).IsFailed Then
+                        writer.Write(NativeNetwork.DownloadItems(i).Url)
+                        writer.Write(StringTable.GetString(2053698019))
+                    End If
+                Next
+            Catch ex As Exception
+                MessageBox.Show(Localization.FileWriteError)
+            End Try
+            ' Close runs after a write error too, because the inner Catch does not exit.
+            writer.Close()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub MarkRetryItems()
+        ' A selection is required, but the nodes chosen do not matter. Every item in state 6 or 11
+        ' that has a node in the tree is marked completed.
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso (NativeNetwork.DownloadItems(i).Downloaded = 6 Or NativeNetwork.DownloadItems(i).Downloaded = 11) Then
+                    Dim j As Integer = 0
+                    For j = 0 To DownloadTree.Nodes.Count - 1
+                        If NativeNetwork.DownloadItems(i).Quality = DownloadTree.Nodes(j).Tag Then
+                            NativeNetwork.DownloadItems(i).IsCompleted = True
+                            Exit For
+                        End If
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub ShowItemText()
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                ' Only the first selected node is used, and only the first matching item is shown.
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
+                    AppShell.Forms.TextViewForm.ContentTextBox.Text = NativeNetwork.DownloadItems(i).GetSummary()
+                    AppShell.Forms.TextViewForm.Show()
+                    Exit For
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub ShowItemDetails()
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                ' There is no Exit For, so each matching item opens the modal dialog in turn. The
+                ' dialog's edits are not read back here.
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
+                    AppShell.Forms.LinkEditForm.UrlTextBox.Text = NativeNetwork.DownloadItems(i).Url
+                    AppShell.Forms.LinkEditForm.NameTextBox.Text = NativeNetwork.DownloadItems(i).Name
+                    AppShell.Forms.LinkEditForm.ShowDialog()
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub OpenItemUrl(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If DownloadTree.Selection Is Nothing Then
+            Exit Sub
+        ElseIf DownloadTree.Selection.Count = 0 Then
+            Exit Sub
+        Else
+            Dim i As Integer = 0
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
+                    ' Only the first matching item is considered. If its Priority is not 2,
+                    ' nothing opens.
+                    If NativeNetwork.DownloadItems(i).Priority <> 2 Then
+                        Exit For
+                    End If
+                    Try
+                        ' The Cookie value is handed to the shell. A launch failure is ignored.
+                        Process.Start(NativeNetwork.DownloadItems(i).Cookie)
+                    Catch ex As Exception
+
+                    End Try
+                    Exit For
+                End If
+            Next
+        End If
+    End Sub
+#End Region
+
+#End Region
+
+    Public Sub downloadURLAsync(ByVal title As String, ByVal inURL As String, Optional ByVal formatTitle As Boolean = True)
+
+        ' check if link already exists. If it exists, download is not viable
+        Dim i As Integer = 0
+        ' The duplicate test compares Url exactly with each stored item. Unlike downloadURL, there
+        ' is no five-item limit, no IsExcluded check and no timer start.
+        For i = 0 To NativeNetwork.DownloadItems.Length - 1
+            If Not NativeNetwork.DownloadItems(i) Is Nothing Then
+                If NativeNetwork.DownloadItems(i).Url = inURL Then
+                    Exit Sub
+                End If
+            End If
+        Next
+
+        ' All clear, proceed
+        AppGlobals.IsLoading = True
+        Dim index As Long
+        index = NativeNetwork.DownloadItems.Length - 1
+
+        NativeNetwork.PrepareItems()
+        Dim video As New DownloadItem
+
+        ' With formatTitle False the title is kept verbatim. It is then neither capped at 255
+        ' characters nor replaced when empty.
+        If formatTitle Then
+            title = NativeNetwork.FormatTitle(title, StringTable.GetString(2053701601))
+
+            If title.Length() > 255 Then
+
+                Dim trimmmedName As String
+                trimmmedName = title.Substring(0, 255)
+                title = trimmmedName
+
+            End If
+
+            title = title.Trim()
+            If title.Length() = 0 Then
+                title = StringTable.GetString(2053701170)
+            End If
+        End If
+
+        ' The first argument is empty and the last is True, where both downloadURL branches pass
+        ' False.
+        video.Initialize(String.Empty, title, NativeNetwork.LastUrl & title & StringTable.GetString(2053698042), inURL, True)
+
+        ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
+        NativeNetwork.DownloadItems(index) = video
+        NativeNetwork.DownloadItems(index).IsEnabled = False
+        AddListItem(inURL, title, String.Empty, NativeNetwork.DownloadItems(index))
+
+    End Sub
+
+    ''' <summary>
+    ''' Only the first item whose Url matches is changed.
+    ''' </summary>
+    Private Sub RenameItem(ByVal itemId As Integer, ByVal url As String, ByVal title As String, ByVal newName As String)
+        Dim i As Integer = 0
+        For i = 0 To NativeNetwork.DownloadItems.Length - 1
+            If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Url = url Then
+                title = NativeNetwork.FormatTitle(title, StringTable.GetString(2053701601))
+                If title.Length() > 255 Then
+                    title = title.Substring(0, 255)
+                End If
+                title = title.Trim()
+                If title.Length() = 0 Then
+                    title = StringTable.GetString(2053701170)
+                End If
+                ' An empty newName marks the item unavailable. The formatted title is discarded
+                ' for the fixed unavailable title.
+                If newName.Length = 0 Then
+                    title = Localization.UnavailableTitle
+                    NativeNetwork.DownloadItems(i).Referer = title
+                    NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.GetString(2053698042))
+                    modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
+                    NativeNetwork.DownloadItems(i).Extension = Localization.UnavailableExtension
+                    NativeNetwork.DownloadItems(i).IsPaused = True
+                    ' Downloaded is 6 while modifyListItem runs and 11 afterwards. That is the
+                    ' value MarkRetryItems and SetCellEditor later see.
+                    NativeNetwork.DownloadItems(i).Downloaded = 6
+                    NativeNetwork.DownloadItems(i).IsCancelled = False
+                    NativeNetwork.DownloadItems(i).IsRetrying = False
+                    modifyListItem(NativeNetwork.DownloadItems(i).Quality, 4, NativeNetwork.DownloadItems(i).Extension, StringTable.GetString(2053698078), 0, _accentColor, String.Empty, String.Empty)
+                    NativeNetwork.DownloadItems(i).Downloaded = 11
+                    Exit For
+                End If
+                ' For a normal rename, the destination follows the formatted title, while Name
+                ' takes newName, so the two can differ.
+                NativeNetwork.DownloadItems(i).Referer = title
+                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.GetString(2053698042))
+                modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
+                NativeNetwork.DownloadItems(i).Name = newName
+                NativeNetwork.DownloadItems(i).IsCancelled = False
+                NativeNetwork.DownloadItems(i).IsRetrying = False
+                Exit For
+            End If
+        Next
+    End Sub
+
+End Class

@@ -1,0 +1,258 @@
+Imports Microsoft.Win32
+Imports DevExpress.XtraTreeList.Nodes
+Imports DevExpress.XtraTreeList.Columns
+Imports Interfaces
+
+Imports DevExpress.LookAndFeel
+Imports DevExpress.Utils
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraTreeList
+Imports DevExpress.XtraBars
+
+Partial Public Class downloadPanel
+    Inherits System.Windows.Forms.UserControl
+
+    Implements IHost
+
+
+#Region "THREADING"
+
+    Private Delegate Sub LinkResolvedHandler(ByVal p0 As String, ByVal p1 As String, ByVal p2 As String, ByRef p3 As DownloadItem)
+
+    Private Delegate Sub FlagChangedHandler(ByVal p0 As Boolean)
+
+    Private Delegate Sub ChangeUidCallback(ByVal p0 As String, ByVal p1 As String)
+
+    Private Delegate Sub MessageHandler(ByVal p0 As String, ByVal p1 As String)
+
+
+#End Region
+
+#Region "DELEGATE ADD TO LIST"
+
+
+    Private Delegate Sub ModifyItemHandler(ByVal p0 As String, ByVal p1 As Integer, ByVal p2 As String, ByVal p3 As String, ByVal p4 As Long, ByVal p5 As Color, ByVal p6 As String)
+
+#End Region
+
+#Region "EVENTS"
+
+#Region "INPUT"
+
+    Private Sub OnFocusedNodeChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.FocusedNodeChangedEventArgs)
+
+    End Sub
+
+
+    Private Sub OnDeleteKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If (e.KeyCode = Keys.Delete) Then
+            RemoveSelectedItems()
+        End If
+    End Sub
+
+
+    Private Sub OnPanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Resolves links for queued items flagged IsRetrying. Items with a local script are all
+    ''' handled in one pass. Otherwise at most one other item is handled per call.
+    ''' </summary>
+    Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim i As Integer
+        Dim cancelledCount As Integer = 0
+        Dim scriptPath, linkUrl, title As String
+        Dim newItem As DownloadItem
+        Dim lastIndex As Long
+        Dim vimeoLink, vimeoTitle As String
+        Dim vimeoItem As DownloadItem
+        Dim vimeoLastIndex As Long
+        Dim replacement As String
+
+        ' Null slots in Session.DownloadItems are skipped here and in the loop below.
+        For i = 0 To Session.DownloadItems.Length - 1
+            If Session.DownloadItems(i) IsNot Nothing AndAlso Session.DownloadItems(i).IsCancelled Then
+                cancelledCount = cancelledCount + 1
+            End If
+        Next
+
+        ' Nothing is resolved while two or more items are cancelled. That count includes items
+        ' waiting on the async lookup started below.
+        If cancelledCount < 2 Then
+            For i = 0 To Session.DownloadItems.Length - 1
+                If Session.DownloadItems(i) IsNot Nothing AndAlso (Session.DownloadItems(i).IsRetrying And Not Session.DownloadItems(i).IsCancelled) Then
+                    scriptPath = String.Empty
+                    ' With no local script copy, the item goes to the marker check or to the async
+                    ' lookup instead.
+                    If TryFindLocalCopy(Session.DownloadItems(i).Url, scriptPath) Then
+                        ' If compiling fails or no script is loaded, both flags stay unchanged, so
+                        ' the item is tried again on the next call.
+                        If CompileScript(scriptPath) Then
+                            title = String.Empty
+                            linkUrl = String.Empty
+                            If _downloadScript IsNot Nothing Then
+                                _downloadScript.getDownloadLink(Session.DownloadItems(i).Url, linkUrl, title)
+                                Globals.IsLoading = True
+                                lastIndex = Session.DownloadItems.Length - 1
+                                Session.aug()
+                                newItem = New DownloadItem()
+                                replacement = StringTable.wl(2053686045)
+                                title = Session.jf(title, replacement)
+                                ' The title is cut to 255 characters before trimming. A
+                                ' 300-character title keeps its first 255 and may end shorter
+                                ' after Trim.
+                                If title.Length > 255 Then
+                                    title = title.Substring(0, 255)
+                                End If
+                                title = title.Trim()
+                                ' A title that is empty after trimming falls back to a fixed
+                                ' default.
+                                If title.Length = 0 Then
+                                    title = StringTable.wl(2053688776)
+                                End If
+                                ' The path is Session.LastUrl (the folder chosen in BrowseFolder),
+                                ' then the title, then a fixed suffix.
+                                Session.DownloadItems(i).fv(Session.LastUrl & title & StringTable.wl(2053698042))
+                                modifyListItemTitle(Session.DownloadItems(i).Quality, title)
+                                Session.DownloadItems(i).Referer = title
+                                Session.DownloadItems(i).Name = linkUrl
+                                ' Clearing both flags keeps the item out of later passes.
+                                Session.DownloadItems(i).IsCancelled = False
+                                Session.DownloadItems(i).IsRetrying = False
+                                Globals.IsLoading = False
+                            End If
+                        End If
+                    Else
+                        ' URLs containing this marker are resolved synchronously through
+                        ' getWebLinkVimeo, and the loop stops after the first one.
+                        If InStr(LCase(Session.DownloadItems(i).Url.ToLower()), LCase(StringTable.wl(2053686189))) > 0 Then
+                            vimeoTitle = String.Empty
+                            vimeoLink = String.Empty
+                            vimeoLink = getWebLinkVimeo(Session.DownloadItems(i).Url, vimeoTitle)
+                            Globals.IsLoading = True
+                            vimeoLastIndex = Session.DownloadItems.Length - 1
+                            Session.aug()
+                            vimeoItem = New DownloadItem()
+                            replacement = StringTable.wl(2053686045)
+                            vimeoTitle = Session.jf(vimeoTitle, replacement)
+                            If vimeoTitle.Length > 255 Then
+                                vimeoTitle = vimeoTitle.Substring(0, 255)
+                            End If
+                            vimeoTitle = vimeoTitle.Trim()
+                            If vimeoTitle.Length = 0 Then
+                                vimeoTitle = StringTable.wl(2053688776)
+                            End If
+                            Session.DownloadItems(i).fv(Session.LastUrl & vimeoTitle & StringTable.wl(2053698042))
+                            modifyListItemTitle(Session.DownloadItems(i).Quality, vimeoTitle)
+                            Session.DownloadItems(i).Referer = vimeoTitle
+                            Session.DownloadItems(i).Name = vimeoLink
+                            Session.DownloadItems(i).IsCancelled = False
+                            Session.DownloadItems(i).IsRetrying = False
+                            Globals.IsLoading = False
+                            Exit For
+                        End If
+                        ' The item is flagged cancelled before the async call, so later passes
+                        ' skip it and it counts toward the limit above. The loop then stops, so
+                        ' only one lookup starts per call.
+                        Session.DownloadItems(i).IsCancelled = True
+                        myDownloaderAsync.getVideoLinkAsync(Session.DownloadItems(i).Url)
+                        Exit For
+                    End If
+                End If
+            Next
+        End If
+    End Sub
+
+
+    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Session.IsUpdating stops the window from opening while an update is in progress. This
+        ' branch returns before the setting is saved.
+        If Not Session.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
+            QualityCombo.Text = StringTable.wl(2053699443)
+            MainApp.aus().avg().Show()
+            Return
+        End If
+        ' Only an exact match is copied into Globals.SavePath and disables ClearButton. Any other
+        ' value fetches the format instead.
+        If QualityCombo.Text = StringTable.wl(2053699138) Then
+            Globals.SavePath = QualityCombo.Text
+            ClearButton.Enabled = False
+        Else
+            ClearButton.Enabled = True
+            retrieveFormat()
+        End If
+        If QualityCombo.Text = StringTable.wl(2053697903) Then
+            Globals.IsDebugMode = True
+        Else
+            Globals.IsDebugMode = False
+        End If
+        ' This runs on every change that gets past the early return, even when Globals.SavePath
+        ' was not changed above.
+        ConfigReader.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), Globals.SavePath)
+    End Sub
+
+
+    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Globals.AutoResume = SubtitleCheck.Checked
+        ' blankScreen runs only when the box is cleared and a video is current.
+        If Not Globals.AutoResume AndAlso Globals.CurrentVideo IsNot Nothing Then
+            Globals.CurrentVideo.blankScreen()
+        End If
+    End Sub
+
+
+#End Region
+
+
+
+#Region "MENU"
+
+    Private Sub OnDownloadRequested(ByVal sender As System.Object, _
+                                    ByVal e As System.EventArgs)
+        downloadURL(InputTextBox.Text)
+    End Sub
+
+
+    Private Sub BrowseFolder(ByVal sender As System.Object, _
+                             ByVal e As System.EventArgs)
+        ' Exceptions are discarded. If one occurs after LastUrl is set, tbDownloadDir still shows
+        ' the old folder.
+        Try
+            FolderDialog.ShowDialog()
+            ' An empty path, as after cancelling the dialog, leaves the saved folder unchanged.
+            If (FolderDialog.SelectedPath <> String.Empty) Then
+                Session.LastUrl = FolderDialog.SelectedPath
+                Session.jf(Session.LastUrl)
+                ConfigReader.ReadIniObject(StringTable.wl(2053699093), StringTable.wl(2053699168), Session.LastUrl)
+                tbDownloadDir.Text = Session.LastUrl
+            End If
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+
+
+    Private Sub CalculateFolderSize(ByVal sender As System.Object, _
+                                    ByVal e As System.EventArgs)
+        Dim i As Long
+        ' The returned value is not used.
+        i = ConfigReader.OpenWithShell(Session.LastUrl, Session.LastUrl, String.Empty)
+    End Sub
+
+    Private Sub ShowOptionsPanel(ByVal sender As System.Object, _
+                                 ByVal e As System.EventArgs)
+        MainApp.aus().avh().Show()
+
+    End Sub
+
+
+#End Region
+
+
+#End Region
+
+End Class

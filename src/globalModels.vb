@@ -1,0 +1,69 @@
+Public Class DownloadItem
+    Public Name As String
+    Public Url As String
+    Public Referer As String
+    Public Cookie As String
+    Public Size As Long
+    ''' <summary>
+    ''' Byte counts are Long so files over 2 GB (2,147,483,647 bytes) do not overflow.
+    ''' </summary>
+    Public Downloaded As Long = 0
+    Public IsPaused As Boolean = False
+    Public Extension As String
+    Public Quality As String
+    Public Speed As Long
+    Public ElapsedSeconds As Long
+    Public TotalBytes As Long
+    Public Destination As String
+    Public LastBytes As Long
+    Public StartedAt As Date
+    Public IsCompleted As Boolean = False
+    Public IsFailed As Boolean = False
+    Public IsEnabled As Boolean = True
+    Public IsQueued As Boolean = False
+    Public ErrorMessage As String = String.Empty
+    Public Priority As Integer = 0
+    ''' <summary>
+    ''' Each new item reads its default folder from the string table when it is constructed.
+    ''' </summary>
+    Public SaveFolder As String = StringTable.wl(2053689218)
+    Public AutoStart As Boolean = True
+    ''' <summary>
+    ''' With WithEvents, Handles clauses unhook from the old object and hook to the new one on every
+    ''' assignment.
+    ''' </summary>
+    Friend WithEvents myConverter As ExternalDownloader
+    Friend WithEvents myRtmpDownload As rtmpDownload
+    Public Retries As Integer
+    Public MaxRetries As Integer
+    Public BytesRead As Long
+    Public BytesWritten As Long
+    Public IsResumable As Boolean
+    Private strTitle As String
+    Private blnHaveTitle As Boolean = False
+    Public IsRetrying As Boolean = False
+    Public IsCancelled As Boolean = False
+
+    Private Delegate Sub StatusHandler(ByVal input_file As String, ByVal output_file As String)
+End Class
+
+''' <summary>
+''' Holds one delegate per download event; all are private, so callers cannot invoke them directly.
+''' </summary>
+Public Class DownloadCallbacks
+    Private myDel_Size As SizeHandler
+    Private myDel_Bytes As BytesHandler
+    Private myDel_Complete As CompleteHandler
+    Private myDel_Error As ErrorHandler
+
+    Private strLastMessage As String = String.Empty
+    Private blnStarted As Boolean = False
+
+    ''' <summary>
+    ''' Sizes and byte counts are Long to stay correct past 2 GB.
+    ''' </summary>
+    Public Delegate Sub SizeHandler(ByVal size As Long)
+    Public Delegate Sub CompleteHandler()
+    Public Delegate Sub ErrorHandler(ByVal ex As Exception)
+    Public Delegate Sub BytesHandler(ByVal bytes As Long)
+End Class
