@@ -11,4 +11,47 @@ Public Class BrowserPanel
         InitializeBrowser()
     End Sub
 
+    ''' <summary>
+    ''' Goes to an address and shows it in the address box.
+    ''' </summary>
+    Public Sub Navigate(ByVal url As String)
+        txtNavigate.Text = url
+        WebBrowser.Navigate(url)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the page of a video found by the search panel, given by its address.
+    ''' </summary>
+    Public Sub SearchVideo(ByVal id As String)
+        Navigate(id)
+    End Sub
+
+    Private Sub InitializeBrowser()
+        WebBrowser.ScriptErrorsSuppressed = True
+    End Sub
+
+    Private Sub OnGo(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.Click
+        Navigate(txtNavigate.Text)
+    End Sub
+
+    Private Sub OnAddressKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtNavigate.KeyDown
+        If e.KeyCode = Keys.Enter Then Navigate(txtNavigate.Text)
+    End Sub
+
+    Private Sub OnBack(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+        WebBrowser.GoBack()
+    End Sub
+
+    Private Sub OnForward(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
+        WebBrowser.GoForward()
+    End Sub
+
+    Private Sub OnRefresh(ByVal sender As Object, ByVal e As EventArgs) Handles Button3.Click
+        WebBrowser.Refresh()
+    End Sub
+
+    Private Sub OnNavigated(ByVal sender As Object, ByVal e As WebBrowserNavigatedEventArgs) Handles WebBrowser.Navigated
+        txtNavigate.Text = e.Url.ToString()
+    End Sub
+
 End Class

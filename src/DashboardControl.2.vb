@@ -5,19 +5,6 @@ Imports DevExpress.XtraTreeList.Nodes
 Partial Public NotInheritable Class DashboardControl
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents InfoLabel As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents SearchButton As DevExpress.XtraEditors.SimpleButton
-    Private WithEvents SearchService As SearchService
-    Private WithEvents Downloader As videoDownloaderLib.link
-
-    <DllImport("user32.dll", EntryPoint:="SetParent")>
-    Public Shared Function SetParent(hWndChild As IntPtr, hWndNewParent As IntPtr) As Integer
-    End Function
-
-    <DllImport("GDI32.DLL", EntryPoint:="BitBlt", CharSet:=CharSet.Auto, SetLastError:=True)>
-    Public Shared Function BitBlt(hdcDest As IntPtr, nXDest As Integer, nYDest As Integer, nWidth As Integer, nHeight As Integer, hdcSrc As IntPtr, nXSrc As Integer, nYSrc As Integer, dwRop As Integer) As Boolean
-    End Function
-
     ''' <summary>
     ''' Reads the saved panel settings from one INI section and applies them. An empty value stands
     ''' for a missing key and selects the default. Call ApplyLocalizedText first: SortCombo.Items(0)
@@ -255,8 +242,8 @@ Partial Public NotInheritable Class DashboardControl
     ''' Only raises the cancel flag. StartSearch clears it again before the next search.
     ''' </summary>
     Public Sub MarkDirty()
-        If SearchService IsNot Nothing Then
-            SearchService.CancelRequested = True
+        If _searchService IsNot Nothing Then
+            _searchService.CancelRequested = True
         End If
     End Sub
 
@@ -264,12 +251,12 @@ Partial Public NotInheritable Class DashboardControl
     ''' Ignores the request while a search is still running. The cancel flag is cleared before the
     ''' empty-keyword check, so a rejected start still leaves it cleared.
     ''' </summary>
-    Public Sub StartSearch()
-        If SearchService IsNot Nothing AndAlso SearchService.IsSearching Then
+    Public Sub StartSearch() Handles _buttonFirst.Click
+        If _searchService IsNot Nothing AndAlso _searchService.IsSearching Then
             Return
         End If
         AppShell.GetInstance().GetMainForm().changeBarErrorText(String.Empty)
-        SearchService.CancelRequested = False
+        _searchService.CancelRequested = False
         If SearchBox.Text.Length = 0 Then
             MsgBox(Localization.EnterKeywordsText, MsgBoxStyle.Information)
             Return
@@ -295,7 +282,7 @@ Partial Public NotInheritable Class DashboardControl
         Next
         ' Val yields 0 for a non-numeric limit. SelectedIndex follows the item order set in
         ' ApplyLocalizedText: 0 relevance, 1 published, 2 rating.
-        SearchService.Search(SearchBox.Text, SortCombo.SelectedIndex, CLng(Val(LimitSpin.Text)), sites)
+        _searchService.Search(SearchBox.Text, SortCombo.SelectedIndex, CLng(Val(LimitSpin.Text)), sites)
     End Sub
 
     ''' <summary>
@@ -401,7 +388,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' switching to the gallery copies all of its rows across using the column order set in
     ''' AddResultNode.
     ''' </summary>
-    Private Sub OnViewSelectionChanged(sender As Object, e As EventArgs)
+    Private Sub OnViewSelectionChanged(sender As Object, e As EventArgs) Handles _comboViewMode.SelectedIndexChanged
         If ViewCombo.SelectedIndex = 0 Then
             NavigationTree.Visible = True
             _gallery.Visible = False
@@ -416,7 +403,7 @@ Partial Public NotInheritable Class DashboardControl
         End If
     End Sub
 
-    Private Sub QueueResultNode(url As String, title As String, description As String, thumbnailUrl As String, author As String, published As String, duration As String, site As String, videoId As String) Handles SearchService.ViewReset
+    Private Sub QueueResultNode(url As String, title As String, description As String, thumbnailUrl As String, author As String, published As String, duration As String, site As String, videoId As String) Handles _searchService.ViewReset
         AddResultNode(url, title, description, thumbnailUrl, author, published, duration, site, videoId)
     End Sub
 
@@ -424,7 +411,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' Finally re-enables searching even if the count update throws. The count text is written
     ''' before SetSearchState, which leaves that slot alone when enabled is True.
     ''' </summary>
-    Private Sub FinishSearch() Handles SearchService.SearchEnd
+    Private Sub FinishSearch() Handles _searchService.SearchEnd
         Try
             AppShell.GetInstance().GetMainForm().changestatusNbVideoText(NavigationTree.Nodes.Count.ToString() & StringTable.GetString(2053693600) & Localization.VideosText)
         Catch ex As Exception
@@ -433,7 +420,7 @@ Partial Public NotInheritable Class DashboardControl
         End Try
     End Sub
 
-    Private Sub BeginSearch() Handles SearchService.SearchBegin
+    Private Sub BeginSearch() Handles _searchService.SearchBegin
         SetSearchState(False, Localization.SearchingText)
     End Sub
 
@@ -449,7 +436,7 @@ Partial Public NotInheritable Class DashboardControl
         End If
     End Sub
 
-    Private Sub QueuePageStatus(text As String) Handles SearchService.ViewRefresh
+    Private Sub QueuePageStatus(text As String) Handles _searchService.ViewRefresh
         SetPageStatus(text)
     End Sub
 

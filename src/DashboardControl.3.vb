@@ -9,10 +9,6 @@ Imports DevExpress.Utils.Menu
 Partial Public NotInheritable Class DashboardControl
     Inherits UserControl
 
-    Public Declare Function SetParent Lib "user32.dll" (ByVal p0 As IntPtr, ByVal p1 As IntPtr) As Integer
-
-    Public Declare Auto Function BitBlt Lib "GDI32.DLL" (ByVal hdcDest As IntPtr, ByVal xDest As Integer, ByVal yDest As Integer, ByVal width As Integer, ByVal height As Integer, ByVal hdcSource As IntPtr, ByVal xSource As Integer, ByVal ySource As Integer, ByVal rasterOp As Integer) As Boolean
-
     ''' <summary>
     ''' Writes the search text, limit, sort and view, one flag per known group-combo item, then the
     ''' download-all flag. All values go to the same section.
@@ -143,19 +139,19 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnContainerResize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnContainerResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         UpdateSplitterPosition()
 
     End Sub
 
-    Private Sub OnContainerSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnContainerSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
 
         UpdateSplitterPosition()
 
     End Sub
 
-    Private Sub OnContainerLayout(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnContainerLayout(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Layout
 
         UpdateSplitterPosition()
 
@@ -186,7 +182,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnSelectionPlay(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSelectionPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles _treeVideos.DoubleClick
 
         If GetNavigationTree().Selection.Count = 0 Then : Return : End If
         PlayCurrentVideo()
@@ -198,7 +194,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' wraps to the right and slides back, snapping to 0 and filling within 10 px. Example: width
     ''' 500 gives a step of 50, so 0 to -500, wrap to 500, then 450 down to 0.
     ''' </summary>
-    Private Sub AnimatePanelSlide(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AnimatePanelSlide(ByVal sender As Object, ByVal e As System.EventArgs) Handles _timerAnimate.Tick
 
         ' The timer is re-enabled on every tick and only turned off by the snap below.
         GetRefreshTimer().Enabled = True
@@ -334,7 +330,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnFocusedNodeChanged(ByVal sender As Object, ByVal e As FocusedNodeChangedEventArgs)
+    Private Sub OnFocusedNodeChanged(ByVal sender As Object, ByVal e As FocusedNodeChangedEventArgs) Handles _treeVideos.FocusedNodeChanged
 
         ' An empty list clears the details instead of showing the focused node.
         If GetNavigationTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
@@ -347,7 +343,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnTreeMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnTreeMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _treeVideos.MouseDown
 
         If e.Button = MouseButtons.Right Then
 
@@ -503,7 +499,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnDownloadCurrentClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDownloadCurrentClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonView.Click
 
         If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
             MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
@@ -514,7 +510,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Public Sub DownloadSelected()
+    Public Sub DownloadSelected() Handles _buttonDownload.Click
 
         Try
             ' View index 0 means the tree list. Any other view downloads the gallery's checked
@@ -525,7 +521,7 @@ Partial Public NotInheritable Class DashboardControl
 
                 Dim i As Integer
 
-                For i = 0 To GetNavigationTree().Nodes.Count
+                For i = 0 To GetNavigationTree().Nodes.Count - 1
 
                     ' The cap is checked before the Checked/Selected test. Once the download list
                     ' holds five rows, the loop stops with the message even if the current node
@@ -559,7 +555,7 @@ Partial Public NotInheritable Class DashboardControl
                     ' gives 0. link and title start empty and are passed to GetItemLink before the
                     ' download call.
                     _gallery.GetItemLink(CInt(Val(item.Caption)), link, title)
-                    AppGlobals.DownloadPanel.downloadURLAsync(link, title, True)
+                    AppGlobals.DownloadPanel.downloadURLAsync(title, link, True)
                 Next
 
             End If
@@ -586,7 +582,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnEnterKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub OnEnterKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _textSearch.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             StartSearch()
@@ -594,7 +590,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnPlayButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPlayButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonFive.Click
         OnPlayRequested(sender, e)
     End Sub
 

@@ -55,4 +55,166 @@ Partial Public NotInheritable Class DashboardControl
     Friend WithEvents _buttonPage As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents _comboViewMode As System.Windows.Forms.ComboBox
     Friend WithEvents _infoLabel As DevExpress.XtraEditors.LabelControl
+
+    ''' <summary>
+    ''' Builds the panel: the search bar on top, the results (tree or gallery) on the left and the
+    ''' selected result's preview and details on the right.
+    ''' </summary>
+    Private Sub InitializeComponent()
+        Me._components = New System.ComponentModel.Container()
+        Me._layoutMain = New System.Windows.Forms.TableLayoutPanel()
+        Me._layoutToolbar = New System.Windows.Forms.TableLayoutPanel()
+        Me._layoutSearchBar = New System.Windows.Forms.TableLayoutPanel()
+        Me._labelSearch = New System.Windows.Forms.Label()
+        Me._layoutSearchRow = New System.Windows.Forms.TableLayoutPanel()
+        Me._textSearch = New System.Windows.Forms.TextBox()
+        Me._buttonFirst = New DevExpress.XtraEditors.SimpleButton()
+        Me._layoutSortBar = New System.Windows.Forms.TableLayoutPanel()
+        Me._labelSearchHint = New System.Windows.Forms.Label()
+        Me._layoutSortRow = New System.Windows.Forms.TableLayoutPanel()
+        Me._comboSort = New System.Windows.Forms.ComboBox()
+        Me._labelSourceHint = New System.Windows.Forms.Label()
+        Me._spinMaxResults = New DevExpress.XtraEditors.SpinEdit()
+        Me._comboViewMode = New System.Windows.Forms.ComboBox()
+        Me._layoutFilters = New System.Windows.Forms.TableLayoutPanel()
+        Me._labelSourceFilter = New DevExpress.XtraEditors.LabelControl()
+        Me._comboSources = New PresentationControls.CheckBoxComboBox()
+        Me._labelStatus = New DevExpress.XtraEditors.LabelControl()
+        Me._infoLabel = New DevExpress.XtraEditors.LabelControl()
+        Me._splitMain = New DevExpress.XtraEditors.SplitContainerControl()
+        Me._treeVideos = New DevExpress.XtraTreeList.TreeList()
+        Me._columnTitle = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnDescription = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnDuration = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnAdded = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnViews = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnSource = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnImage = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnUrl = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnEmbed = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._imagesSmall = New System.Windows.Forms.ImageList(Me._components)
+        Me._progressBarRepo1 = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
+        Me._progressBarRepo2 = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
+        Me._panelDetails = New System.Windows.Forms.Panel()
+        Me._splitDetails = New DevExpress.XtraEditors.SplitContainerControl()
+        Me._layoutPlayer = New System.Windows.Forms.TableLayoutPanel()
+        Me._pictureBoxPreview = New System.Windows.Forms.PictureBox()
+        Me._labelDetailTitle = New DevExpress.XtraEditors.LabelControl()
+        Me._layoutDetailRow1 = New System.Windows.Forms.TableLayoutPanel()
+        Me._labelDurationText = New DevExpress.XtraEditors.LabelControl()
+        Me._labelDetailDuration = New DevExpress.XtraEditors.LabelControl()
+        Me._layoutDetailRow2 = New System.Windows.Forms.TableLayoutPanel()
+        Me._labelViewsText = New DevExpress.XtraEditors.LabelControl()
+        Me._labelDetailView = New DevExpress.XtraEditors.LabelControl()
+        Me._labelDetailDescription = New DevExpress.XtraEditors.LabelControl()
+        Me._layoutPlayerBar = New System.Windows.Forms.TableLayoutPanel()
+        Me._buttonView = New DevExpress.XtraEditors.DropDownButton()
+        Me._buttonFive = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonPage = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonDownload = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonSecond = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonThird = New DevExpress.XtraEditors.SimpleButton()
+        Me._menuNodes = New DevExpress.XtraBars.PopupMenu()
+        Me._menuPlay = New DevExpress.XtraBars.PopupMenu()
+        Me._timerAnimate = New System.Windows.Forms.Timer(Me._components)
+        Me.SuspendLayout()
+        '
+        'search bar: keywords, sort, limit, view and sites, over the intro and info texts
+        '
+        AddRow(Me._layoutSearchRow, Me._textSearch, Me._buttonFirst)
+        Me._layoutSearchRow.ColumnStyles(0).SizeType = SizeType.Percent
+        Me._layoutSearchRow.ColumnStyles(0).Width = 100
+        Me._layoutSearchRow.ColumnStyles(1).SizeType = SizeType.Absolute
+        Me._layoutSearchRow.ColumnStyles(1).Width = 90
+        AddRow(Me._layoutSearchBar, Me._labelSearch, Me._layoutSearchRow)
+        AddRow(Me._layoutSortRow, Me._comboSort, Me._labelSourceHint, Me._spinMaxResults, Me._comboViewMode)
+        AddRow(Me._layoutSortBar, Me._labelSearchHint, Me._layoutSortRow)
+        AddRow(Me._layoutFilters, Me._labelSourceFilter, Me._comboSources, Me._infoLabel)
+        Me._comboSort.DropDownStyle = ComboBoxStyle.DropDownList
+        Me._comboViewMode.DropDownStyle = ComboBoxStyle.DropDownList
+        Me._comboViewMode.Items.AddRange(New Object() {String.Empty, String.Empty})
+        Me._layoutToolbar.Dock = DockStyle.Fill
+        Me._layoutToolbar.ColumnCount = 1
+        Me._layoutToolbar.Controls.Add(Me._labelStatus, 0, 0)
+        Me._layoutToolbar.Controls.Add(Me._layoutSearchBar, 0, 1)
+        Me._layoutToolbar.Controls.Add(Me._layoutSortBar, 0, 2)
+        Me._layoutToolbar.Controls.Add(Me._layoutFilters, 0, 3)
+        '
+        'results: the tree's nine columns in the order AddResultNode fills them
+        '
+        Me._treeVideos.Columns.AddRange(New DevExpress.XtraTreeList.Columns.TreeListColumn() {Me._columnTitle, Me._columnDescription, Me._columnDuration, Me._columnAdded, Me._columnViews, Me._columnSource, Me._columnImage, Me._columnUrl, Me._columnEmbed})
+        For index As Integer = 0 To 8
+            Me._treeVideos.Columns(index).Visible = index < 5
+            Me._treeVideos.Columns(index).VisibleIndex = If(index < 5, index, -1)
+            Me._treeVideos.Columns(index).Width = If(index < 2, 200, 90)
+        Next
+        Me._treeVideos.Dock = DockStyle.Fill
+        Me._treeVideos.OptionsSelection.MultiSelect = True
+        Me._treeVideos.OptionsView.ShowCheckBoxes = True
+        Me._treeVideos.SelectImageList = Me._imagesSmall
+        Me._treeVideos.RepositoryItems.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {Me._progressBarRepo1, Me._progressBarRepo2})
+        Me._splitMain.Dock = DockStyle.Fill
+        Me._splitMain.Panel1.Controls.Add(Me._treeVideos)
+        Me._splitMain.Panel2.Controls.Add(Me._panelDetails)
+        Me._splitMain.SplitterPosition = 520
+        '
+        'details: preview on top, then title, duration, published, description and the actions
+        '
+        Me._pictureBoxPreview.Dock = DockStyle.Fill
+        Me._pictureBoxPreview.SizeMode = PictureBoxSizeMode.Zoom
+        Me._layoutPlayer.Dock = DockStyle.Fill
+        Me._layoutPlayer.Controls.Add(Me._pictureBoxPreview, 0, 0)
+        AddRow(Me._layoutDetailRow1, Me._labelDurationText, Me._labelDetailDuration)
+        AddRow(Me._layoutDetailRow2, Me._labelViewsText, Me._labelDetailView)
+        AddRow(Me._layoutPlayerBar, Me._buttonFive, Me._buttonView, Me._buttonPage, Me._buttonDownload)
+        Me._layoutPlayerBar.Height = 30
+        Me._labelDetailDescription.AutoSize = False
+        Me._labelDetailDescription.Height = 60
+        For Each control As Control In New Control() {Me._layoutPlayerBar, Me._labelDetailDescription, Me._layoutDetailRow2, Me._layoutDetailRow1, Me._labelDetailTitle}
+            control.Dock = DockStyle.Top
+            Me._splitDetails.Panel2.Controls.Add(control)
+        Next
+        Me._labelDetailTitle.Appearance.Font = New Font(Me.Font, FontStyle.Bold)
+        Me._splitDetails.Horizontal = False
+        Me._splitDetails.Dock = DockStyle.Fill
+        Me._splitDetails.Panel1.Controls.Add(Me._layoutPlayer)
+        Me._panelDetails.Dock = DockStyle.Fill
+        Me._panelDetails.Controls.Add(Me._splitDetails)
+        Me._timerAnimate.Interval = 20
+        Me._buttonFirst.Text = "Search"
+        Me._buttonPage.Text = "Open page"
+        Me._buttonFive.Text = "Play"
+        Me._buttonDownload.Text = "Download checked"
+        '
+        'DashboardControl
+        '
+        Me._layoutMain.Dock = DockStyle.Fill
+        Me._layoutMain.ColumnCount = 1
+        Me._layoutMain.RowStyles.Add(New RowStyle(SizeType.Absolute, 120.0!))
+        Me._layoutMain.RowStyles.Add(New RowStyle(SizeType.Percent, 100.0!))
+        Me._layoutMain.Controls.Add(Me._layoutToolbar, 0, 0)
+        Me._layoutMain.Controls.Add(Me._splitMain, 0, 1)
+        Me.Controls.Add(Me._layoutMain)
+        Me.Name = "DashboardControl"
+        Me.Size = New Size(900, 560)
+        Me.ResumeLayout(False)
+    End Sub
+
+    ''' <summary>
+    ''' Lays the controls out in one row of the table, the first ones sized to their content and
+    ''' the last one filling what is left.
+    ''' </summary>
+    Private Shared Sub AddRow(ByVal table As TableLayoutPanel, ByVal ParamArray controls As Control())
+        table.Dock = DockStyle.Fill
+        table.Height = 28
+        table.Margin = New Padding(0)
+        table.ColumnCount = controls.Length
+        table.RowCount = 1
+        For index As Integer = 0 To controls.Length - 1
+            table.ColumnStyles.Add(If(index = controls.Length - 1, New ColumnStyle(SizeType.Percent, 100.0!), New ColumnStyle(SizeType.AutoSize)))
+            controls(index).Dock = DockStyle.Fill
+            table.Controls.Add(controls(index), index, 0)
+        Next
+    End Sub
+
 End Class

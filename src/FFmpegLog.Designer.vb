@@ -80,7 +80,7 @@ Partial Class FFmpegLog
         'BarButtonItem10
         '
         Me.BarButtonItem10.Caption = "Help"
-        Me.BarButtonItem10.Glyph = Images.GetBitmap25()
+        Me.BarButtonItem10.Glyph = ImageResources.GetBitmap25()
         Me.BarButtonItem10.Id = 25
         Me.BarButtonItem10.Name = "BarButtonItem10"
         '

@@ -8,3 +8,20 @@ Public Class FFmpegLog
 
     End Sub
 End Class
+
+Partial Class FFmpegLog
+
+    ''' <summary>
+    ''' The box the log is shown in.
+    ''' </summary>
+    Public ReadOnly Property ContentTextBox As TextBox
+        Get
+            Return TextBox1
+        End Get
+    End Property
+
+    Private Sub OnCleanLog(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem3.ItemClick
+        TextBox1.Clear()
+    End Sub
+
+End Class

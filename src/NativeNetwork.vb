@@ -59,4 +59,146 @@ Module NativeNetwork
     Public IsShuttingDown As Boolean = False
     Public IsUpdating As Boolean = False
 
+    ''' <summary>
+    ''' Makes sure the item array exists before an item is added to it.
+    ''' </summary>
+    Public Sub PrepareItems()
+        If DownloadItems Is Nothing Then ReDim DownloadItems(0)
+    End Sub
+
+    Public Sub PrepareDownloadList()
+        PrepareItems()
+    End Sub
+
+    Public Sub cleanVideoInfo()
+        PrepareItems()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the download folder, ending in a separator, from the settings.
+    ''' </summary>
+    Public Sub LoadState()
+        LastUrl = AppDataPaths.ReadIniString(StringTable.GetString(2053699093), StringTable.GetString(2053699168), String.Empty)
+        If LastUrl = String.Empty Then LastUrl = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        If Not LastUrl.EndsWith(IO.Path.DirectorySeparatorChar) Then LastUrl &= IO.Path.DirectorySeparatorChar
+    End Sub
+
+    ''' <summary>
+    ''' A title made fit for a file name: each character a file name cannot hold becomes the
+    ''' replacement.
+    ''' </summary>
+    Public Function FormatTitle(ByVal title As String, Optional ByVal replacement As String = "_") As String
+        If title Is Nothing Then Return String.Empty
+        For Each c As Char In IO.Path.GetInvalidFileNameChars()
+            title = title.Replace(c, replacement)
+        Next
+        Return title
+    End Function
+
+    ''' <summary>
+    ''' A file name from a title: the extension is dropped when the title ends in it, and the
+    ''' characters a file name cannot hold become "_".
+    ''' </summary>
+    Public Function SanitizeFileName(ByVal title As String, ByVal extension As String) As String
+        If title Is Nothing Then Return String.Empty
+        If extension <> String.Empty AndAlso title.EndsWith(extension, StringComparison.OrdinalIgnoreCase) Then title = title.Substring(0, title.Length - extension.Length)
+        Return ReplaceInvalidChars(title)
+    End Function
+
+    Public Function ReplaceInvalidChars(ByVal filename As String) As String
+        Return FormatTitle(filename, "_")
+    End Function
+
+    ''' <summary>
+    ''' The path itself when no file is there yet, else the first free "name (n).ext".
+    ''' </summary>
+    Public Function constrVideoLocation(ByVal path As String) As String
+        Dim candidate As String = path
+        Dim n As Integer = 1
+        While IO.File.Exists(candidate)
+            candidate = IO.Path.Combine(IO.Path.GetDirectoryName(path), IO.Path.GetFileNameWithoutExtension(path) & " (" & n & ")" & IO.Path.GetExtension(path))
+            n += 1
+        End While
+        Return candidate
+    End Function
+
+    ''' <summary>
+    ''' The text of a web page, or an empty string when it cannot be had.
+    ''' </summary>
+    Public Function GetWebData(ByVal url As String) As String
+        Try
+            Using client As New Net.WebClient()
+                client.Encoding = Text.Encoding.UTF8
+                Return client.DownloadString(url)
+            End Using
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+    End Function
+
+    Public Function GetPageText(ByVal url As String) As String
+        Return GetWebData(url)
+    End Function
+
+    Public Function GetPageContent(ByVal url As String) As String
+        Return GetWebData(url)
+    End Function
+
+    ''' <summary>
+    ''' Visits the page that lets a site skip its captcha, so the cookies it sets are held.
+    ''' </summary>
+    Public Sub SetSkipCaptcha(ByVal url As String)
+        GetWebData(url)
+    End Sub
+
+    Public Function DecodeHtml(ByVal text As String) As String
+        Return Net.WebUtility.HtmlDecode(text)
+    End Function
+
+    ''' <summary>
+    ''' Text with its runs of white space made single spaces.
+    ''' </summary>
+    Public Function CleanText(ByVal text As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(If(text, String.Empty), "\s+", " ").Trim()
+    End Function
+
+    Public Function processUTF8_slashes(ByVal text As String) As String
+        Return StringHelpers.ApplyReplacementTable(text)
+    End Function
+
+    Public Function processUTF8_others(ByVal text As String) As String
+        Try
+            Return Uri.UnescapeDataString(text)
+        Catch ex As Exception
+            Return text
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The text shown for a download that ended with the given status of rtmpDownload.
+    ''' </summary>
+    Public Function GetErrorMessage(ByVal status As Integer) As String
+        Select Case status
+            Case 1
+                Return "Server not reached"
+            Case 2
+                Return "File not found on the server"
+            Case 3
+                Return "File cannot be written"
+            Case 4
+                Return "Cancelled"
+            Case Else
+                Return "Download failed"
+        End Select
+    End Function
+
+    Public Function FormatDuration(ByVal seconds As Integer) As String
+        If seconds < 0 Then seconds = 0
+        Return TimeSpan.FromSeconds(seconds).ToString("hh\:mm\:ss")
+    End Function
+
+    Public Function FormatRemaining(ByVal seconds As Long) As String
+        Return FormatDuration(CInt(Math.Min(seconds, Integer.MaxValue)))
+    End Function
+
 End Module

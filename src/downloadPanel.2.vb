@@ -3,9 +3,6 @@ Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
     Implements Interfaces.IHost
 
-    Public WithEvents myDownloader As videoDownloaderLib.DownloadLink
-    Public WithEvents myDownloaderAsync As videoDownloaderLib.DownloadLink
-
     Public Sub changeUid(ByVal oldUID As String, ByVal newUID As String)
         Try
             ' The call from another thread runs synchronously on the UI thread through Invoke. The
@@ -164,7 +161,7 @@ Partial Public Class downloadPanel
         DownloadTree.Columns(1).Caption = Localization.downloadSource
         DownloadTree.Columns(2).Caption = Localization.fileNameSaveAs
         DownloadTree.Columns(3).Caption = Localization.downloadStatus
-        ErrorEventsLabel.Text = Localization.eventExceptions
+        QualityLabel.Text = Localization.eventExceptions
         ClearButton.Text = Localization.events
         UrlLabel.Text = Localization.lblDeleteRawAviFile
         SubtitleCheck.Text = Localization.btnClearEventGrid
@@ -234,7 +231,7 @@ Partial Public Class downloadPanel
         QualityCombo.Text = AppGlobals.SavePath
     End Sub
 
-    Private Sub DrawLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
+    Private Sub DrawLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles QualityCombo.DrawItem
         Try
             ' An index below zero means there is no item to draw, for example when the list is
             ' empty.
@@ -269,71 +266,71 @@ Partial Public Class downloadPanel
                 Case 0
                     tt = Localization.comboTooltip_InternalError
                 Case 1
-                    AppGlobals.cmdCleanErrorLog()
+                    AppGlobals.ApplyFormatPreset5()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699443))
                     tt = AppGlobals.getCleanLog()
                 Case 2
-                    AppGlobals.cmdCleanInfoLog()
+                    AppGlobals.ApplyFormatPreset6()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699158))
                     tt = AppGlobals.getCleanLog()
                 Case 3
-                    AppGlobals.cmdCleanCommandLog()
+                    AppGlobals.ApplyFormatPreset8()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699244))
                     tt = AppGlobals.getCleanLog()
                 Case 4
-                    AppGlobals.cmdCleanEventLog()
+                    AppGlobals.ApplyFormatPreset7()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699256))
                     tt = AppGlobals.getCleanLog()
                 Case 5
-                    AppGlobals.cmdCleanDownloadBar()
+                    AppGlobals.ApplyFormatPreset9()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699252))
                     tt = AppGlobals.getCleanLog()
                 Case 6
-                    AppGlobals.cmdCleanVideoInfo()
+                    AppGlobals.ApplyFormatPreset16()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699202))
                     tt = AppGlobals.getCleanLog()
                 Case 7
-                    AppGlobals.cmdCleanVideoVolume()
+                    AppGlobals.ApplyFormatPreset17()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699224))
                     tt = AppGlobals.getCleanLog()
                 Case 8
-                    AppGlobals.cmdCleanVideoPosition()
+                    AppGlobals.ApplyFormatPreset10()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699222))
                     tt = AppGlobals.getCleanLog()
                 Case 9
-                    AppGlobals.cmdCleanExtractorError()
+                    AppGlobals.ApplyFormatPreset12()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699299))
                     tt = AppGlobals.getCleanLog()
                 Case 10
-                    AppGlobals.cmdCleanExtractorWarning()
+                    AppGlobals.ApplyFormatPreset13()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699314))
                     tt = AppGlobals.getCleanLog()
                 Case 11
-                    AppGlobals.cmdCleanExtractorInfo()
+                    AppGlobals.ApplyFormatPreset11()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699279))
                     tt = AppGlobals.getCleanLog()
                 Case 12
-                    AppGlobals.cmdCleanExtractorVideoFiles()
+                    AppGlobals.ApplyFormatPreset14()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699290))
                     tt = AppGlobals.getCleanLog()
                 Case 13
-                    AppGlobals.cmdCleanExtractorAudioFiles()
+                    AppGlobals.ApplyFormatPreset15()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699280))
                     tt = AppGlobals.getCleanLog()
                 Case 14
-                    AppGlobals.cmdCleanEncoderError()
+                    AppGlobals.ApplyFormatPreset1()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697838))
                     tt = AppGlobals.getCleanLog()
                 Case 15
-                    AppGlobals.cmdCleanEncoderWarning()
+                    AppGlobals.ApplyFormatPreset2()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697854))
                     tt = AppGlobals.getCleanLog()
                 Case 16
-                    AppGlobals.cmdCleanEncoderInfo()
+                    AppGlobals.ApplyFormatPreset3()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697805))
                     tt = AppGlobals.getCleanEncoderLog()
                 Case 17
-                    AppGlobals.cmdCleanEncoderVideoFiles()
+                    AppGlobals.ApplyFormatPreset4()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697822))
                     tt = AppGlobals.getCleanEncoderLog()
                 Case 18
@@ -353,7 +350,7 @@ Partial Public Class downloadPanel
         End Try
     End Sub
 
-    Private Sub MeasureLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs)
+    Private Sub MeasureLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles QualityCombo.MeasureItem
         Try
             If e.Index < 0 Then
                 Return
@@ -456,7 +453,7 @@ Partial Public Class downloadPanel
         Dim targetAddress As String = NativeNetwork.LastUrl + title + ".flv"
         targetAddress = NativeNetwork.constrVideoLocation(targetAddress)
         Dim withEx As New DownloadItem
-        withEx.init(file, title, targetAddress, originalURL, False)
+        withEx.Initialize(file, title, targetAddress, originalURL, False)
         NativeNetwork.DownloadItems(old) = withEx
     End Sub
 

@@ -130,7 +130,7 @@ Partial Public Class downloadPanel
     End Sub
 #Region "main process"
     Dim _downloadRunning As Boolean
-    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolTipTimer.Tick
         Try
             Application.DoEvents()
             If _downloadRunning = True Then
@@ -319,7 +319,7 @@ L0:
         mbSize = kSize.ToString + StringTable.GetString(2053698144)
         Return mbSize
     End Function
-    Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
         On Error GoTo L0
         Dim iData As IDataObject
         iData = Clipboard.GetDataObject()
@@ -343,7 +343,7 @@ L0:
             While (_downloadRunning = True)
                 Application.DoEvents()
             End While
-            toolBarMI_cancelEverything.Enabled = False
+            RemoveMenuItem.Enabled = False
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
                     NativeNetwork.DownloadItems(i).StopDownload()
@@ -356,7 +356,7 @@ L0:
         Catch ex As Exception
 
         Finally
-            toolBarMI_cancelEverything.Enabled = True
+            RemoveMenuItem.Enabled = True
         End Try
 
     End Sub

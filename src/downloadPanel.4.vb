@@ -126,7 +126,7 @@ Partial Public Class downloadPanel
             _asyncThread.Start()
         End If
     End Sub
-    Private Sub QueueDownload(ByVal e As Integer, ByVal path As String, ByVal title As String, ByVal url As String)
+    Private Sub QueueDownload(ByVal e As Integer, ByVal path As String, ByVal title As String, ByVal url As String) Handles downloaderLink.linkResolved
         ' Polls every 50 ms until no other caller holds IsLoading, then claims it on the queue
         ' path. The wait and the set are two separate steps, so they do not block as one atomic
         ' lock.

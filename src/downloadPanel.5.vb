@@ -53,8 +53,8 @@ Partial Public Class downloadPanel
                     ' Both values come from the same INI section. If either is empty, the login
                     ' dialog is shown modally. Processing continues after it closes whatever the
                     ' user entered.
-                    Dim userID As String = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053696794), String.Empty)
-                    Dim Password As String = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053696879), String.Empty)
+                    Dim userID As String = AppDataPaths.ReadIniString("ACCOUNTS", "LOGIN", String.Empty)
+                    Dim Password As String = AppDataPaths.ReadIniString("ACCOUNTS", "PASSWORD", String.Empty)
                     If userID = String.Empty Or Password = String.Empty Then
                         myDownloader.setAccountSettings(StringTable.GetString(2053686019), userID, Password)
                         AppShell.Forms.LoginSettingsForm.ShowDialog()
@@ -313,7 +313,7 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub DisableOnKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DisableOnKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles InputTextBox.KeyDown
 
         RefreshTimer.Enabled = False
 
@@ -325,7 +325,7 @@ Partial Public Class downloadPanel
 
     End Sub
 
-    Private Sub SetCellEditor(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs)
+    Private Sub SetCellEditor(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs) Handles DownloadTree.CustomNodeCellEdit
         ' Items are matched by comparing Quality with the node's Tag. The failure states 1 and 6
         ' are tested before Priority, so a failed item always shows the failed editor.
         If e.Column.FieldName = StringTable.GetString(2053697076) Then
@@ -333,7 +333,7 @@ Partial Public Class downloadPanel
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If e.Node.Tag = NativeNetwork.DownloadItems(i).Quality Then
                     If NativeNetwork.DownloadItems(i).Downloaded = 1 Or NativeNetwork.DownloadItems(i).Downloaded = 6 Then
-                        e.RepositoryItem = FailedProgressEditor
+                        e.RepositoryItem = IdleEditor
                     ElseIf NativeNetwork.DownloadItems(i).Priority = 1 Then
                         e.RepositoryItem = Me.ProgressEditor
                     Else
@@ -391,7 +391,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub ShowContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ShowContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DownloadTree.MouseDown
 
         If e.Button = MouseButtons.Right Then
             Dim menu As DevExpress.XtraTreeList.Menu.TreeListMenu
@@ -644,7 +644,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub OpenItemUrl(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OpenItemUrl(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DownloadTree.MouseDoubleClick
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -728,7 +728,7 @@ Partial Public Class downloadPanel
     ''' <summary>
     ''' Only the first item whose Url matches is changed.
     ''' </summary>
-    Private Sub RenameItem(ByVal itemId As Integer, ByVal url As String, ByVal title As String, ByVal newName As String)
+    Private Sub RenameItem(ByVal itemId As Integer, ByVal url As String, ByVal title As String, ByVal newName As String) Handles asyncDownloaderLink.linkResolved
         Dim i As Integer = 0
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Url = url Then

@@ -44,7 +44,7 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub OnDeleteKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub OnDeleteKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DownloadTree.KeyDown
         If (e.KeyCode = Keys.Delete) Then
             RemoveSelectedItems()
         End If
@@ -60,7 +60,7 @@ Partial Public Class downloadPanel
     ''' Resolves links for queued items flagged IsRetrying. Items with a local script are all
     ''' handled in one pass. Otherwise at most one other item is handled per call.
     ''' </summary>
-    Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnimationTimer.Tick
         Dim i As Integer
         Dim cancelledCount As Integer = 0
         Dim scriptPath, linkUrl, title As String
@@ -71,9 +71,9 @@ Partial Public Class downloadPanel
         Dim vimeoLastIndex As Long
         Dim replacement As String
 
-        ' Null slots in Session.DownloadItems are skipped here and in the loop below.
-        For i = 0 To Session.DownloadItems.Length - 1
-            If Session.DownloadItems(i) IsNot Nothing AndAlso Session.DownloadItems(i).IsCancelled Then
+        ' Null slots in NativeNetwork.DownloadItems are skipped here and in the loop below.
+        For i = 0 To NativeNetwork.DownloadItems.Length - 1
+            If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso NativeNetwork.DownloadItems(i).IsCancelled Then
                 cancelledCount = cancelledCount + 1
             End If
         Next
@@ -81,25 +81,25 @@ Partial Public Class downloadPanel
         ' Nothing is resolved while two or more items are cancelled. That count includes items
         ' waiting on the async lookup started below.
         If cancelledCount < 2 Then
-            For i = 0 To Session.DownloadItems.Length - 1
-                If Session.DownloadItems(i) IsNot Nothing AndAlso (Session.DownloadItems(i).IsRetrying And Not Session.DownloadItems(i).IsCancelled) Then
+            For i = 0 To NativeNetwork.DownloadItems.Length - 1
+                If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso (NativeNetwork.DownloadItems(i).IsRetrying And Not NativeNetwork.DownloadItems(i).IsCancelled) Then
                     scriptPath = String.Empty
                     ' With no local script copy, the item goes to the marker check or to the async
                     ' lookup instead.
-                    If TryFindLocalCopy(Session.DownloadItems(i).Url, scriptPath) Then
+                    If TryFindLocalCopy(NativeNetwork.DownloadItems(i).Url, scriptPath) Then
                         ' If compiling fails or no script is loaded, both flags stay unchanged, so
                         ' the item is tried again on the next call.
                         If CompileScript(scriptPath) Then
                             title = String.Empty
                             linkUrl = String.Empty
                             If _downloadScript IsNot Nothing Then
-                                _downloadScript.getDownloadLink(Session.DownloadItems(i).Url, linkUrl, title)
-                                Globals.IsLoading = True
-                                lastIndex = Session.DownloadItems.Length - 1
-                                Session.aug()
+                                _downloadScript.getDownloadLink(NativeNetwork.DownloadItems(i).Url, linkUrl, title)
+                                AppGlobals.IsLoading = True
+                                lastIndex = NativeNetwork.DownloadItems.Length - 1
+                                NativeNetwork.PrepareItems()
                                 newItem = New DownloadItem()
                                 replacement = StringTable.wl(2053686045)
-                                title = Session.jf(title, replacement)
+                                title = NativeNetwork.FormatTitle(title, replacement)
                                 ' The title is cut to 255 characters before trimming. A
                                 ' 300-character title keeps its first 255 and may end shorter
                                 ' after Trim.
@@ -112,31 +112,31 @@ Partial Public Class downloadPanel
                                 If title.Length = 0 Then
                                     title = StringTable.wl(2053688776)
                                 End If
-                                ' The path is Session.LastUrl (the folder chosen in BrowseFolder),
+                                ' The path is NativeNetwork.LastUrl (the folder chosen in BrowseFolder),
                                 ' then the title, then a fixed suffix.
-                                Session.DownloadItems(i).fv(Session.LastUrl & title & StringTable.wl(2053698042))
-                                modifyListItemTitle(Session.DownloadItems(i).Quality, title)
-                                Session.DownloadItems(i).Referer = title
-                                Session.DownloadItems(i).Name = linkUrl
+                                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.wl(2053698042))
+                                modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
+                                NativeNetwork.DownloadItems(i).Referer = title
+                                NativeNetwork.DownloadItems(i).Name = linkUrl
                                 ' Clearing both flags keeps the item out of later passes.
-                                Session.DownloadItems(i).IsCancelled = False
-                                Session.DownloadItems(i).IsRetrying = False
-                                Globals.IsLoading = False
+                                NativeNetwork.DownloadItems(i).IsCancelled = False
+                                NativeNetwork.DownloadItems(i).IsRetrying = False
+                                AppGlobals.IsLoading = False
                             End If
                         End If
                     Else
                         ' URLs containing this marker are resolved synchronously through
                         ' getWebLinkVimeo, and the loop stops after the first one.
-                        If InStr(LCase(Session.DownloadItems(i).Url.ToLower()), LCase(StringTable.wl(2053686189))) > 0 Then
+                        If InStr(LCase(NativeNetwork.DownloadItems(i).Url.ToLower()), LCase(StringTable.wl(2053686189))) > 0 Then
                             vimeoTitle = String.Empty
                             vimeoLink = String.Empty
-                            vimeoLink = getWebLinkVimeo(Session.DownloadItems(i).Url, vimeoTitle)
-                            Globals.IsLoading = True
-                            vimeoLastIndex = Session.DownloadItems.Length - 1
-                            Session.aug()
+                            vimeoLink = getWebLinkVimeo(NativeNetwork.DownloadItems(i).Url, vimeoTitle)
+                            AppGlobals.IsLoading = True
+                            vimeoLastIndex = NativeNetwork.DownloadItems.Length - 1
+                            NativeNetwork.PrepareItems()
                             vimeoItem = New DownloadItem()
                             replacement = StringTable.wl(2053686045)
-                            vimeoTitle = Session.jf(vimeoTitle, replacement)
+                            vimeoTitle = NativeNetwork.FormatTitle(vimeoTitle, replacement)
                             If vimeoTitle.Length > 255 Then
                                 vimeoTitle = vimeoTitle.Substring(0, 255)
                             End If
@@ -144,20 +144,20 @@ Partial Public Class downloadPanel
                             If vimeoTitle.Length = 0 Then
                                 vimeoTitle = StringTable.wl(2053688776)
                             End If
-                            Session.DownloadItems(i).fv(Session.LastUrl & vimeoTitle & StringTable.wl(2053698042))
-                            modifyListItemTitle(Session.DownloadItems(i).Quality, vimeoTitle)
-                            Session.DownloadItems(i).Referer = vimeoTitle
-                            Session.DownloadItems(i).Name = vimeoLink
-                            Session.DownloadItems(i).IsCancelled = False
-                            Session.DownloadItems(i).IsRetrying = False
-                            Globals.IsLoading = False
+                            NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & vimeoTitle & StringTable.wl(2053698042))
+                            modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, vimeoTitle)
+                            NativeNetwork.DownloadItems(i).Referer = vimeoTitle
+                            NativeNetwork.DownloadItems(i).Name = vimeoLink
+                            NativeNetwork.DownloadItems(i).IsCancelled = False
+                            NativeNetwork.DownloadItems(i).IsRetrying = False
+                            AppGlobals.IsLoading = False
                             Exit For
                         End If
                         ' The item is flagged cancelled before the async call, so later passes
                         ' skip it and it counts toward the limit above. The loop then stops, so
                         ' only one lookup starts per call.
-                        Session.DownloadItems(i).IsCancelled = True
-                        myDownloaderAsync.getVideoLinkAsync(Session.DownloadItems(i).Url)
+                        NativeNetwork.DownloadItems(i).IsCancelled = True
+                        myDownloaderAsync.getVideoLinkAsync(NativeNetwork.DownloadItems(i).Url)
                         Exit For
                     End If
                 End If
@@ -166,39 +166,39 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Session.IsUpdating stops the window from opening while an update is in progress. This
+    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityCombo.SelectedIndexChanged
+        ' NativeNetwork.IsUpdating stops the window from opening while an update is in progress. This
         ' branch returns before the setting is saved.
-        If Not Session.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
+        If Not NativeNetwork.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
             QualityCombo.Text = StringTable.wl(2053699443)
             MainApp.aus().avg().Show()
             Return
         End If
-        ' Only an exact match is copied into Globals.SavePath and disables ClearButton. Any other
+        ' Only an exact match is copied into AppGlobals.SavePath and disables ClearButton. Any other
         ' value fetches the format instead.
         If QualityCombo.Text = StringTable.wl(2053699138) Then
-            Globals.SavePath = QualityCombo.Text
+            AppGlobals.SavePath = QualityCombo.Text
             ClearButton.Enabled = False
         Else
             ClearButton.Enabled = True
             retrieveFormat()
         End If
         If QualityCombo.Text = StringTable.wl(2053697903) Then
-            Globals.IsDebugMode = True
+            AppGlobals.IsDebugMode = True
         Else
-            Globals.IsDebugMode = False
+            AppGlobals.IsDebugMode = False
         End If
-        ' This runs on every change that gets past the early return, even when Globals.SavePath
+        ' This runs on every change that gets past the early return, even when AppGlobals.SavePath
         ' was not changed above.
-        ConfigReader.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), Globals.SavePath)
+        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), AppGlobals.SavePath)
     End Sub
 
 
-    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Globals.AutoResume = SubtitleCheck.Checked
+    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SubtitleCheck.CheckedChanged
+        AppGlobals.AutoResume = SubtitleCheck.Checked
         ' blankScreen runs only when the box is cleared and a video is current.
-        If Not Globals.AutoResume AndAlso Globals.CurrentVideo IsNot Nothing Then
-            Globals.CurrentVideo.blankScreen()
+        If Not AppGlobals.AutoResume AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
+            AppGlobals.CurrentVideo.blankScreen()
         End If
     End Sub
 
@@ -210,23 +210,23 @@ Partial Public Class downloadPanel
 #Region "MENU"
 
     Private Sub OnDownloadRequested(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles StartButton.Click
         downloadURL(InputTextBox.Text)
     End Sub
 
 
     Private Sub BrowseFolder(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles SelectFolderButton.Click
         ' Exceptions are discarded. If one occurs after LastUrl is set, tbDownloadDir still shows
         ' the old folder.
         Try
             FolderDialog.ShowDialog()
             ' An empty path, as after cancelling the dialog, leaves the saved folder unchanged.
             If (FolderDialog.SelectedPath <> String.Empty) Then
-                Session.LastUrl = FolderDialog.SelectedPath
-                Session.jf(Session.LastUrl)
-                ConfigReader.ReadIniObject(StringTable.wl(2053699093), StringTable.wl(2053699168), Session.LastUrl)
-                tbDownloadDir.Text = Session.LastUrl
+                NativeNetwork.LastUrl = FolderDialog.SelectedPath & IO.Path.DirectorySeparatorChar
+                NativeNetwork.FormatTitle(NativeNetwork.LastUrl)
+                AppDataPaths.ReadIniObject(StringTable.wl(2053699093), StringTable.wl(2053699168), NativeNetwork.LastUrl)
+                LocationTextBox.Text = NativeNetwork.LastUrl
             End If
 
         Catch ex As Exception
@@ -237,14 +237,14 @@ Partial Public Class downloadPanel
 
 
     Private Sub CalculateFolderSize(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles BrowseButton.Click
         Dim i As Long
         ' The returned value is not used.
-        i = ConfigReader.OpenWithShell(Session.LastUrl, Session.LastUrl, String.Empty)
+        i = AppDataPaths.OpenWithShell(NativeNetwork.LastUrl, NativeNetwork.LastUrl, String.Empty)
     End Sub
 
     Private Sub ShowOptionsPanel(ByVal sender As System.Object, _
-                                 ByVal e As System.EventArgs)
+                                 ByVal e As System.EventArgs) Handles ClearButton.Click
         MainApp.aus().avh().Show()
 
     End Sub

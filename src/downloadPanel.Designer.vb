@@ -701,4 +701,55 @@ Partial Class downloadPanel
 
     End Sub
 
+    Friend WithEvents MainPanel As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents ButtonLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents FooterLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents PreviewPicture As System.Windows.Forms.PictureBox
+    Friend WithEvents HeaderLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents QualityLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents QualityLabel As System.Windows.Forms.Label
+    Friend WithEvents QualityCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents ClearButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SettingsLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents UrlLabel As System.Windows.Forms.Label
+    Friend WithEvents LocationTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SelectFolderButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents BrowseButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents DownloadTree As DevExpress.XtraTreeList.TreeList
+    Friend WithEvents NameColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents InfoColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents ProgressColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents StatusColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents ProgressEditor As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
+    Friend WithEvents IdleEditor As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
+    Friend WithEvents EtaEditor As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
+    Friend WithEvents IconList As System.Windows.Forms.ImageList
+    Friend WithEvents FilterLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents StartButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents ItemContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents OpenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FirstSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DeleteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecondSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RenameMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ThirdSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PropertiesMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents HintToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ToolTipTimer As System.Windows.Forms.Timer
+    Friend WithEvents ServiceIconList As System.Windows.Forms.ImageList
+    Friend WithEvents AnimationTimer As System.Windows.Forms.Timer
+    Friend WithEvents SaveDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents UrlLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents AutoStartCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents NoteLabel As System.Windows.Forms.Label
+    Friend WithEvents PreviewLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents SubscribeCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents SizeLabel As System.Windows.Forms.Label
+    ' The format list's icons, filled by InitializeLanguageList.
+    Friend EventIcons As New System.Windows.Forms.ImageList
+
 End Class

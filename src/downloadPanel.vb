@@ -7,7 +7,6 @@ Partial Public Class downloadPanel
     Friend WithEvents mainLayoutPanel As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents urlLayoutPanel As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents urlTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents urlLabel As System.Windows.Forms.Label
     Friend WithEvents folderBrowser As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents clipboardTimer As System.Windows.Forms.Timer
     Friend WithEvents imageList As System.Windows.Forms.ImageList
@@ -23,10 +22,7 @@ Partial Public Class downloadPanel
     Friend WithEvents showFfmpegLogMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuSeparatorThree As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents informationMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents downloadTree As DevExpress.XtraTreeList.TreeList
     Friend WithEvents fileNameColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents statusColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents progressColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents remainingColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents convertProgressBar As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
     Friend WithEvents downloadProgressBar As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
@@ -53,7 +49,6 @@ Partial Public Class downloadPanel
     Friend WithEvents stopButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents pauseButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents removeButton As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents startButton As DevExpress.XtraEditors.SimpleButton
 
 #Region "Declarations"
     ''' <summary>

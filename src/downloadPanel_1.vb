@@ -105,10 +105,10 @@ Partial Public Class downloadPanel
             setMainLanguage()
             NativeNetwork.LoadState()
             ' Read after LoadState, which restores the last address into LastUrl.
-            TextURL.Text = NativeNetwork.LastUrl
-            myDownloader = New videoDownloaderLib.linkClass()
+            LocationTextBox.Text = NativeNetwork.LastUrl
+            downloaderLink = New videoDownloaderLib.linkClass()
             myDownloader.setLicenceKey(0, 0, 0, 0)
-            myDownloaderAsync = New videoDownloaderLib.linkClass()
+            asyncDownloaderLink = New videoDownloaderLib.linkClass()
             myDownloaderAsync.setLicenceKey(0, 0, 0, 0)
             ' ReDim with an upper bound of 0 leaves one element at index 0, not an empty array.
             ' Any previous contents are dropped.
@@ -135,10 +135,10 @@ Partial Public Class downloadPanel
             LoadSettings()
             InitializeLanguageList()
             ' Processes pending paints before the handle is passed to the video library.
-            PictureBox1.Update()
+            PreviewPicture.Update()
             AppGlobals.CurrentVideo = New VideoShowerLib.videoClass()
             ' initSDL takes the window handle as an Integer, so the IntPtr is narrowed with CInt.
-            AppGlobals.CurrentVideo.initSDL(CInt(PictureBox1.Handle))
+            AppGlobals.CurrentVideo.initSDL(CInt(PreviewPicture.Handle))
             AppGlobals.CurrentVideo.blankScreen()
         Catch ex As Exception
             MsgBox(ex.Message.ToString(), MsgBoxStyle.OkOnly, Nothing)

@@ -1,0 +1,196 @@
+''' <summary>
+''' The names the other parts of the panel use for the controls that InitializeComponent creates,
+''' and the delegates they marshal calls with.
+''' </summary>
+Partial Public NotInheritable Class DashboardControl
+    Inherits System.Windows.Forms.UserControl
+
+    Private Delegate Sub AddResultNodeHandler(ByVal url As String, ByVal title As String, ByVal description As String, ByVal thumbnailUrl As String, ByVal author As String, ByVal published As String, ByVal duration As String, ByVal site As String, ByVal videoId As String)
+    Private Delegate Sub SetPageStatusHandler(ByVal text As String)
+    Private Delegate Sub BoolStringCallback(ByVal enabled As Boolean, ByVal status As String)
+    Private Delegate Sub SetTextDelegate(ByVal text As String)
+
+    Private Function SearchBox() As TextBox
+        Return _textSearch
+    End Function
+
+    Private Function GetSearchBox() As TextBox
+        Return _textSearch
+    End Function
+
+    Private Function SearchButton() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonFirst
+    End Function
+
+    Private Function LimitSpin() As DevExpress.XtraEditors.SpinEdit
+        Return _spinMaxResults
+    End Function
+
+    Private Function GetLimitSpin() As DevExpress.XtraEditors.SpinEdit
+        Return _spinMaxResults
+    End Function
+
+    Private Function SortCombo() As ComboBox
+        Return _comboSort
+    End Function
+
+    Private Function GetSortCombo() As ComboBox
+        Return _comboSort
+    End Function
+
+    Private Function ViewCombo() As ComboBox
+        Return _comboViewMode
+    End Function
+
+    Private Function GetViewCombo() As ComboBox
+        Return _comboViewMode
+    End Function
+
+    Private Function GroupCombo() As PresentationControls.CheckBoxComboBox
+        Return _comboSources
+    End Function
+
+    Private Function GetGroupCombo() As PresentationControls.CheckBoxComboBox
+        Return _comboSources
+    End Function
+
+    Private Function NavigationTree() As DevExpress.XtraTreeList.TreeList
+        Return _treeVideos
+    End Function
+
+    Private Function GetNavigationTree() As DevExpress.XtraTreeList.TreeList
+        Return _treeVideos
+    End Function
+
+    Private Function MenuButton() As DevExpress.XtraEditors.DropDownButton
+        Return _buttonView
+    End Function
+
+    Private Function GetSizeBox() As DevExpress.XtraEditors.DropDownButton
+        Return _buttonView
+    End Function
+
+    Private Function LogoPictureBox() As PictureBox
+        Return _pictureBoxPreview
+    End Function
+
+    Private Function GetLogoPictureBox() As PictureBox
+        Return _pictureBoxPreview
+    End Function
+
+    Private Function FilterLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailTitle
+    End Function
+
+    Private Function GetFilterLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailTitle
+    End Function
+
+    Private Function CountLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailDescription
+    End Function
+
+    Private Function GetCountLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailDescription
+    End Function
+
+    Private Function ErrorLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailDuration
+    End Function
+
+    Private Function GetErrorLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailDuration
+    End Function
+
+    Private Function SummaryLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailView
+    End Function
+
+    Private Function GetSummaryLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailView
+    End Function
+
+    Private Function DurationCaptionLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDurationText
+    End Function
+
+    Private Function GetSizeLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDurationText
+    End Function
+
+    Private Function HintLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelViewsText
+    End Function
+
+    Private Function GetHintLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelViewsText
+    End Function
+
+    Private Function OpenPageLabel() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonPage
+    End Function
+
+    Private Function GetDateLabel() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonPage
+    End Function
+
+    Private Function CloseButton() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonFive
+    End Function
+
+    Private Function GetCloseButton() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonFive
+    End Function
+
+    Private Function MessageLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelStatus
+    End Function
+
+    Private Function KeywordsCaptionLabel() As Label
+        Return _labelSearch
+    End Function
+
+    Private Function SortCaptionLabel() As Label
+        Return _labelSearchHint
+    End Function
+
+    Private Function LimitCaptionLabel() As Label
+        Return _labelSourceHint
+    End Function
+
+    Private Function TitleLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelSourceFilter
+    End Function
+
+    Private Function GetDetailSplitter() As DevExpress.XtraEditors.SplitContainerControl
+        Return _splitDetails
+    End Function
+
+    Private Function GetMainSplitter() As DevExpress.XtraEditors.SplitContainerControl
+        Return _splitMain
+    End Function
+
+    Private Function GetRefreshTimer() As Timer
+        Return _timerAnimate
+    End Function
+
+    Private Function GetToolbarLayout() As TableLayoutPanel
+        Return _layoutToolbar
+    End Function
+
+    Private Function GetFooterLayout() As TableLayoutPanel
+        Return _layoutPlayerBar
+    End Function
+
+    Private Function GetDownloader() As videoDownloaderLib.link
+        Return _downloader
+    End Function
+
+    ''' <summary>
+    ''' The link the downloader found for the result being played goes to the player.
+    ''' </summary>
+    Private Sub OnLinkResolved(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal link As String) Handles _downloader.linkResolved
+        If status = 1 Then SetStatusText(link)
+    End Sub
+
+End Class

@@ -1,0 +1,74 @@
+Imports DevExpress.XtraTreeList.Nodes
+
+Partial Public Class downloadPanel
+    Inherits System.Windows.Forms.UserControl
+
+    ''' <summary>
+    ''' The main window's status item that RefreshTimerTick writes the item counts into.
+    ''' </summary>
+    Friend StatusItem As DevExpress.XtraBars.BarStaticItem
+
+    Private Function updateInfo() As Form
+        Return FindForm()
+    End Function
+
+    Public Function GetDownloadList() As DevExpress.XtraTreeList.TreeList
+        Return DownloadTree
+    End Function
+
+    Private Sub ModifyListItemSimple(ByVal uid As String, ByVal imageIndex As Integer, ByVal text2 As String, ByVal text3 As String, ByVal valProgress As Long, ByVal colorPb As Color, ByVal remaing As String)
+        modifyListItem(uid, imageIndex, text2, text3, valProgress, colorPb, remaing)
+    End Sub
+
+#Region "Item menu"
+
+    Private Sub HandleRemoveClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveSelectedItems()
+    End Sub
+
+    Private Sub HandleCancelClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        RefreshSelectedItems()
+    End Sub
+
+    Private Sub HandleResolveClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        MarkRetryItems()
+    End Sub
+
+    Private Sub HandleFormatClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowItemText()
+    End Sub
+
+    Private Sub HandleBlankScreenClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If AppGlobals.CurrentVideo IsNot Nothing Then AppGlobals.CurrentVideo.blankScreen()
+    End Sub
+
+    Private Sub HandleDownloadClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowItemDetails()
+    End Sub
+
+    Private Sub HandleBrowseClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        CalculateFolderSize(sender, e)
+    End Sub
+
+#End Region
+
+End Class
+
+Partial Public Class downloadPanel
+
+    ''' <summary>
+    ''' One menu entry per language file in the language folder, named as the language setting
+    ''' stores it.
+    ''' </summary>
+    Friend Function LanguageMenuItems() As ToolStripItem()
+        Dim items As New List(Of ToolStripItem)
+        If IO.Directory.Exists(Localization.LanguageFolder) Then
+            For Each file As String In IO.Directory.GetFiles(Localization.LanguageFolder, "*" & StringTable.GetString(2053696574))
+                Dim name As String = IO.Path.GetFileName(file)
+                items.Add(New ToolStripMenuItem(name.Substring(0, name.Length - StringTable.GetString(2053696574).Length), Nothing, AddressOf OnLanguageItemClick))
+            Next
+        End If
+        Return items.ToArray()
+    End Function
+
+End Class
