@@ -11,11 +11,11 @@ Namespace DevExpress.XtraBars.Ribbon
 
     Public Class GalleryItem
         Private _image As Image
-        Private _caption As String = ""
-        Private _description As String = ""
         Private _checked As Boolean
         Friend Group As GalleryItemGroup
 
+        Public Property Caption As String = ""
+        Public Property Description As String = ""
         Public Property Tag As Object
         Public Property Hint As String = ""
 
@@ -24,8 +24,8 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Public Sub New(image As Image, caption As String, description As String)
             _image = image
-            _caption = caption
-            _description = description
+            Me.Caption = caption
+            Me.Description = description
         End Sub
 
         Public Property Image As Image
@@ -38,25 +38,6 @@ Namespace DevExpress.XtraBars.Ribbon
             End Set
         End Property
 
-        Public Property Caption As String
-            Get
-                Return _caption
-            End Get
-            Set(value As String)
-                _caption = value
-                Changed()
-            End Set
-        End Property
-
-        Public Property Description As String
-            Get
-                Return _description
-            End Get
-            Set(value As String)
-                _description = value
-                Changed()
-            End Set
-        End Property
 
         Public Property Checked As Boolean
             Get

@@ -32,43 +32,16 @@ Namespace DevExpress.Utils
     Public Class AppearanceOptions
         Public Property UseBackColor As Boolean
         Public Property UseForeColor As Boolean
-        Public Property UseFont As Boolean
         Public Property UseTextOptions As Boolean
     End Class
 
     Public Class TextOptions
-        Private ReadOnly _owner As AppearanceObject
-        Private _h As HorzAlignment
-        Private _v As VertAlignment
-
-        Friend Sub New(owner As AppearanceObject)
-            _owner = owner
-        End Sub
-
         Public Property HAlignment As HorzAlignment
-            Get
-                Return _h
-            End Get
-            Set(value As HorzAlignment)
-                _h = value
-                _owner.Changed()
-            End Set
-        End Property
-
         Public Property VAlignment As VertAlignment
-            Get
-                Return _v
-            End Get
-            Set(value As VertAlignment)
-                _v = value
-                _owner.Changed()
-            End Set
-        End Property
-
         Public Property WordWrap As WordWrap
     End Class
 
-    ' Colours and font set here are copied onto the owner control, if there is one.
+    ' Colours and font set here are copied onto the owning control, if any; text options are read when cells are drawn.
     Public Class AppearanceObject
         Private ReadOnly _control As Control
         Private _back As Color
@@ -76,7 +49,7 @@ Namespace DevExpress.Utils
         Private _font As Font
 
         Public ReadOnly Property Options As New AppearanceOptions
-        Public ReadOnly Property TextOptions As TextOptions
+        Public ReadOnly Property TextOptions As New TextOptions
 
         Public Sub New()
             Me.New(Nothing)
@@ -84,7 +57,6 @@ Namespace DevExpress.Utils
 
         Friend Sub New(control As Control)
             _control = control
-            TextOptions = New TextOptions(Me)
         End Sub
 
         Public Property BackColor As Color
@@ -115,28 +87,15 @@ Namespace DevExpress.Utils
             End Get
             Set(value As Font)
                 _font = value
-                Options.UseFont = True
                 Changed()
             End Set
         End Property
 
-        Friend Sub Changed()
+        Private Sub Changed()
             If _control Is Nothing Then Return
             If _font IsNot Nothing Then _control.Font = _font
             If Not _fore.IsEmpty Then _control.ForeColor = _fore
             If Not _back.IsEmpty Then _control.BackColor = _back
-            If TextOptions.HAlignment = HorzAlignment.Default AndAlso TextOptions.VAlignment = VertAlignment.Default Then Return
-            Dim isButton As Boolean = TypeOf _control Is ButtonBase
-            Dim h As Integer = Array.IndexOf({HorzAlignment.Near, HorzAlignment.Center, HorzAlignment.Far}, TextOptions.HAlignment)
-            Dim v As Integer = Array.IndexOf({VertAlignment.Top, VertAlignment.Center, VertAlignment.Bottom}, TextOptions.VAlignment)
-            If h < 0 Then h = If(isButton, 1, 0)
-            If v < 0 Then v = If(isButton, 1, 0)
-            Dim align As ContentAlignment = CType((1 << h) << (4 * v), ContentAlignment)
-            If isButton Then
-                DirectCast(_control, ButtonBase).TextAlign = align
-            ElseIf TypeOf _control Is Label Then
-                DirectCast(_control, Label).TextAlign = align
-            End If
         End Sub
 
         Friend Function GetStringFormat() As StringFormat
@@ -185,16 +144,12 @@ Namespace DevExpress.LookAndFeel
 
     Public Enum LookAndFeelStyle
         Flat
-        UltraFlat
-        Style3D
-        Office2003
         Skin
     End Enum
 
     Public Class UserLookAndFeel
         Public Property Style As LookAndFeelStyle = LookAndFeelStyle.Skin
         Public Property UseDefaultLookAndFeel As Boolean = True
-        Public Property SkinName As String = ""
     End Class
 
 End Namespace

@@ -11,7 +11,6 @@ Namespace DevExpress.Utils.Menu
         Public Property Image As Image
         Public Property BeginGroup As Boolean
         Public Property Enabled As Boolean = True
-        Public Property Visible As Boolean = True
 
         Public Sub New()
         End Sub
@@ -43,11 +42,6 @@ Namespace DevExpress.Utils.Menu
         Public Property Checked As Boolean
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(caption As String, checked As Boolean)
-            MyBase.New(caption)
-            Me.Checked = checked
         End Sub
 
         Public Sub New(caption As String, checked As Boolean, image As Image, click As EventHandler)
@@ -92,7 +86,6 @@ Namespace DevExpress.Utils.Menu
             If _strip Is Nothing Then _strip = New ContextMenuStrip()
             _strip.Items.Clear()
             For Each item As DXMenuItem In Items
-                If Not item.Visible Then Continue For
                 If item.BeginGroup AndAlso _strip.Items.Count > 0 Then _strip.Items.Add(New ToolStripSeparator())
                 _strip.Items.Add(item.CreateMenuItem())
             Next

@@ -171,11 +171,6 @@ Namespace DevExpress.XtraBars
             Next
             _strip.Show(screenPoint)
         End Sub
-
-        Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing AndAlso _strip IsNot Nothing Then _strip.Dispose()
-            MyBase.Dispose(disposing)
-        End Sub
     End Class
 
 End Namespace

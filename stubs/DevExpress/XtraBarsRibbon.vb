@@ -6,61 +6,38 @@ Namespace DevExpress.XtraBars.Ribbon
 
     Public Enum RibbonControlStyle
         [Default]
-        Office2007
         Office2010
-        Office2013
     End Enum
 
     Public Enum RibbonControlColorScheme
         [Default]
         Blue
         Yellow
-        Green
-        Orange
-        Purple
     End Enum
 
     Public Enum ShowPageHeadersMode
         [Default]
-        Show
         Hide
-        ShowOnMultiplePages
     End Enum
 
     Public Enum RibbonQuickAccessToolbarLocation
         [Default]
         Above
-        Below
-        Hidden
     End Enum
 
     Public Class RibbonQuickAccessToolbar
         Public Property ShowCustomizeItem As Boolean = True
-        Public ReadOnly Property ItemLinks As New NotifyCollection(Of BarItem)
     End Class
 
     Public Class RibbonForm
         Inherits Form
 
-        Private _ribbon As RibbonControl
-
         Public Property AllowFormGlass As DefaultBoolean
-        Public Property StatusBar As RibbonStatusBar
-
         Public Property Ribbon As RibbonControl
-            Get
-                Return _ribbon
-            End Get
-            Set(value As RibbonControl)
-                _ribbon = value
-                If value IsNot Nothing Then value.ApplyCaption()
-            End Set
-        End Property
+        Public Property StatusBar As RibbonStatusBar
     End Class
 
     Public Class RibbonPage
-        Private _visible As Boolean = True
-
         Public Property Text As String = ""
         Public Property Name As String = ""
         Public ReadOnly Property Groups As New NotifyCollection(Of RibbonPageGroup)
@@ -75,16 +52,6 @@ Namespace DevExpress.XtraBars.Ribbon
             Me.New()
             Me.Text = text
         End Sub
-
-        Public Property Visible As Boolean
-            Get
-                Return _visible
-            End Get
-            Set(value As Boolean)
-                _visible = value
-                Changed()
-            End Set
-        End Property
 
         Friend Sub Changed()
             If Ribbon IsNot Nothing Then Ribbon.Rebuild()
@@ -124,7 +91,7 @@ Namespace DevExpress.XtraBars.Ribbon
         End Sub
     End Class
 
-    ' Docked at the top; shows the first visible page's visible groups side by side, each as its
+    ' Docked at the top; shows the first page's visible groups side by side, each as its
     ' item buttons over the group caption. With nothing to show it paints ApplicationCaption.
     Public Class RibbonControl
         Inherits Control
@@ -149,7 +116,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property ShowPageHeadersMode As ShowPageHeadersMode
         Public Property ShowToolbarCustomizeItem As Boolean = True
         Public Property ToolbarLocation As RibbonQuickAccessToolbarLocation
-        Public Property StatusBar As RibbonStatusBar
 
         Public Sub New()
             Pages.OnAdd = Sub(p) p.Ribbon = Me
@@ -171,7 +137,7 @@ Namespace DevExpress.XtraBars.Ribbon
             End Set
         End Property
 
-        Friend Sub ApplyCaption()
+        Private Sub ApplyCaption()
             Dim f As Form = FindForm()
             If f IsNot Nothing AndAlso _caption <> "" Then f.Text = _caption
         End Sub
@@ -197,7 +163,7 @@ Namespace DevExpress.XtraBars.Ribbon
                 c.Dispose()
             Next
             _groups.Clear()
-            Dim page As RibbonPage = Pages.FirstOrDefault(Function(p) p.Visible)
+            Dim page As RibbonPage = Pages.FirstOrDefault()
             If page IsNot Nothing Then
                 For Each g As RibbonPageGroup In page.Groups.Where(Function(x) x.Visible)
                     Dim views As New List(Of Control)

@@ -17,12 +17,6 @@ Namespace DevExpress.XtraEditors.Controls
     Public Enum BorderStyles
         [Default]
         NoBorder
-        Simple
-        Flat
-        HotFlat
-        UltraFlat
-        Style3D
-        Office2003
     End Enum
 
 End Namespace
@@ -61,43 +55,6 @@ Namespace DevExpress.XtraEditors.Repository
             End Get
             Set(value As Char)
                 _edit.PasswordChar = value
-            End Set
-        End Property
-    End Class
-
-    Public Class RepositoryItemSpinEdit
-        Inherits RepositoryItem
-
-        Private ReadOnly _edit As NumericUpDown
-
-        Friend Sub New(edit As NumericUpDown)
-            _edit = edit
-        End Sub
-
-        Public Property MinValue As Decimal
-            Get
-                Return _edit.Minimum
-            End Get
-            Set(value As Decimal)
-                _edit.Minimum = value
-            End Set
-        End Property
-
-        Public Property MaxValue As Decimal
-            Get
-                Return _edit.Maximum
-            End Get
-            Set(value As Decimal)
-                _edit.Maximum = value
-            End Set
-        End Property
-
-        Public Property IsFloatValue As Boolean
-            Get
-                Return _edit.DecimalPlaces > 0
-            End Get
-            Set(value As Boolean)
-                _edit.DecimalPlaces = If(value, 2, 0)
             End Set
         End Property
     End Class
@@ -180,26 +137,15 @@ Namespace DevExpress.XtraEditors
         Public Sub New()
             Properties = New RepositoryItemTextEdit(Me)
         End Sub
-
-        Public Property EditValue As Object
-            Get
-                Return Text
-            End Get
-            Set(value As Object)
-                Text = If(value Is Nothing, "", value.ToString())
-            End Set
-        End Property
     End Class
 
     ' A numeric up-down whose Text accepts numbers written as text.
     Public Class SpinEdit
         Inherits NumericUpDown
 
-        Public ReadOnly Property Properties As RepositoryItemSpinEdit
-        Public Property MenuManager As Object
+        Public ReadOnly Property Properties As New RepositoryItem
 
         Public Sub New()
-            Properties = New RepositoryItemSpinEdit(Me)
             Minimum = Integer.MinValue
             Maximum = Integer.MaxValue
         End Sub
@@ -262,6 +208,12 @@ Namespace DevExpress.XtraEditors
         Private _position As Integer = -1
         Private _applying As Boolean
 
+        Public Sub New()
+            AddHandler SplitterMoved, Sub(s, e)
+                                          If Not _applying Then _position = SplitterDistance
+                                      End Sub
+        End Sub
+
         Public Property Horizontal As Boolean
             Get
                 Return Orientation = Orientation.Vertical
@@ -293,12 +245,6 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub OnSizeChanged(e As EventArgs)
             MyBase.OnSizeChanged(e)
             ApplyPosition()
-        End Sub
-
-        Public Sub New()
-            AddHandler SplitterMoved, Sub(s, e)
-                                          If Not _applying Then _position = SplitterDistance
-                                      End Sub
         End Sub
     End Class
 

@@ -12,16 +12,11 @@ Namespace DevExpress.XtraTreeList
     Public Enum ShowButtonModeEnum
         [Default]
         ShowAlways
-        ShowForFocusedRow
-        ShowOnlyInEditor
     End Enum
 
     Public Enum LineStyle
         None
         Percent50
-        Dark
-        Light
-        Solid
     End Enum
 
     Public Class FocusedNodeChangedEventArgs
@@ -93,8 +88,6 @@ Namespace DevExpress.XtraTreeList
 
     ' Selected nodes in the order they were selected; an index past the end gives Nothing.
     Public Class TreeListMultiSelection
-        Implements IEnumerable(Of TreeListNode)
-
         Friend ReadOnly List As New List(Of TreeListNode)
 
         Public ReadOnly Property Count As Integer
@@ -108,14 +101,6 @@ Namespace DevExpress.XtraTreeList
                 Return If(index >= 0 AndAlso index < List.Count, List(index), Nothing)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of TreeListNode) Implements IEnumerable(Of TreeListNode).GetEnumerator
-            Return List.ToList().GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class TreeList
@@ -142,13 +127,11 @@ Namespace DevExpress.XtraTreeList
         Public Property FixedLineWidth As Integer = 2
         Public Property ShowButtonMode As ShowButtonModeEnum
         Public Property TreeLineStyle As LineStyle
-
-        Private _selectImages As ImageList
-        Private _stateImages As ImageList
+        Public Property SelectImageList As ImageList
+        Public Property StateImageList As ImageList
 
         Public Sub New()
             Nodes = New TreeListNodes(Me, Nothing)
-            Columns.OnAdd = Sub(c) c.TreeList = Me
             Columns.OnChange = AddressOf Changed
             SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
             BackColor = SystemColors.Window
@@ -160,26 +143,6 @@ Namespace DevExpress.XtraTreeList
                                              End Sub
             Controls.Add(_scroll)
         End Sub
-
-        Public Property SelectImageList As ImageList
-            Get
-                Return _selectImages
-            End Get
-            Set(value As ImageList)
-                _selectImages = value
-                Changed()
-            End Set
-        End Property
-
-        Public Property StateImageList As ImageList
-            Get
-                Return _stateImages
-            End Get
-            Set(value As ImageList)
-                _stateImages = value
-                Changed()
-            End Set
-        End Property
 
         Public Property FocusedNode As TreeListNode
             Get
@@ -303,8 +266,8 @@ Namespace DevExpress.XtraTreeList
         Private ReadOnly Property RowHeight As Integer
             Get
                 Dim h As Integer = Font.Height + 5
-                If _selectImages IsNot Nothing Then h = Math.Max(h, _selectImages.ImageSize.Height + 2)
-                If _stateImages IsNot Nothing Then h = Math.Max(h, _stateImages.ImageSize.Height + 2)
+                If SelectImageList IsNot Nothing Then h = Math.Max(h, SelectImageList.ImageSize.Height + 2)
+                If StateImageList IsNot Nothing Then h = Math.Max(h, StateImageList.ImageSize.Height + 2)
                 Return Math.Max(h, 18)
             End Get
         End Property
@@ -374,8 +337,8 @@ Namespace DevExpress.XtraTreeList
                         ControlPaint.DrawCheckBox(g, CheckBoxBounds(node, y), If(node.Checked, ButtonState.Checked, ButtonState.Normal) Or ButtonState.Flat)
                         left += 17
                     End If
-                    left = DrawImage(g, _stateImages, node.StateImageIndex, left, y)
-                    left = DrawImage(g, _selectImages, If(node Is _focused, node.SelectImageIndex, node.ImageIndex), left, y)
+                    left = DrawImage(g, StateImageList, node.StateImageIndex, left, y)
+                    left = DrawImage(g, SelectImageList, If(node Is _focused, node.SelectImageIndex, node.ImageIndex), left, y)
                     r = New Rectangle(left, y, Math.Max(0, r.Right - left), RowHeight)
                 End If
                 Dim args As New GetCustomNodeCellEditEventArgs(col, node, col.ColumnEdit)
@@ -489,71 +452,17 @@ End Namespace
 Namespace DevExpress.XtraTreeList.Columns
 
     Public Class TreeListColumn
-        Private _caption As String = ""
-        Private _visible As Boolean
-        Private _visibleIndex As Integer = -1
-        Private _width As Integer = 75
-
-        Public Property TreeList As TreeList
+        Public Property Caption As String = ""
         Public Property FieldName As String = ""
         Public Property Name As String = ""
+        Public Property Visible As Boolean
+        Public Property VisibleIndex As Integer = -1
+        Public Property Width As Integer = 75
         Public Property MinWidth As Integer = 20
         Public Property ImageIndex As Integer = -1
         Public Property ImageAlignment As StringAlignment
         Public Property ColumnEdit As RepositoryItem
         Public ReadOnly Property AppearanceCell As New AppearanceObject
-
-        Public Property Caption As String
-            Get
-                Return _caption
-            End Get
-            Set(value As String)
-                _caption = value
-                Changed()
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return _visible
-            End Get
-            Set(value As Boolean)
-                _visible = value
-                Changed()
-            End Set
-        End Property
-
-        ' A non-negative index shows the column at that place; a negative one hides it.
-        Public Property VisibleIndex As Integer
-            Get
-                Return _visibleIndex
-            End Get
-            Set(value As Integer)
-                _visibleIndex = value
-                _visible = value >= 0
-                Changed()
-            End Set
-        End Property
-
-        Public Property Width As Integer
-            Get
-                Return _width
-            End Get
-            Set(value As Integer)
-                _width = value
-                Changed()
-            End Set
-        End Property
-
-        Public ReadOnly Property AbsoluteIndex As Integer
-            Get
-                Return If(TreeList Is Nothing, -1, TreeList.Columns.IndexOf(Me))
-            End Get
-        End Property
-
-        Private Sub Changed()
-            If TreeList IsNot Nothing Then TreeList.Changed()
-        End Sub
     End Class
 
 End Namespace
@@ -591,15 +500,15 @@ Namespace DevExpress.XtraTreeList.Nodes
     Public Class TreeListNode
         Private _values As Object()
         Private _checked As Boolean
-        Private _imageIndex As Integer = -1
-        Private _selectImageIndex As Integer = -1
-        Private _stateImageIndex As Integer = -1
 
         Public ReadOnly Property TreeList As TreeList
         Public ReadOnly Property ParentNode As TreeListNode
         Public ReadOnly Property Nodes As TreeListNodes
         Friend ReadOnly Owner As TreeListNodes
         Public Property Tag As Object
+        Public Property ImageIndex As Integer = -1
+        Public Property SelectImageIndex As Integer = -1
+        Public Property StateImageIndex As Integer = -1
 
         Friend Sub New(tree As TreeList, owner As TreeListNodes, parentNode As TreeListNode, values As Object())
             TreeList = tree
@@ -662,36 +571,6 @@ Namespace DevExpress.XtraTreeList.Nodes
                 ElseIf Not value Then
                     list.Remove(Me)
                 End If
-                TreeList.Changed()
-            End Set
-        End Property
-
-        Public Property ImageIndex As Integer
-            Get
-                Return _imageIndex
-            End Get
-            Set(value As Integer)
-                _imageIndex = value
-                TreeList.Changed()
-            End Set
-        End Property
-
-        Public Property SelectImageIndex As Integer
-            Get
-                Return _selectImageIndex
-            End Get
-            Set(value As Integer)
-                _selectImageIndex = value
-                TreeList.Changed()
-            End Set
-        End Property
-
-        Public Property StateImageIndex As Integer
-            Get
-                Return _stateImageIndex
-            End Get
-            Set(value As Integer)
-                _stateImageIndex = value
                 TreeList.Changed()
             End Set
         End Property
