@@ -101,11 +101,11 @@ Partial Public Class DownloadItem
     End Sub
 
     ''' <summary>
-    ''' Converts the downloaded file to the chosen format. With no conversion chosen the file is
-    ''' done as it is.
+    ''' Converts the downloaded file to the chosen format. With no conversion chosen, or no format
+    ''' applied yet, the file is done as it is.
     ''' </summary>
     Public Sub StartConversion()
-        If AppGlobals.SavePath = StringTable.GetString(2053699138) Then
+        If AppGlobals.SavePath = StringTable.GetString(2053699138) OrElse AppGlobals.ProxyAddress = String.Empty Then
             Priority = 2
             Return
         End If

@@ -80,7 +80,7 @@ Partial Class downloadPanel
         Me.MainPanel.ColumnCount = 1
         Me.MainPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.MainPanel.Controls.Add(Me.ButtonLayout, 0, 2)
-        Me.MainPanel.Controls.Add(Me.DownloadTree, 0, 0)
+        Me.MainPanel.Controls.Add(Me.DownloadTree, 0, 1)
         Me.MainPanel.Controls.Add(Me.FilterLayout, 0, 0)
         Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainPanel.Location = New System.Drawing.Point(0, 0)

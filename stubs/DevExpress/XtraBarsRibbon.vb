@@ -183,7 +183,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             If _groups.Count = 0 Then Return
-            Dim shown = Function(v As Control) DirectCast(v.Tag, BarItem).Visible
+            Dim shown = Function(v As Control) TypeOf v.Tag Is BarItem AndAlso DirectCast(v.Tag, BarItem).Visible
             Dim itemHeight As Integer = 24
             For Each g In _groups
                 For Each v As Control In g.Value.Where(shown)
@@ -251,7 +251,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim left As Integer = 4, right As Integer = ClientSize.Width - 4
-            Dim views As List(Of Control) = Controls.Cast(Of Control)().Where(Function(v) DirectCast(v.Tag, BarItem).Visible).ToList()
+            Dim views As List(Of Control) = Controls.Cast(Of Control)().Where(Function(v) TypeOf v.Tag Is BarItem AndAlso DirectCast(v.Tag, BarItem).Visible).ToList()
             For Each v As Control In views.Where(Function(c) DirectCast(c.Tag, BarItem).Alignment <> BarItemLinkAlignment.Right)
                 Dim s As Size = DirectCast(v.Tag, BarItem).ViewSize(v)
                 v.SetBounds(left, (ClientSize.Height - s.Height) \ 2, s.Width, s.Height)
