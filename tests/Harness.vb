@@ -27,6 +27,8 @@ Public Module Harness
     Sub New()
         Directory.CreateDirectory(Site)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
+        Directory.CreateDirectory(Path.Combine(Root, "downloads"))
+        alvono.AppDataPaths.ReadIniObject(alvono.StringTable.GetString(2053699093), alvono.StringTable.GetString(2053699168), Path.Combine(Root, "downloads"))
     End Sub
 
     ''' <summary>
@@ -38,7 +40,7 @@ Public Module Harness
             listener.Start()
             _port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
             listener.Stop()
-            Dim exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "server", "bin", "Debug", "net48", "stubserver.exe"))
+            Dim exe As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "..", "..", "..", "..", "stubs", "server", "bin", "Debug", "net48", "stubserver.exe"))
             _server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & _port & " """ & Site & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() _server.Kill()
             Dim up As Boolean = False
