@@ -21,7 +21,22 @@ Public Class DownloadTests
         Return bytes
     End Function
 
-    Private Shared Sub Paste(ByVal url As String)
+    ''' <summary>
+    ''' Cancels everything, as the main window's cancel-all button does, and waits for the rows to go.
+    ''' </summary>
+    Friend Shared Sub ClearRows()
+        Ui(Sub() Panel.cancelEvrything())
+        Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0))
+        SyncLock Harness.Messages
+            Harness.Messages.Clear()
+        End SyncLock
+    End Sub
+
+    Friend Shared Function Rows() As Integer
+        Return Ui(Function() Panel.DownloadTree.Nodes.Count)
+    End Function
+
+    Friend Shared Sub Paste(ByVal url As String)
         Ui(Sub()
                Harness.Main().changeGroup(MainForm.DownloadGroup)
                Panel.InputTextBox.Text = url
@@ -43,6 +58,77 @@ Public Class DownloadTests
         Assert.Equal(first, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Cat video" & StringTable.GetString(2053698042))))
         Assert.Equal(second, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Dog video" & StringTable.GetString(2053698042))))
         Assert.Contains("2", Ui(Function() Panel.StatusItem.Caption))
+    End Sub
+
+    <Fact>
+    Public Sub PastedLinksAreCheckedBeforeTheyAreQueued()
+        ClearRows()
+        Paste(String.Empty)
+        Assert.True(Harness.Shown(Localization.PasteUrlInfo))
+        Dim page As String = ServePage("bird", "Bird video", RandomBytes(2000, 3))
+        Paste(page)
+        Assert.True(WaitUntil(Function() Rows() = 1))
+        Paste(page)
+        Assert.True(Harness.Shown(Localization.UrlAlreadyProcessedInfo))
+        Paste(ServePage("empty", "No video here", Nothing))
+        Assert.True(WaitUntil(Function() Harness.Shown(Localization.LinkErrorText)))
+        For i As Integer = 1 To 4
+            Paste(ServePage("more" & i, "More " & i, RandomBytes(2000, i)))
+            Dim expected As Integer = i + 1
+            Assert.True(WaitUntil(Function() Rows() = expected))
+        Next
+        Paste(ServePage("sixth", "Sixth", RandomBytes(2000, 6)))
+        Assert.True(Harness.Shown(Localization.DownloadLimitInfo))
+        Assert.Equal(5, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub RowsAreRemovedAndCancelled()
+        ClearRows()
+        Paste(ServePage("fish", "Fish video", RandomBytes(2000, 7)))
+        Ui(Sub() Panel.downloadURLAsync("Frog video", ServePage("frog", "Frog video", RandomBytes(2000, 8)), True))
+        Assert.True(WaitUntil(Function() Rows() = 2))
+        SelectRow("Frog video")
+        Ui(Sub() CallMenu("HandleCancelClick"))
+        Assert.True(WaitUntil(Function() RowText("Frog video") = Localization.CancelledText), RowText("Frog video"))
+        SelectRow("Fish video")
+        Ui(Sub() CallMenu("HandleRemoveClick"))
+        Assert.True(WaitUntil(Function() Rows() = 1 AndAlso RowText("Fish video") = String.Empty))
+        ClearRows()
+    End Sub
+
+    <Fact>
+    Public Sub TheMultiLinkDialogQueuesEachLink()
+        ClearRows()
+        Dim pages As String() = {ServePage("ant", "Ant", RandomBytes(2000, 9)), ServePage("bee", "Bee", RandomBytes(2000, 10))}
+        Harness.DialogAction = Sub(dialog)
+                                   dialog.Controls.OfType(Of TextBox).Single().Text = String.Join(vbNewLine, pages)
+                                   dialog.Controls.OfType(Of Button).Single().PerformClick()
+                               End Sub
+        Ui(Sub() Panel.launchMultipleDownload())
+        Assert.True(WaitUntil(Function() RowText("Ant") = Localization.ConvertDoneText AndAlso RowText("Bee") = Localization.ConvertDoneText))
+    End Sub
+
+    <Fact>
+    Public Sub ExportAsksForRegistration()
+        Ui(Sub() CallMenu("ExportLinks"))
+        Assert.True(Ui(Function() AppShell.Forms.RegisterForm.Visible))
+        Ui(Sub() AppShell.Forms.RegisterForm.Close())
+    End Sub
+
+    Friend Shared Sub SelectRow(ByVal title As String)
+        Ui(Sub()
+               For i As Integer = 0 To Panel.DownloadTree.Nodes.Count - 1
+                   Panel.DownloadTree.Nodes(i).Selected = CStr(Panel.DownloadTree.Nodes(i)(0)) = title
+               Next
+           End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the handler of an entry of the download list's right-click menu.
+    ''' </summary>
+    Friend Shared Sub CallMenu(ByVal handler As String)
+        GetType(downloadPanel).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {New DevExpress.Utils.Menu.DXMenuItem(handler), EventArgs.Empty})
     End Sub
 
 End Class
