@@ -50,7 +50,7 @@ Module Localization
     Public OpenPageText As String = "Open page"
     Public OptionAll As String = "All"
     Public OptionNone As String = "None"
-    Public OutputMissingText As String = "Converted file missing"
+    Public OutputMissingText As String = "Conversion failed: no file was written"
     Public PasteUrlInfo As String = "Please paste the address of a video page first."
     Public PublishedText As String = "Published"
     Public RatingText As String = "Rating"

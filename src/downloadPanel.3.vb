@@ -238,7 +238,7 @@ L0:
                                             Dim myFile As New System.IO.FileInfo(NativeNetwork.DownloadItems(local1).Cookie)
                                             fiile = myFile.Length
                                         Else
-                                            fiile = 1024
+                                            fiile = 0
                                         End If
                                         If fiile < 1024 Then 'no file or something wrong with converting 
                                             NativeNetwork.DownloadItems(local1).Downloaded = 6

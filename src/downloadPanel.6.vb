@@ -166,7 +166,7 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityCombo.TextChanged
+    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityCombo.SelectedIndexChanged, QualityCombo.TextChanged
         ' NativeNetwork.IsUpdating stops the window from opening while an update is in progress. This
         ' branch returns before the setting is saved.
         If Not NativeNetwork.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then

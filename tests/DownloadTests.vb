@@ -27,9 +27,6 @@ Public Class DownloadTests
     Friend Shared Sub ClearRows()
         Ui(Sub() Panel.cancelEvrything())
         Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0))
-        SyncLock Harness.Messages
-            Harness.Messages.Clear()
-        End SyncLock
     End Sub
 
     Friend Shared Function Rows() As Integer
@@ -44,7 +41,7 @@ Public Class DownloadTests
            End Sub)
     End Sub
 
-    Private Shared Function RowText(ByVal title As String) As String
+    Friend Shared Function RowText(ByVal title As String) As String
         Return Ui(Function() String.Join("|", Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) Panel.DownloadTree.Nodes(i)).Where(Function(n) CStr(n(0)) = title).Select(Function(n) CStr(n(1)))))
     End Function
 
