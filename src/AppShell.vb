@@ -17,14 +17,20 @@ Friend NotInheritable Class AppShell
         End Get
     End Property
 
+    ''' <summary>
+    ''' The main window once it exists. My.Forms keeps one set of forms per thread, so calls from
+    ''' worker threads must get this one rather than a new window of their own.
+    ''' </summary>
+    Friend Shared Window As MainForm
+
     Public Shared ReadOnly Property MainWindow As MainForm
         Get
-            Return My.Forms.MainForm
+            Return If(Window, My.Forms.MainForm)
         End Get
     End Property
 
     Public Function GetMainForm() As MainForm
-        Return My.Forms.MainForm
+        Return MainWindow
     End Function
 
     Public Function avg() As RegisterForm
@@ -52,7 +58,7 @@ Friend NotInheritable Class AppForms
 
     Public ReadOnly Property MainForm As MainForm
         Get
-            Return My.Forms.MainForm
+            Return AppShell.MainWindow
         End Get
     End Property
 

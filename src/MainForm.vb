@@ -31,6 +31,7 @@ Public Class MainForm
     End Sub
 
     Public Sub New()
+        AppShell.Window = Me
         Text = Application.ProductName
         ClientSize = New Size(1000, 700)
         Dashboard = New DashboardControl With {.Dock = DockStyle.Fill, .Name = SearchGroup}

@@ -26,7 +26,7 @@ Public Class DownloadTests
     ''' </summary>
     Friend Shared Sub ClearRows()
         Ui(Sub() Panel.cancelEvrything())
-        Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0))
+        Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Referer & "," & d.Downloaded & "," & d.IsCompleted & "," & d.IsFailed & "," & d.IsEnabled)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
     End Sub
 
     Friend Shared Function Rows() As Integer

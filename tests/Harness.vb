@@ -29,6 +29,7 @@ Public Module Harness
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
         Directory.CreateDirectory(Path.Combine(Root, "downloads"))
         alvono.AppDataPaths.ReadIniObject(alvono.StringTable.GetString(2053699093), alvono.StringTable.GetString(2053699168), Path.Combine(Root, "downloads"))
+        alvono.AppDataPaths.ReadIniObject("SEARCH", "server", ServerUrl())
     End Sub
 
     ''' <summary>
