@@ -82,11 +82,11 @@ Module Localization
     Private _english As Dictionary(Of String, String)
 
     ''' <summary>
-    ''' The folder of language files, beside the program.
+    ''' The folder of language files, in the program's data folder.
     ''' </summary>
     Public ReadOnly Property LanguageFolder As String
         Get
-            Return Path.Combine(Application.StartupPath, "languages")
+            Return AppDataPaths.AppFolder & "languages"
         End Get
     End Property
 
