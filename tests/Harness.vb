@@ -28,6 +28,7 @@ Public Module Harness
         Directory.CreateDirectory(Site)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
         Directory.CreateDirectory(Path.Combine(Root, "downloads"))
+        Environment.CurrentDirectory = Root
         alvono.AppDataPaths.ReadIniObject(alvono.StringTable.GetString(2053699093), alvono.StringTable.GetString(2053699168), Path.Combine(Root, "downloads"))
         alvono.AppDataPaths.ReadIniObject("SEARCH", "server", ServerUrl())
     End Sub
