@@ -88,8 +88,8 @@ Public NotInheritable Class ImageWarper
         ' IT: punti
         Dim o As PointF = p1
         Dim t As PointF = p2
-        Dim q As PointF = p4
-        Dim s As PointF = p3
+        Dim q As PointF = p3
+        Dim s As PointF = p4
 
 
         ' EN: Lines creation
@@ -119,8 +119,8 @@ Public NotInheritable Class ImageWarper
         Dim dm02 As Single = Me.DistanceFromLine(lineTq)
 
         ' k2 is where the lines along the top edge (o-t) and the bottom edge (q-s) meet, and k4 is
-        ' where the two diagonals cross. Either one is Nothing when its pair of lines has equal
-        ' slopes.
+        ' where the left edge (o-s) and the right edge (t-q) meet. Either one is Nothing when its
+        ' pair of lines has equal slopes.
         Dim k2 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(t, d01), New KeyValuePair(Of PointF, Single)(q, d23)})
         Dim k4 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(o, dm13), New KeyValuePair(Of PointF, Single)(t, dm02)})
 

@@ -118,7 +118,7 @@ Public NotInheritable Class ProgressBarControl
         End If
 
         If begin > _Maximum Then
-            _Minimum = begin
+            _Maximum = begin
             _Minimum = begin
         End If
 

@@ -12,13 +12,17 @@ Module StubServer
     Private _base As String
 
     ''' <summary>
-    ''' mono stubserver.exe PORT FOLDER: listens on http://127.0.0.1:PORT/ and handles each request on its own thread.
+    ''' mono stubserver.exe PORT FOLDER [HOST...]: listens on http://127.0.0.1:PORT/ and handles each
+    ''' request on its own thread. Each HOST, a name the machine maps to 127.0.0.1, is answered too.
     ''' </summary>
     Sub Main(ByVal args As String())
         _root = Path.GetFullPath(args(1)).TrimEnd(Path.DirectorySeparatorChar)
         _base = "http://127.0.0.1:" & Integer.Parse(args(0)) & "/"
         Dim listener As New HttpListener()
         listener.Prefixes.Add(_base)
+        For Each host As String In args.Skip(2)
+            listener.Prefixes.Add("http://" & host & ":" & Integer.Parse(args(0)) & "/")
+        Next
         listener.Start()
         Console.WriteLine("Serving " & _root & " on " & _base)
         While True
