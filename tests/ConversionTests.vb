@@ -89,4 +89,24 @@ Public Class ConversionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheOptionsButtonEditsTheChosenFormatsSettings()
+        ChooseFormat(2053699443)
+        Harness.DialogAction = Nothing
+        Ui(Sub()
+               Harness.Main().changeGroup(MainForm.DownloadGroup)
+               Panel.ClearButton.PerformClick()
+           End Sub)
+        Dim options As FormatOptionsForm = Ui(Function() MainApp.aus().avh())
+        Assert.True(Ui(Function() options.Visible))
+        Ui(Sub()
+               Dim boxes As TextBox() = options.Controls.OfType(Of TableLayoutPanel).Single().Controls.OfType(Of TextBox).ToArray()
+               Assert.Equal("mp4", boxes(0).Text)
+               boxes(0).Text = "mkv"
+               options.Controls.OfType(Of Button).Single().PerformClick()
+           End Sub)
+        Assert.Equal("mkv", AppGlobals.ProxyAddress)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053699443) & StringTable.GetString(2053696777), StringTable.GetString(2053701438), String.Empty)
+    End Sub
+
 End Class

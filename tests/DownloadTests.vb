@@ -27,6 +27,7 @@ Public Class DownloadTests
     Friend Shared Sub ClearRows()
         Ui(Sub() Panel.cancelEvrything())
         Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Referer & "," & d.Downloaded & "," & d.IsCompleted & "," & d.IsFailed & "," & d.IsEnabled)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
+        WaitUntil(Function() NativeNetwork.DownloadItems.Length = 1)
     End Sub
 
     Friend Shared Function Rows() As Integer
@@ -72,7 +73,7 @@ Public Class DownloadTests
         For i As Integer = 1 To 4
             Paste(ServePage("more" & i, "More " & i, RandomBytes(2000, i)))
             Dim expected As Integer = i + 1
-            Assert.True(WaitUntil(Function() Rows() = expected))
+            Assert.True(WaitUntil(Function() Rows() = expected), Rows() & ":" & String.Join(";", Harness.Messages))
         Next
         Paste(ServePage("sixth", "Sixth", RandomBytes(2000, 6)))
         Assert.True(Harness.Shown(Localization.DownloadLimitInfo))

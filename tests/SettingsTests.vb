@@ -60,7 +60,7 @@ Public Class SettingsTests
             Assert.Equal(folder & Path.DirectorySeparatorChar, Ui(Function() Panel.LocationTextBox.Text))
             Dim bytes As Byte() = DownloadTests.RandomBytes(3000, 30)
             DownloadTests.Paste(DownloadTests.ServePage("mole", "Mole video", bytes))
-            Assert.True(WaitUntil(Function() DownloadTests.RowText("Mole video") = Localization.ConvertDoneText))
+            Assert.True(WaitUntil(Function() DownloadTests.RowText("Mole video") = Localization.ConvertDoneText), DownloadTests.RowText("Mole video") & "|" & AppGlobals.SavePath & "|" & AppGlobals.ProxyAddress & "|" & NativeNetwork.IsShuttingDown & "|" & String.Join(";", Harness.Messages))
             Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(folder, "Mole video" & StringTable.GetString(2053698042))))
             NativeNetwork.LastUrl = previous
             NativeNetwork.LoadState()
