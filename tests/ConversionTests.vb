@@ -6,11 +6,12 @@ Public Class ConversionTests
 
     Private Shared ReadOnly Panel As downloadPanel = Harness.Main().DownloadView
 
-    Private Shared Sub ChooseFormat(ByVal format As Integer)
+    Friend Shared Sub ChooseFormat(ByVal format As Integer)
         Ui(Sub()
                Dim index As Integer = Panel.QualityCombo.Items.IndexOf(StringTable.GetString(format))
                If index >= 0 Then Panel.QualityCombo.SelectedIndex = index Else Panel.QualityCombo.Text = StringTable.GetString(format)
            End Sub)
+        Assert.Equal(StringTable.GetString(format), AppGlobals.SavePath)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

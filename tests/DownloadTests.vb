@@ -28,6 +28,7 @@ Public Class DownloadTests
         Ui(Sub() Panel.cancelEvrything())
         Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Referer & "," & d.Downloaded & "," & d.IsCompleted & "," & d.IsFailed & "," & d.IsEnabled)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
         WaitUntil(Function() NativeNetwork.DownloadItems.Length = 1)
+        ConversionTests.ChooseFormat(2053699138)
     End Sub
 
     Friend Shared Function Rows() As Integer
