@@ -180,15 +180,15 @@ Module NativeNetwork
     Public Function GetErrorMessage(ByVal status As Integer) As String
         Select Case status
             Case 1
-                Return "Server not reached"
+                Return Localization.ServerNotReachedText
             Case 2
-                Return "File not found on the server"
+                Return Localization.FileNotFoundText
             Case 3
-                Return "File cannot be written"
+                Return Localization.FileNotWrittenText
             Case 4
-                Return "Cancelled"
+                Return Localization.CancelledText
             Case Else
-                Return "Download failed"
+                Return Localization.DownloadFailedText
         End Select
     End Function
 
