@@ -94,16 +94,28 @@ Public Class MainForm
         Next
     End Sub
 
+    ''' <summary>
+    ''' The status texts may be set from worker threads (the search's end event); they are written
+    ''' on the window's own thread.
+    ''' </summary>
     Public Sub changestatusNbVideoText(ByVal text As String)
-        _videoCountItem.Caption = text
+        SetCaption(_videoCountItem, text)
     End Sub
 
     Public Sub changestatusPageText(ByVal text As String)
-        _pageItem.Caption = text
+        SetCaption(_pageItem, text)
     End Sub
 
     Public Sub changeBarErrorText(ByVal text As String)
-        _errorItem.Caption = text
+        SetCaption(_errorItem, text)
+    End Sub
+
+    Private Sub SetCaption(ByVal item As BarItem, ByVal text As String)
+        If InvokeRequired Then
+            BeginInvoke(Sub() item.Caption = text)
+        Else
+            item.Caption = text
+        End If
     End Sub
 
     Private Sub ShowLanguages()

@@ -44,6 +44,7 @@ Public Module Harness
             listener.Stop()
             Dim exe As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "..", "..", "..", "..", "stubs", "server", "bin", "Debug", "net48", "stubserver.exe"))
             _server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & _port & " """ & Site & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            _server.BeginOutputReadLine()
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() _server.Kill()
             Dim up As Boolean = False
             For i As Integer = 1 To 100
@@ -87,17 +88,28 @@ Public Module Harness
     ''' Runs the action on the UI thread and waits for it.
     ''' </summary>
     Public Sub Ui(ByVal action As Action)
-        Main().Invoke(action)
+        Ui(Function()
+               action()
+               Return True
+           End Function)
     End Sub
 
+    ''' <summary>
+    ''' Fails, naming the open windows, when the UI thread does not get to the call in two minutes.
+    ''' </summary>
     Public Function Ui(Of T)(ByVal read As Func(Of T)) As T
-        Return CType(Main().Invoke(read), T)
+        If Not Main().InvokeRequired Then Return read()
+        Dim call_ As IAsyncResult = Main().BeginInvoke(read)
+        If Not call_.AsyncWaitHandle.WaitOne(120000) Then
+            Throw New TimeoutException("UI thread busy; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & " " & f.Text)))
+        End If
+        Return CType(Main().EndInvoke(call_), T)
     End Function
 
     ''' <summary>
     ''' Waits, reading on the UI thread, until the condition holds or the time is up.
     ''' </summary>
-    Public Function WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30) As Boolean
+    Public Function WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60) As Boolean
         Dim deadline As Date = Date.Now.AddSeconds(seconds)
         While Date.Now < deadline
             If Ui(condition) Then Return True
