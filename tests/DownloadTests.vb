@@ -36,6 +36,8 @@ Public Class DownloadTests
     End Function
 
     Friend Shared Sub Paste(ByVal url As String)
+        ' Mono disables the window while a message box is open, as a user finds it.
+        Assert.True(WaitUntil(Function() Harness.Main().Enabled))
         Ui(Sub()
                Harness.Main().changeGroup(MainForm.DownloadGroup)
                Panel.InputTextBox.Text = url

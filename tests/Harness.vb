@@ -80,6 +80,11 @@ Public Module Harness
             ui.IsBackground = True
             ui.Start()
             shown.WaitOne(60000)
+            ' Mono waits at exit for a thread still in its message loop, so the loop is ended first.
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
+                                                                _main.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+                                                                ui.Join(10000)
+                                                            End Sub
         End If
         Return _main
     End Function
