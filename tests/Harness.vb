@@ -71,6 +71,8 @@ Public Module Harness
                 Sub()
                     Dim answerer As New Windows.Forms.Timer With {.Interval = 100}
                     AddHandler answerer.Tick, AddressOf Answer
+                    ' A fault on the UI thread is written out, as Mono's own dialog would stop the run.
+                    AddHandler Application.ThreadException, Sub(sender, e) Console.WriteLine(e.Exception)
                     answerer.Start()
                     _main = alvono.AppShell.Forms.MainForm
                     AddHandler _main.Shown, Sub() shown.Set()

@@ -29,15 +29,18 @@ Public Class OfferedClassesTests
         bar.SetValue(50)
         Dim shot As New Bitmap(bar.Width, bar.Height)
         Dim paint As MethodInfo = GetType(ProgressBarControl).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance)
-        paint.Invoke(bar, {New PaintEventArgs(Graphics.FromImage(shot), bar.ClientRectangle)})
+        ' Painted on the window's thread, as a caller's control is, so no two threads draw text at once.
+        Ui(Sub() paint.Invoke(bar, {New PaintEventArgs(Graphics.FromImage(shot), bar.ClientRectangle)}))
         ' 0.25 of 182 is 45.5, rounded to even: 46 filled pixels.
         Dim y As Integer = bar.Height - 1
         Assert.Equal(46, Enumerable.Range(0, bar.Width).Count(Function(x) shot.GetPixel(x, y).ToArgb() = Color.Blue.ToArgb()))
         Dim expected As New Bitmap(bar.Width, bar.Height)
-        Using g As Graphics = Graphics.FromImage(expected), f As New Font("Times New Roman", 8)
-            g.FillRectangle(Brushes.Blue, 0, 0, 46, bar.Height)
-            g.DrawString("25 %", f, Brushes.Black, CSng(bar.Width / 2 - g.MeasureString("25 %", f).Width / 2), 2)
-        End Using
+        Ui(Sub()
+               Using g As Graphics = Graphics.FromImage(expected), f As New Font("Times New Roman", 8)
+                   g.FillRectangle(Brushes.Blue, 0, 0, 46, bar.Height)
+                   g.DrawString("25 %", f, Brushes.Black, CSng(bar.Width / 2 - g.MeasureString("25 %", f).Width / 2), 2)
+               End Using
+           End Sub)
         For x As Integer = 0 To bar.Width - 1
             For row As Integer = 0 To bar.Height - 1
                 Assert.Equal(expected.GetPixel(x, row), shot.GetPixel(x, row))
