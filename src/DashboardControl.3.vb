@@ -438,6 +438,14 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
+    Private Sub OnOpenPageClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonPage.Click
+
+        AppShell.GetInstance().GetMainForm().changeGroup(StringTable.GetString(2053688705))
+
+        AppGlobals._browserPanel.SearchVideo(CStr(GetLogoPictureBox().Tag))
+
+    End Sub
+
     Private Sub OnDownloadClicked(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim item As DXMenuItem = TryCast(sender, DXMenuItem)

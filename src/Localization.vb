@@ -86,11 +86,11 @@ Module Localization
     Private _english As Dictionary(Of String, String)
 
     ''' <summary>
-    ''' The folder of language files, in the program's data folder.
+    ''' The folder of language files, beside the program.
     ''' </summary>
     Public ReadOnly Property LanguageFolder As String
         Get
-            Return AppDataPaths.AppFolder & "languages"
+            Return Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "languages")
         End Get
     End Property
 

@@ -34,19 +34,21 @@ Public Class MainForm
         AppShell.Window = Me
         Text = Application.ProductName
         ClientSize = New Size(1000, 700)
+        ' The download panel is made first: its setup loads the saved language, which the search
+        ' panel's texts are set from.
+        DownloadView = New downloadPanel With {.Dock = DockStyle.Fill, .Name = DownloadGroup}
+        AppGlobals.DownloadPanel = DownloadView
         Dashboard = New DashboardControl With {.Dock = DockStyle.Fill, .Name = SearchGroup}
         Browser = New BrowserPanel With {.Dock = DockStyle.Fill, .Name = StringTable.GetString(2053688705)}
         AppGlobals._mainWindow = Dashboard
         AppGlobals._browserPanel = Browser
-        DownloadView = New downloadPanel With {.Dock = DockStyle.Fill, .Name = DownloadGroup}
-        AppGlobals.DownloadPanel = DownloadView
         DownloadView.StatusItem = New BarStaticItem
         _panels.Controls.AddRange(New Control() {Dashboard, DownloadView, Browser})
 
         Dim page As New RibbonPage("Home")
         page.Groups.Add(NewGroup("View", Command(SearchGroup, Sub() changeGroup(SearchGroup)), Command(DownloadGroup, Sub() changeGroup(DownloadGroup)), Command("Browser", Sub() changeGroup(StringTable.GetString(2053688705)))))
         page.Groups.Add(NewGroup("Download", Command("Several links", Sub() DownloadView.launchMultipleDownload()), Command("Selected results", Sub() Dashboard.DownloadSelected()), Command("Cancel all", Sub() DownloadView.cancelEvrything())))
-        page.Groups.Add(NewGroup("Tools", Command("Accounts", Sub() AppShell.Forms.LoginSettingsForm.ShowDialog(Me)), Command("Conversion log", Sub() ConvertWindow.Show()), Command("Language", AddressOf ShowLanguages)))
+        page.Groups.Add(NewGroup("Tools", Command("Accounts", Sub() AppShell.Forms.LoginSettingsForm.ShowDialog(Me)), Command("Language", AddressOf ShowLanguages)))
         TweaksGroup.ItemLinks.Add(Command("Register", Sub() AppShell.Forms.RegisterForm.Show()))
         page.Groups.Add(TweaksGroup)
         MainRibbon.Pages.Add(page)
@@ -122,6 +124,16 @@ Public Class MainForm
         Dim menu As New ContextMenuStrip
         menu.Items.AddRange(DownloadView.LanguageMenuItems())
         menu.Show(Cursor.Position)
+    End Sub
+
+    ''' <summary>
+    ''' The update notice, shown from the download panel's setup, gives the panel a window of its own
+    ''' before it is placed here; it is placed again once the main window has its own.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        _panels.Controls.Remove(DownloadView)
+        _panels.Controls.Add(DownloadView)
+        MyBase.OnLoad(e)
     End Sub
 
     Protected Overrides Sub OnShown(ByVal e As EventArgs)

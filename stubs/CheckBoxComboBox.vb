@@ -6,7 +6,7 @@ Namespace PresentationControls
 
         Private ReadOnly _checkBoxItems As New CheckBoxComboBoxItemList
         Private ReadOnly _panel As New Panel With {.AutoScroll = True, .BackColor = SystemColors.Window}
-        Private ReadOnly _host As New ToolStripControlHost(_panel) With {.AutoSize = False, .Margin = Padding.Empty, .Padding = Padding.Empty}
+        Private ReadOnly _host As New ToolStripControlHost(_panel) With {.AutoSize = False, .Margin = Padding.Empty, .Padding = Padding.Empty, .ControlAlign = ContentAlignment.TopLeft}
         Private ReadOnly _dropDown As New ToolStripDropDown With {.Padding = Padding.Empty}
 
         Public Sub New()
@@ -61,12 +61,13 @@ Namespace PresentationControls
             DroppedDown = False
             Dim list As CheckBoxComboBoxItemList = CheckBoxItems
             Dim rowHeight As Integer = Math.Max(ItemHeight, Font.Height) + 6
+            Dim rowWidth As Integer = Math.Max(Width - SystemInformation.VerticalScrollBarWidth - 4, list.Select(Function(c) TextRenderer.MeasureText(c.Text, _dropDown.Font).Width + rowHeight).DefaultIfEmpty().Max())
             _panel.Controls.Clear()
             For i As Integer = 0 To list.Count - 1
-                list(i).SetBounds(2, i * rowHeight, Width - SystemInformation.VerticalScrollBarWidth - 4, rowHeight)
+                list(i).SetBounds(2, i * rowHeight, rowWidth, rowHeight)
                 _panel.Controls.Add(list(i))
             Next
-            _host.Size = New Size(Width, Math.Max(1, Math.Min(list.Count, MaxDropDownItems)) * rowHeight + 6)
+            _host.Size = New Size(rowWidth + SystemInformation.VerticalScrollBarWidth + 4, Math.Max(1, Math.Min(list.Count, MaxDropDownItems)) * rowHeight + 6)
             _dropDown.Show(Me, 0, Height)
         End Sub
 

@@ -45,7 +45,7 @@ Public Module Harness
             Dim exe As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "..", "..", "..", "..", "stubs", "server", "bin", "Debug", "net48", "stubserver.exe"))
             _server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & _port & " """ & Site & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             _server.BeginOutputReadLine()
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() _server.Kill()
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() _server.Kill()
             Dim up As Boolean = False
             For i As Integer = 1 To 100
                 Try
@@ -82,8 +82,8 @@ Public Module Harness
             ui.IsBackground = True
             ui.Start()
             shown.WaitOne(60000)
-            ' Mono waits at exit for a thread still in its message loop, so the loop is ended first.
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
+            ' Mono waits at unload for a thread still in its message loop, so the loop is ended first.
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
                                                                 _main.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
                                                                 ui.Join(10000)
                                                             End Sub

@@ -76,6 +76,13 @@ Public Class PlayerBrowserTests
         Ui(Sub() GetType(DashboardControl).GetMethod("OnChangeGroupClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dashboard, New Object() {New DevExpress.Utils.Menu.DXMenuItem("x") With {.Tag = Dashboard._treeVideos.Nodes(0)}, EventArgs.Empty}))
         Assert.True(Ui(Function() main.Browser.Visible))
         Assert.Equal(page, Ui(Function() main.Browser.txtNavigate.Text))
+        Ui(Sub()
+               main.changeGroup(MainForm.SearchGroup)
+               main.Browser.txtNavigate.Text = String.Empty
+               Dashboard._buttonPage.PerformClick()
+           End Sub)
+        Assert.True(Ui(Function() main.Browser.Visible))
+        Assert.Equal(page, Ui(Function() main.Browser.txtNavigate.Text))
         DownloadTests.ClearRows()
         DownloadTests.Paste(DownloadTests.ServePage("swan", "Swan lake", DownloadTests.RandomBytes(3000, 21)))
         Assert.True(WaitUntil(Function() DownloadTests.Rows() = 1))

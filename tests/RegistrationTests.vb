@@ -86,7 +86,7 @@ Public Class RegistrationTests
     <Fact>
     Public Sub ANewVersionShowsItsNotesAndTheSameVersionNothing()
         Assert.Equal("Faster downloads" & vbNewLine & "New formats" & vbNewLine, CheckForUpdate("99.0"))
-        Assert.Null(CheckForUpdate(Application.ProductVersion))
+        Assert.Null(CheckForUpdate(GetType(MainForm).Assembly.GetName().Version.ToString()))
     End Sub
 
 End Class

@@ -28,14 +28,12 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub AChosenLanguageChangesThePanelTextsAndIsKept()
-        Directory.CreateDirectory(Localization.LanguageFolder)
-        File.WriteAllLines(Path.Combine(Localization.LanguageFolder, "Pirate" & StringTable.GetString(2053696574)), {"downloadStatus=Arr status", "lblDeleteRawAviFile=Stow to"})
+    Public Sub TheShippedLanguageChangesThePanelTextsAndIsKept()
         Try
-            Ui(Sub() Panel.LanguageMenuItems().Single(Function(item) item.Text = "Pirate").PerformClick())
-            Assert.Equal({"Arr status", "Stow to", "Title"}, Ui(Function() New String() {Panel.DownloadTree.Columns(3).Caption, Panel.UrlLabel.Text, Panel.DownloadTree.Columns(0).Caption}))
+            Ui(Sub() Panel.LanguageMenuItems().Single(Function(item) item.Text = "Deutsch").PerformClick())
+            Assert.Equal({"Restzeit", "Speichern unter", "Titel"}, Ui(Function() New String() {Panel.DownloadTree.Columns(3).Caption, Panel.UrlLabel.Text, Panel.DownloadTree.Columns(0).Caption}))
             Dim kept As String = AppDataPaths.ReadIniString(StringTable.GetString(2053693680), StringTable.GetString(2053693635), String.Empty)
-            Assert.Equal("Pirate", kept)
+            Assert.Equal("Deutsch", kept)
         Finally
             Ui(Sub()
                    Localization.LoadLanguage(String.Empty)
