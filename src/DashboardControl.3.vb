@@ -167,14 +167,19 @@ Partial Public NotInheritable Class DashboardControl
             Dim imageUrl As String = CStr(e)
             Dim webClient As New System.Net.WebClient()
             Dim bytes As Byte() = webClient.DownloadData(imageUrl)
+            webClient.Dispose()
             Dim ms As New System.IO.MemoryStream(bytes)
             Dim original As New System.Drawing.Bitmap(ms)
 
             Dim resizer As ImageResizer = New ImageResizer
             ' The image is redrawn to the picture box's current size with a corner radius of 5.
             Dim img As Bitmap = resizer.CreateRoundedCorners(original, GetLogoPictureBox().Width, GetLogoPictureBox().Height, 5)
+            original.Dispose()
+            ms.Dispose()
 
-            GetLogoPictureBox().Image = img
+            ' Shown on the window's thread, and only while this is still the latest selection's load.
+            Dim loader As Thread = Thread.CurrentThread
+            GetLogoPictureBox().Invoke(Sub() If _loadThread Is loader Then GetLogoPictureBox().Image = img)
 
         Catch ex As Exception
 
@@ -282,7 +287,7 @@ Partial Public NotInheritable Class DashboardControl
             Dim link As String
 
             If e.Item(5).ToString = "S" Then
-                If e.Item(6).ToString.Substring(0, 2) = "!!" Then
+                If e.Item(6).ToString.StartsWith("!!") Then
 
                     link = "old://" & e.Item(6).ToString
 
@@ -496,7 +501,7 @@ Partial Public NotInheritable Class DashboardControl
             Dim i As Integer
             Dim ss As TreeListNode
 
-            For i = 0 To GetNavigationTree().Nodes.Count
+            For i = 0 To GetNavigationTree().Nodes.Count - 1
                 ss = GetNavigationTree().Nodes(i)
                 ss.Checked = False
             Next

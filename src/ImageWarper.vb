@@ -77,6 +77,7 @@ Public NotInheritable Class ImageWarper
         Dim distortedImage As New Bitmap(Rect.Width, Rect.Height)
         Dim originalImage As New Bitmap(Rect.Width, Rect.Height)
 
+        Me.g.Dispose()
         Me.g = Graphics.FromImage(originalImage)
 
         ' The source is first scaled to the output size, so that the source coordinates xf and yf
@@ -216,18 +217,23 @@ Public NotInheritable Class ImageWarper
 
         ' Only the area inside the outline o, t, q, s is painted into cImage. Outside it, cImage
         ' keeps the empty pixels of a new bitmap.
-        currentGraphics.Clip = New Region(m)
+        Dim clip As New Region(m)
+        currentGraphics.Clip = clip
 
         currentGraphics.DrawImage(distortedImage, 0, 0)
+        clip.Dispose()
+        m.Dispose()
 
         frame01 = cImage
 
         distortedImage.Dispose()
 
         ' After Warp, frame01 and currentFrame are the same bitmap, and this is the one GetBitmap
-        ' returns.
+        ' returns. The scaled source it replaces, and that source's Graphics, are released.
+        currentFrame.Dispose()
         currentFrame = cImage
 
+        Me.g.Dispose()
         Me.g = currentGraphics
 
     End Sub
@@ -366,9 +372,9 @@ Public NotInheritable Class ImageWarper
 
         Dim phi As Double = Math.Atan(CDbl((pointB.Y - pointA.Y) / (pointB.X - pointA.X)))
 
-        If pointB.X < 0 Then
+        If pointB.X < pointA.X Then
             If phi > 0 Then
-                phi += Math.PI / 2
+                phi += Math.PI
             End If
             If phi < 0 Then
                 phi -= Math.PI

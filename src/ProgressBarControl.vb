@@ -41,6 +41,7 @@ Public NotInheritable Class ProgressBarControl
         ' Invalidate causes a repaint
         ' Invalidate causa un repaint
         Invalidate()
+        MyBase.OnResize(e)
     End Sub
 
     ''' <summary>
@@ -62,8 +63,9 @@ Public NotInheritable Class ProgressBarControl
         ' My floating point used to compute the bar length
         ' currPart
         ' Dichiaro una variabile decimale che uso come parametro per calcolare la lunghezza del bard
-        Dim currPart As Decimal = CDec((_Value - _Minimum) / _
-                        (_Maximum - _Minimum))
+        ' An empty range (Maximum equal to Minimum) has no share to fill and counts as 0.
+        Dim currPart As Decimal = If(_Maximum = _Minimum, 0D, CDec((_Value - _Minimum) / _
+                        (_Maximum - _Minimum)))
 
         ' Create a new rectangle bar width the same size, and then my control
         ' partRect
@@ -92,9 +94,9 @@ Public NotInheritable Class ProgressBarControl
         ' The label is centred across the control's width and drawn in black 2 pixels from the
         ' top, over the bar.
         g.DrawString(prc.ToString + " %", font, Brushes.Black, (Width / 2 - szz.Width / 2), 2)
-        ' dispose everything
+        ' dispose what was made here; the Graphics belongs to the caller
         myBrush.Dispose()
-        g.Dispose()
+        font.Dispose()
     End Sub
 
     ''' <summary>
@@ -197,10 +199,10 @@ Public NotInheritable Class ProgressBarControl
         Dim rOrig As Rectangle = Me.ClientRectangle
 
         ' rPart and rOrig hold the filled widths for the new value and the old value.
-        Dim percent As Decimal = CDec((_Value - _Minimum) / (_Maximum - _Minimum))
+        Dim percent As Decimal = If(_Maximum = _Minimum, 0D, CDec((_Value - _Minimum) / (_Maximum - _Minimum)))
         rPart.Width = Convert.ToInt32(rPart.Width * percent)
 
-        percent = CDec((oldValue - _Minimum) / (_Maximum - _Minimum))
+        percent = If(_Maximum = _Minimum, 0D, CDec((oldValue - _Minimum) / (_Maximum - _Minimum)))
         rOrig.Width = Convert.ToInt32(rOrig.Width * percent)
 
         ' EN: jpassaggio stores the new

@@ -49,11 +49,11 @@ Partial Public Class downloadPanel
         If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.DefaultPriority = 1 Else NativeNetwork.DefaultPriority = Val(fs)
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
-        ' AutoResume is True when the value is missing, outside 0..20 or exactly 1. Values 0 and
-        ' 2..20 make it False.
+        ' AutoResume is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
+        ' FormClosing writes. Values 0 and 2..20 make it False.
         If Val(fs) < 0 Or Val(fs) > 20 Or fs = String.Empty Then
             AppGlobals.AutoResume = True
-        ElseIf Val(fs) = 1 Then
+        ElseIf Val(fs) = 1 Or fs = "yes" Then
             AppGlobals.AutoResume = True
         Else
             AppGlobals.AutoResume = False
@@ -255,12 +255,12 @@ Partial Public Class downloadPanel
                 QualityCombo.ItemHeight = height
             End If
             Dim cs As Boolean = IsItemHighlighted(e.State)
-            g.FillRectangle(selectedText, e.Bounds)
+            g.FillRectangle(If(cs, selectedBackground, brushBackground), e.Bounds)
             Dim img2 As Image = EventIcons.Images(e.Index)
             ' The icon is centred vertically at x = 5. The title sits 3 px and the description 17
             ' px below the item top, both right of the icon.
             g.DrawImage(img2, 5, e.Bounds.Top + (e.Bounds.Height - img2.Height) \ 2)
-            g.DrawString(tx, font, foreGround, e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 3)
+            g.DrawString(tx, font, If(cs, selectedText, foreGround), e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 3)
             Dim tt As String
             Select Case e.Index
                 Case 0
@@ -338,6 +338,9 @@ Partial Public Class downloadPanel
             End Select
             retrieveFormat()
             g.DrawString(tt, fontDescribe, miniText, e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 17)
+            brushBackground.Dispose()
+            font.Dispose()
+            fontDescribe.Dispose()
             selectedBackground.Dispose()
             selectedText.Dispose()
             foreGround.Dispose()
@@ -461,7 +464,7 @@ Partial Public Class downloadPanel
         On Error Resume Next
         Dim httpReq As Net.HttpWebRequest = Net.WebRequest.Create(psUrl)
         ' The request timeout is 5000 ms. On Error Resume Next lets any failure fall through to
-        ' the next line.
+        ' the next line, and the result is False when any line failed.
         httpReq.Timeout = 5000
         Dim httpResp As Net.HttpWebResponse = httpReq.GetResponse()
         Dim httpRespStrm As Stream = httpResp.GetResponseStream
@@ -478,7 +481,8 @@ Partial Public Class downloadPanel
             byteRead -= byteReadNow
         Loop
         httpResp.Close()
-        returnLink = System.Text.Encoding.UTF8.GetString(buffer)
+        returnLink = System.Text.Encoding.UTF8.GetString(buffer, 0, offSet)
+        toret = (Err.Number = 0)
         Return toret
     End Function
 

@@ -217,8 +217,9 @@ Partial Public Class downloadPanel
                 container = New CookieContainer()
                 _cookieContainers.Add(threadId, container)
             End If
+            container = _cookieContainers(threadId)
         End SyncLock
-        Return _cookieContainers(threadId)
+        Return container
     End Function
 
     Public Function CreateRequest(ByVal url As String) As HttpWebRequest
@@ -509,7 +510,7 @@ Partial Public Class downloadPanel
             ' matches. Any exception ends the method without a message.
             AppShell.Forms.MainForm.changeGroup(StringTable.GetString(2053688705))
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
                     AppGlobals._browserPanel.Navigate(NativeNetwork.DownloadItems(i).Url)
                     Exit Sub
                 End If
@@ -534,7 +535,7 @@ Partial Public Class downloadPanel
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 ' Only the first item with a matching Quality is started. Exceptions are
                 ' swallowed.
-                If NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
                     NativeNetwork.DownloadItems(i).Start()
                     Exit Sub
                 End If
@@ -564,6 +565,7 @@ Partial Public Class downloadPanel
                 writer = New StreamWriter(fileName, True)
             Catch ex As Exception
                 MessageBox.Show(Localization.FileOpenError & StringTable.GetString(2053688824))
+                Exit Sub
             End Try
             Try
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1

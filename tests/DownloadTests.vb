@@ -73,6 +73,11 @@ Public Class DownloadTests
         Assert.True(Harness.Shown(Localization.UrlAlreadyProcessedInfo))
         Paste(ServePage("empty", "No video here", Nothing))
         Assert.True(WaitUntil(Function() Harness.Shown(Localization.LinkErrorText)))
+        ' The page request gives the page's own text, and tells a failed request apart.
+        Dim text As String = Nothing
+        Assert.True(Panel.sendHttprequestYoutube(page, text))
+        Assert.Equal(File.ReadAllText(Path.Combine(Harness.Site, "bird.html")), text)
+        Assert.False(Panel.sendHttprequestYoutube("http://127.0.0.1:1/", text))
         For i As Integer = 1 To 4
             Paste(ServePage("more" & i, "More " & i, RandomBytes(2000, i)))
             Dim expected As Integer = i + 1

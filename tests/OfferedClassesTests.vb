@@ -14,6 +14,8 @@ Public Class OfferedClassesTests
         bar.SetMinimum(40)
         bar.SetMaximum(30)
         Assert.Equal({30, 30, 30}, {bar.GetMinimum(), bar.GetMaximum(), bar.GetValue()})
+        ' An empty range takes a value too.
+        bar.SetValue(30)
         ' A minimum above the maximum raises the maximum; a later lower minimum keeps the value.
         bar.SetMinimum(150)
         bar.SetMinimum(50)
@@ -67,6 +69,10 @@ Public Class OfferedClassesTests
         Assert.Equal(0, result.GetPixel(5, 5).ToArgb())
         warper.Release()
         Assert.ThrowsAny(Of ArgumentException)(Function() result.Width)
+        ' A parallelogram with slanted, parallel sides: a row runs across the source from side to side.
+        Dim slanted As New ImageWarper(New Bitmap(source))
+        slanted.Warp(New Point(10, 0), New Point(30, 0), New Point(20, 20), New Point(0, 20))
+        Assert.Equal({Color.Red.ToArgb(), Color.White.ToArgb()}, {slanted.GetBitmap().GetPixel(10, 5).ToArgb(), slanted.GetBitmap().GetPixel(24, 5).ToArgb()})
     End Sub
 
 End Class

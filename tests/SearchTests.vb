@@ -43,7 +43,10 @@ Public Class SearchTests
         Assert.Contains("Zebra herd", titles)
         Dim herd As TreeListNode = If(CStr(Node(0)(0)) = "Zebra herd", Node(0), Node(1))
         Assert.Equal({"Stripes on the plain", "0:42", "2025-01-02", "Ann"}, {CStr(herd(1)), CStr(herd(2)), CStr(herd(3)), CStr(herd(4))})
-        Ui(Sub() Dashboard._comboViewMode.SelectedIndex = 1)
+        ' Back to the list and to the gallery again: each result is still shown once.
+        For Each view As Integer In {1, 0, 1}
+            Ui(Sub() Dashboard._comboViewMode.SelectedIndex = view)
+        Next
         Assert.Equal(2, Ui(Function() Dashboard._splitMain.Panel1.Controls.OfType(Of DownloadGallery)().Single().GetGalleryControl().Gallery.Groups(0).Items.Count))
         Ui(Sub() Dashboard._comboViewMode.SelectedIndex = 0)
     End Sub

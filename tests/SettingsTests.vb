@@ -78,6 +78,7 @@ Public Class SettingsTests
             NativeNetwork.ThreadCount = 1
             Ui(Sub()
                    Try
+                       Panel.SubtitleCheck.Checked = True
                        Panel.FormClosing()
                    Catch ex As NullReferenceException
                    End Try
@@ -85,7 +86,9 @@ Public Class SettingsTests
             NativeNetwork.IsShuttingDown = False
             NativeNetwork.ProxyHost = String.Empty
             NativeNetwork.ThreadCount = 2
+            AppGlobals.AutoResume = False
             Ui(Sub() loadSettings.Invoke(Panel, Nothing))
+            Assert.True(AppGlobals.AutoResume)
             Assert.True(NativeNetwork.IsShuttingDown)
             Assert.Equal(1, NativeNetwork.ThreadCount)
             For Each link As videoDownloaderLib.DownloadLink In {Panel.myDownloader, Panel.myDownloaderAsync}
