@@ -8,10 +8,10 @@ Module AppGlobals
     '*************************************************
     Public DownloadPanel As alvono.downloadPanel
     Public _browserPanel As BrowserPanel
-    Public _mainWindow As DashboardControl
+    Public _dashboard As DashboardControl
     Public IsLoading As Boolean
     Public CurrentVideo As video
-    Public AutoResume As Boolean = True
+    Public DeleteRawFile As Boolean = True
 
     ''' <summary>
     ''' VB Collection indexes start at 1, not 0.
@@ -25,36 +25,30 @@ Module AppGlobals
 
 #End Region
 
-    Public SavePath As String = StringTable.wl(2053689338)
+    Public ChosenFormat As String = StringTable.wl(2053689338)
 
 #Region "Global Collections"
     Public DownloadList As New Collections.ArrayList
 
 #End Region
 
-    ''' <summary>
-    ''' 650 MB is 681,574,400 bytes.
-    ''' </summary>
-    Public MaxFileSizeMb As Long = 650
-    ''' <summary>
-    ''' 128 KB is 131,072 bytes.
-    ''' </summary>
-    Public MinChunkKb As Long = 128
+    Public SampleRate As Long = 650
+    Public AudioChannels As Long = 128
 
-    Public ProxyAddress As String = String.Empty
-    Public ProxyUser As String = String.Empty
-    Public ProxyAuthToken As String = String.Empty
-    Public UserAgent As String = String.Empty
-    Public CookieData As String = String.Empty
-    Public DefaultReferer As String = String.Empty
-    Public ProxyPort As String = String.Empty
+    Public FormatExtension As String = String.Empty
+    Public VideoCodec As String = String.Empty
+    Public AudioCodec As String = String.Empty
+    Public VideoBitRate As String = String.Empty
+    Public AudioBitRate As String = String.Empty
+    Public ExtraOptions As String = String.Empty
+    Public FrameSize As String = String.Empty
 
     ''' <summary>
     ''' Read once from the string table when the module is first used.
     ''' </summary>
-    Public ApiBaseUrl As String = StringTable.wl(2053689328)
-    Public ApiKeyName As String = StringTable.wl(2053689294)
-    Public IsDebugMode As Boolean = False
+    Public Avi2OcxFolder As String = StringTable.wl(2053689328)
+    Public FFmpegOutputFolder As String = StringTable.wl(2053689294)
+    Public KeepIntermediateFiles As Boolean = False
 
     Private _cleanLog As String = String.Empty
     Private _encoderLog As String = String.Empty
@@ -70,22 +64,19 @@ Module AppGlobals
     End Sub
 
     ''' <summary>
-    ''' Sets the conversion settings of one format. The nine fields keep their old names: ProxyAddress
-    ''' the file extension, ProxyUser the video codec (empty for no video), ProxyAuthToken the audio
-    ''' codec (empty for no audio), UserAgent and CookieData the video and audio bit rates,
-    ''' DefaultReferer further ffmpeg options, ProxyPort the frame size (empty keeps it),
-    ''' MaxFileSizeMb the audio sample rate and MinChunkKb the audio channels.
+    ''' Sets the conversion settings of one format. An empty VideoCodec or AudioCodec leaves out the
+    ''' video or the audio, and an empty FrameSize keeps the size.
     ''' </summary>
     Private Sub SetPreset(ByVal extension As String, ByVal videoCodec As String, ByVal audioCodec As String, ByVal videoRate As String, ByVal audioRate As String, ByVal options As String, ByVal frameSize As String, ByVal sampleRate As Long, ByVal channels As Long)
-        ProxyAddress = extension
-        ProxyUser = videoCodec
-        ProxyAuthToken = audioCodec
-        UserAgent = videoRate
-        CookieData = audioRate
-        DefaultReferer = options
-        ProxyPort = frameSize
-        MaxFileSizeMb = sampleRate
-        MinChunkKb = channels
+        AppGlobals.FormatExtension = extension
+        AppGlobals.VideoCodec = videoCodec
+        AppGlobals.AudioCodec = audioCodec
+        AppGlobals.VideoBitRate = videoRate
+        AppGlobals.AudioBitRate = audioRate
+        AppGlobals.ExtraOptions = options
+        AppGlobals.FrameSize = frameSize
+        AppGlobals.SampleRate = sampleRate
+        AppGlobals.AudioChannels = channels
     End Sub
 
     Public Sub ApplyFormatPreset1()
@@ -161,10 +152,10 @@ Module AppGlobals
     ''' settings, read back by getCleanLog, or only the audio ones by getCleanEncoderLog.
     ''' </summary>
     Public Sub writeCleanLog(ByVal formatName As String)
-        _encoderLog = ProxyAddress.ToUpper() & ": " & ProxyAuthToken & " " & CookieData & ", " & MaxFileSizeMb & " Hz"
-        _cleanLog = ProxyAddress.ToUpper() & ": " & ProxyUser & " " & UserAgent
-        If ProxyPort <> String.Empty Then _cleanLog &= " " & ProxyPort
-        If ProxyAuthToken <> String.Empty Then _cleanLog &= ", " & ProxyAuthToken & " " & CookieData
+        _encoderLog = FormatExtension.ToUpper() & ": " & AudioCodec & " " & AudioBitRate & ", " & SampleRate & " Hz"
+        _cleanLog = FormatExtension.ToUpper() & ": " & VideoCodec & " " & VideoBitRate
+        If FrameSize <> String.Empty Then _cleanLog &= " " & FrameSize
+        If AudioCodec <> String.Empty Then _cleanLog &= ", " & AudioCodec & " " & AudioBitRate
     End Sub
 
     Public Function getCleanLog() As String
@@ -180,15 +171,15 @@ Module AppGlobals
     ''' </summary>
     Public Function ConversionArguments() As String
         Dim args As String = String.Empty
-        If ProxyUser = String.Empty Then args &= " -vn" Else args &= " -c:v " & ProxyUser
-        If UserAgent <> String.Empty Then args &= " -b:v " & UserAgent
-        If ProxyPort <> String.Empty Then args &= " -s " & ProxyPort
-        If ProxyAuthToken = String.Empty Then
+        If VideoCodec = String.Empty Then args &= " -vn" Else args &= " -c:v " & VideoCodec
+        If VideoBitRate <> String.Empty Then args &= " -b:v " & VideoBitRate
+        If FrameSize <> String.Empty Then args &= " -s " & FrameSize
+        If AudioCodec = String.Empty Then
             args &= " -an"
         Else
-            args &= " -c:a " & ProxyAuthToken & " -b:a " & CookieData & " -ar " & MaxFileSizeMb & " -ac " & MinChunkKb
+            args &= " -c:a " & AudioCodec & " -b:a " & AudioBitRate & " -ar " & SampleRate & " -ac " & AudioChannels
         End If
-        If DefaultReferer <> String.Empty Then args &= " " & DefaultReferer
+        If ExtraOptions <> String.Empty Then args &= " " & ExtraOptions
         Return args.Trim()
     End Function
 

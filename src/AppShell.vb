@@ -37,7 +37,7 @@ Friend NotInheritable Class AppShell
         Return My.Forms.RegisterForm
     End Function
 
-    Public Function avh() As FormatOptionsForm
+    Public Function GetFormatOptionsForm() As FormatOptionsForm
         Return My.Forms.FormatOptionsForm
     End Function
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The work of one download row: the transfer, the conversion and the file they write. The fields
-''' in globalModels.vb keep their old names; NOTES in the README's folder say what each holds.
+''' The work of one download row: the transfer, the conversion and the file they write. Its fields
+''' are declared in globalModels.vb.
 ''' </summary>
 Partial Public Class DownloadItem
 
@@ -17,35 +17,35 @@ Partial Public Class DownloadItem
     ''' file to write and pageUrl the page the link comes from. Each item gets its own row id.
     ''' </summary>
     Public Sub Initialize(ByVal link As String, ByVal title As String, ByVal destination As String, ByVal pageUrl As String, ByVal needsResolve As Boolean)
-        Name = link
-        Referer = title
-        Url = pageUrl
-        IsRetrying = needsResolve
-        Quality = "row" & Threading.Interlocked.Increment(_lastId).ToString()
+        MediaLink = link
+        Me.Title = title
+        Me.PageUrl = pageUrl
+        Me.NeedsResolve = needsResolve
+        RowId = "row" & Threading.Interlocked.Increment(_lastId).ToString()
         SetDestination(destination)
     End Sub
 
     ''' <summary>
     ''' Sets the file to write. While the transfer runs the file is moved there once it is done
-    ''' (IsQueued, with the new path in ErrorMessage).
+    ''' (IsMovePending, with the new path in MovedPath).
     ''' </summary>
     Public Sub SetDestination(ByVal path As String)
         Destination = NativeNetwork.constrVideoLocation(path)
-        If Downloaded = 1 Then
-            ErrorMessage = Destination
-            IsQueued = True
+        If State = 1 Then
+            MovedPath = Destination
+            IsMovePending = True
         Else
-            Cookie = Destination
+            TransferPath = Destination
         End If
     End Sub
 
     Public Sub StartDownload()
-        Downloaded = 1
+        State = 1
         StartedAt = Date.Now
         myRtmpDownload = New rtmpDownload
         AddHandler myRtmpDownload.progressDownload, AddressOf NativeNetwork.ActivePanel.myRtmpDownloader_progressDownload
         AddHandler myRtmpDownload.endDownload, AddressOf NativeNetwork.ActivePanel.myRtmpDownloader_endDownload
-        myRtmpDownload.download(Quality, Name, Cookie)
+        myRtmpDownload.download(RowId, MediaLink, TransferPath)
     End Sub
 
     ''' <summary>
@@ -53,11 +53,11 @@ Partial Public Class DownloadItem
     ''' </summary>
     Public Sub Start()
         ReleaseResources()
-        Cookie = Destination
-        IsQueued = False
-        IsPaused = False
-        Priority = 0
-        Downloaded = 0
+        TransferPath = Destination
+        IsMovePending = False
+        IsStopped = False
+        ConversionState = 0
+        State = 0
     End Sub
 
     Public Sub StopTransfer()
@@ -85,9 +85,9 @@ Partial Public Class DownloadItem
     ''' Cancels an item that is waiting or downloading; the row then shows it cancelled.
     ''' </summary>
     Public Sub Unblock()
-        If Downloaded < 2 Then
+        If State < 2 Then
             StopTransfer()
-            Downloaded = 6
+            State = 6
         End If
     End Sub
 
@@ -95,9 +95,9 @@ Partial Public Class DownloadItem
     ''' Drops the part written by a cancelled transfer and points the item back at its own file.
     ''' </summary>
     Public Sub ResetDestinationPath()
-        If Downloaded = 6 AndAlso IO.File.Exists(Cookie) Then IO.File.Delete(Cookie)
-        Cookie = Destination
-        IsQueued = False
+        If State = 6 AndAlso IO.File.Exists(TransferPath) Then IO.File.Delete(TransferPath)
+        TransferPath = Destination
+        IsMovePending = False
     End Sub
 
     ''' <summary>
@@ -105,29 +105,29 @@ Partial Public Class DownloadItem
     ''' applied yet, the file is done as it is.
     ''' </summary>
     Public Sub StartConversion()
-        If AppGlobals.SavePath = StringTable.GetString(2053699138) OrElse AppGlobals.ProxyAddress = String.Empty Then
-            Priority = 2
+        If AppGlobals.ChosenFormat = StringTable.GetString(2053699138) OrElse AppGlobals.FormatExtension = String.Empty Then
+            ConversionState = 2
             Return
         End If
-        Dim output As String = NativeNetwork.constrVideoLocation(IO.Path.ChangeExtension(Cookie, AppGlobals.ProxyAddress))
+        Dim output As String = NativeNetwork.constrVideoLocation(IO.Path.ChangeExtension(TransferPath, AppGlobals.FormatExtension))
         myConverter = New ExternalDownloader
-        IsResumable = True
-        myConverter.Start(Cookie, output, AppGlobals.ConversionArguments(), AddressOf OnConversionProgress, AddressOf OnConversionEnd, Nothing)
+        HasConversion = True
+        myConverter.Start(TransferPath, output, AppGlobals.ConversionArguments(), AddressOf OnConversionProgress, AddressOf OnConversionEnd, Nothing)
     End Sub
 
     Private Sub OnConversionProgress(ByVal progress As Integer, ByVal seconds As Integer, ByVal duration As Long, ByVal bytes As Long)
-        Retries = seconds
-        MaxRetries = progress
-        BytesWritten = duration - seconds
+        ConvertedSeconds = seconds
+        ConversionPercent = progress
+        ConversionSecondsLeft = duration - seconds
     End Sub
 
     Private Sub OnConversionEnd()
-        If myConverter.Succeeded AndAlso Not AppGlobals.IsDebugMode AndAlso IO.File.Exists(Cookie) Then IO.File.Delete(Cookie)
-        Priority = 2
+        If myConverter.Succeeded AndAlso Not AppGlobals.KeepIntermediateFiles AndAlso IO.File.Exists(TransferPath) Then IO.File.Delete(TransferPath)
+        ConversionState = 2
     End Sub
 
     Public Function GetSummary() As String
-        Dim text As String = Url & vbNewLine & Name & vbNewLine & Cookie & vbNewLine
+        Dim text As String = PageUrl & vbNewLine & MediaLink & vbNewLine & TransferPath & vbNewLine
         If myConverter IsNot Nothing Then text &= vbNewLine & myConverter.Log
         Return text
     End Function

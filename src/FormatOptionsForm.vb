@@ -27,7 +27,7 @@ Public Class FormatOptionsForm
 
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
         MyBase.OnShown(e)
-        Dim values As String() = {AppGlobals.ProxyAddress, AppGlobals.ProxyAuthToken, AppGlobals.UserAgent, AppGlobals.CookieData, CStr(AppGlobals.MaxFileSizeMb), AppGlobals.ProxyUser, AppGlobals.DefaultReferer, AppGlobals.ProxyPort, CStr(AppGlobals.MinChunkKb)}
+        Dim values As String() = {AppGlobals.FormatExtension, AppGlobals.AudioCodec, AppGlobals.VideoBitRate, AppGlobals.AudioBitRate, CStr(AppGlobals.SampleRate), AppGlobals.VideoCodec, AppGlobals.ExtraOptions, AppGlobals.FrameSize, CStr(AppGlobals.AudioChannels)}
         For i As Integer = 0 To 8
             _boxes(i).Text = values(i)
         Next
@@ -35,7 +35,7 @@ Public Class FormatOptionsForm
 
     Private Sub OnSave(ByVal sender As Object, ByVal e As EventArgs) Handles _saveButton.Click
         For i As Integer = 0 To 8
-            AppDataPaths.ReadIniObject(AppGlobals.SavePath & StringTable.wl(2053696777), StringTable.wl(_keys(i)), _boxes(i).Text)
+            AppDataPaths.ReadIniObject(AppGlobals.ChosenFormat & StringTable.wl(2053696777), StringTable.wl(_keys(i)), _boxes(i).Text)
         Next
         NativeNetwork.ActivePanel.retrieveFormat()
         Close()

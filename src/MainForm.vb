@@ -40,7 +40,7 @@ Public Class MainForm
         AppGlobals.DownloadPanel = DownloadView
         Dashboard = New DashboardControl With {.Dock = DockStyle.Fill, .Name = SearchGroup}
         Browser = New BrowserPanel With {.Dock = DockStyle.Fill, .Name = StringTable.GetString(2053688705)}
-        AppGlobals._mainWindow = Dashboard
+        AppGlobals._dashboard = Dashboard
         AppGlobals._browserPanel = Browser
         DownloadView.StatusItem = New BarStaticItem
         _panels.Controls.AddRange(New Control() {Dashboard, DownloadView, Browser})

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Takes several page URLs, one a line, and hands them on through NativeNetwork.ProxyList (Nothing
+''' Takes several page URLs, one a line, and hands them on through NativeNetwork.MultiLinkUrls (Nothing
 ''' when cancelled).
 ''' </summary>
 Public Class MultiLinkForm
@@ -18,7 +18,7 @@ Public Class MultiLinkForm
 
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
         MyBase.OnShown(e)
-        NativeNetwork.ProxyList = Nothing
+        NativeNetwork.MultiLinkUrls = Nothing
     End Sub
 
     Private Sub OnOk(ByVal sender As Object, ByVal e As EventArgs) Handles _okButton.Click
@@ -26,7 +26,7 @@ Public Class MultiLinkForm
         For Each line As String In _links.Lines
             If line.Trim() <> String.Empty Then links.Add(line.Trim())
         Next
-        NativeNetwork.ProxyList = links.ToArray()
+        NativeNetwork.MultiLinkUrls = links.ToArray()
         _links.Clear()
         Close()
     End Sub

@@ -3,10 +3,10 @@ Imports System.Text
 
 Module NativeNetwork
 
-    Public LastUrl As String
+    Public DownloadFolder As String
     Public DownloadItems As DownloadItem()
-    Public ProxyList As String()
-    Public FileFilters As String()
+    Public MultiLinkUrls As String()
+    Public FailedLinks As String()
     Public ActivePanel As alvono.downloadPanel
 
     ''' <summary>
@@ -52,11 +52,11 @@ Module NativeNetwork
     Public RetryDelaySeconds As Long = 15
     Public TotalSpeedLimit As Long = 0
     Public ThreadCount As Integer = 2
-    Public DefaultPriority As Integer = 1
+    Public ParallelConversions As Integer = 1
     Public UseProxy As Boolean = True
     Public ProxyHost As String = String.Empty
     Public ProxyUserName As String = String.Empty
-    Public IsShuttingDown As Boolean = False
+    Public ProxyEnabled As Boolean = False
     Public IsUpdating As Boolean = False
 
     ''' <summary>
@@ -66,21 +66,13 @@ Module NativeNetwork
         If DownloadItems Is Nothing Then ReDim DownloadItems(0)
     End Sub
 
-    Public Sub PrepareDownloadList()
-        PrepareItems()
-    End Sub
-
-    Public Sub cleanVideoInfo()
-        PrepareItems()
-    End Sub
-
     ''' <summary>
     ''' Reads the download folder, ending in a separator, from the settings.
     ''' </summary>
     Public Sub LoadState()
-        LastUrl = AppDataPaths.ReadIniString(StringTable.GetString(2053699093), StringTable.GetString(2053699168), String.Empty)
-        If LastUrl = String.Empty Then LastUrl = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        If Not LastUrl.EndsWith(IO.Path.DirectorySeparatorChar) Then LastUrl &= IO.Path.DirectorySeparatorChar
+        DownloadFolder = AppDataPaths.ReadIniString(StringTable.GetString(2053699093), StringTable.GetString(2053699168), String.Empty)
+        If DownloadFolder = String.Empty Then DownloadFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        If Not DownloadFolder.EndsWith(IO.Path.DirectorySeparatorChar) Then DownloadFolder &= IO.Path.DirectorySeparatorChar
     End Sub
 
     ''' <summary>
@@ -102,11 +94,7 @@ Module NativeNetwork
     Public Function SanitizeFileName(ByVal title As String, ByVal extension As String) As String
         If title Is Nothing Then Return String.Empty
         If extension <> String.Empty AndAlso title.EndsWith(extension, StringComparison.OrdinalIgnoreCase) Then title = title.Substring(0, title.Length - extension.Length)
-        Return ReplaceInvalidChars(title)
-    End Function
-
-    Public Function ReplaceInvalidChars(ByVal filename As String) As String
-        Return FormatTitle(filename, "_")
+        Return FormatTitle(title)
     End Function
 
     ''' <summary>
@@ -134,14 +122,6 @@ Module NativeNetwork
         Catch ex As Exception
             Return String.Empty
         End Try
-    End Function
-
-    Public Function GetPageText(ByVal url As String) As String
-        Return GetWebData(url)
-    End Function
-
-    Public Function GetPageContent(ByVal url As String) As String
-        Return GetWebData(url)
     End Function
 
     ''' <summary>

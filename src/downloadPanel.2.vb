@@ -26,11 +26,11 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub LoadSettings()
-        AppGlobals.SavePath = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053699424), String.Empty)
-        If AppGlobals.SavePath = String.Empty Then
-            AppGlobals.SavePath = StringTable.GetString(2053699443)
+        AppGlobals.ChosenFormat = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053699424), String.Empty)
+        If AppGlobals.ChosenFormat = String.Empty Then
+            AppGlobals.ChosenFormat = StringTable.GetString(2053699443)
         End If
-        QualityCombo.Text = AppGlobals.SavePath
+        QualityCombo.Text = AppGlobals.ChosenFormat
         Dim fs As String
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
         Dim maxThreads As Integer
@@ -45,18 +45,18 @@ Partial Public Class downloadPanel
         If Val(fs) < 0 Or Val(fs) > maxThreads Or fs = String.Empty Then NativeNetwork.ThreadCount = 2 Else NativeNetwork.ThreadCount = Val(fs)
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_frames", String.Empty)
-        ' Values outside 0..5 or a missing entry give a DefaultPriority of 1.
-        If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.DefaultPriority = 1 Else NativeNetwork.DefaultPriority = Val(fs)
+        ' Values outside 0..5 or a missing entry give a ParallelConversions of 1.
+        If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(fs)
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
-        ' AutoResume is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
+        ' DeleteRawFile is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
         ' FormClosing writes. Values 0 and 2..20 make it False.
         If Val(fs) < 0 Or Val(fs) > 20 Or fs = String.Empty Then
-            AppGlobals.AutoResume = True
+            AppGlobals.DeleteRawFile = True
         ElseIf Val(fs) = 1 Or fs = "yes" Then
-            AppGlobals.AutoResume = True
+            AppGlobals.DeleteRawFile = True
         Else
-            AppGlobals.AutoResume = False
+            AppGlobals.DeleteRawFile = False
         End If
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
@@ -73,15 +73,15 @@ Partial Public Class downloadPanel
         End If
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "what_proxy", String.Empty)
         If fs = String.Empty Then
-            NativeNetwork.IsShuttingDown = False
+            NativeNetwork.ProxyEnabled = False
         ElseIf fs = "yes" Then
-            NativeNetwork.IsShuttingDown = True
+            NativeNetwork.ProxyEnabled = True
         Else
-            NativeNetwork.IsShuttingDown = False
+            NativeNetwork.ProxyEnabled = False
         End If
         ' Both downloaders must already exist here. Nothing in this method catches a missing
         ' instance.
-        If NativeNetwork.IsShuttingDown Then
+        If NativeNetwork.ProxyEnabled Then
             myDownloader.isUsingProxy = 1
             myDownloaderAsync.isUsingProxy = 1
         Else
@@ -94,32 +94,32 @@ Partial Public Class downloadPanel
         myDownloaderAsync.proxyUser = NativeNetwork.ProxyUserName
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "ffmpeg_output_folder", String.Empty)
-        If fs <> String.Empty Then AppGlobals.ApiKeyName = fs
+        If fs <> String.Empty Then AppGlobals.FFmpegOutputFolder = fs
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "aviDumper_avi2ocx_folder", String.Empty)
-        If fs <> String.Empty Then AppGlobals.ApiBaseUrl = fs
+        If fs <> String.Empty Then AppGlobals.Avi2OcxFolder = fs
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "what_ffmpeg_intermediate_files", String.Empty)
         If fs = String.Empty Then
-            AppGlobals.IsDebugMode = False
+            AppGlobals.KeepIntermediateFiles = False
         ElseIf fs = "yes" Then
-            AppGlobals.IsDebugMode = True
+            AppGlobals.KeepIntermediateFiles = True
         Else
-            AppGlobals.IsDebugMode = False
+            AppGlobals.KeepIntermediateFiles = False
         End If
     End Sub
 
     Public Sub FormClosing()
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053699093), StringTable.GetString(2053699168), NativeNetwork.LastUrl)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053699093), StringTable.GetString(2053699168), NativeNetwork.DownloadFolder)
         AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "FSX_enable", NativeNetwork.ThreadCount.ToString.Trim)
         AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "proxy_name", NativeNetwork.ProxyHost)
         AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "proxy_user", NativeNetwork.ProxyUserName)
-        If NativeNetwork.IsShuttingDown Then
+        If NativeNetwork.ProxyEnabled Then
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "what_proxy", "yes")
         Else
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "what_proxy", "no")
         End If
 
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", AppGlobals.AutoResume)
-        If NativeNetwork.DefaultPriority > 1 Then
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", AppGlobals.DeleteRawFile)
+        If NativeNetwork.ParallelConversions > 1 Then
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "no")
         Else
             If SubtitleCheck.CheckState = CheckState.Checked Then
@@ -228,7 +228,7 @@ Partial Public Class downloadPanel
             part = Join(Split(_downloadMap(j), System.Environment.NewLine), String.Empty)
             QualityCombo.Items.Add(part)
         Next
-        QualityCombo.Text = AppGlobals.SavePath
+        QualityCombo.Text = AppGlobals.ChosenFormat
     End Sub
 
     Private Sub DrawLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles QualityCombo.DrawItem
@@ -445,15 +445,15 @@ Partial Public Class downloadPanel
     End Sub
 
     Public Sub addYoutubeVideo(ByVal file As String, ByVal title As String, ByVal originalURL As String)
-        ' The length is taken before cleanVideoInfo runs.
+        ' The length is taken before PrepareItems runs.
         Dim old As Long = NativeNetwork.DownloadItems.Length
-        NativeNetwork.cleanVideoInfo()
+        NativeNetwork.PrepareItems()
         ' ReDim Preserve to the old Length adds exactly one slot. With 3 items, indices become
         ' 0..3 and the new item goes at index 3, which is old.
         ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
-        ' The target is LastUrl, then the title, then ".flv", before constrVideoLocation adjusts
+        ' The target is DownloadFolder, then the title, then ".flv", before constrVideoLocation adjusts
         ' it.
-        Dim targetAddress As String = NativeNetwork.LastUrl + title + ".flv"
+        Dim targetAddress As String = NativeNetwork.DownloadFolder + title + ".flv"
         targetAddress = NativeNetwork.constrVideoLocation(targetAddress)
         Dim withEx As New DownloadItem
         withEx.Initialize(file, title, targetAddress, originalURL, False)
@@ -512,7 +512,7 @@ Partial Public Class downloadPanel
             intitle = Trim(intitle)
         Else
             returnLink = ExtractSourceUrl(toret)
-            Dim title As String = NativeNetwork.GetPageText(CStr(psUrl))
+            Dim title As String = NativeNetwork.GetWebData(CStr(psUrl))
             intitle = StringHelpers.ExtractBetween(title, "<title>", "</title>", 1, True)
             intitle = StringHelpers.ReplaceAllOccurrences(intitle, " - YouTube", String.Empty)
             intitle = StringHelpers.ReplaceAllOccurrences(intitle, "  ", String.Empty)

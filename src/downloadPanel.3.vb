@@ -49,8 +49,8 @@ Partial Public Class downloadPanel
                 DownloadTree.BeginUnboundLoad()
                 Dim t1 As TreeListNode = Nothing
                 Try
-                    Dim node As TreeListNode = DownloadTree.AppendNode(New Object() {av.Referer, String.Empty, 0, String.Empty}, t1)
-                    node.Tag = av.Quality
+                    Dim node As TreeListNode = DownloadTree.AppendNode(New Object() {av.Title, String.Empty, 0, String.Empty}, t1)
+                    node.Tag = av.RowId
                     node.ImageIndex = 3
                     node.SelectImageIndex = 3
                 Catch
@@ -75,7 +75,7 @@ Partial Public Class downloadPanel
         Dim _rval As Boolean = False
         For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                If NativeNetwork.DownloadItems(i).Url = uniqu And NativeNetwork.DownloadItems(i).IsCompleted = False Then
+                If NativeNetwork.DownloadItems(i).PageUrl = uniqu And NativeNetwork.DownloadItems(i).RemoveRequested = False Then
                     _rval = True
                     Exit For
                 End If
@@ -109,7 +109,7 @@ Partial Public Class downloadPanel
         For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
             If AppGlobals.IsLoading Then Exit Function
             If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                If NativeNetwork.DownloadItems(i).Priority = 1 Then Return True
+                If NativeNetwork.DownloadItems(i).ConversionState = 1 Then Return True
             End If
         Next
         Return False
@@ -148,12 +148,12 @@ L0:
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                    If NativeNetwork.DownloadItems(i).IsCompleted = True And NativeNetwork.DownloadItems(i).IsFailed = False Then
+                    If NativeNetwork.DownloadItems(i).RemoveRequested = True And NativeNetwork.DownloadItems(i).IsRemoved = False Then
                         For k As Integer = 0 To DownloadTree.Nodes.Count - 1
-                            If NativeNetwork.DownloadItems(i).Quality = DownloadTree.Nodes(k).Tag Then
+                            If NativeNetwork.DownloadItems(i).RowId = DownloadTree.Nodes(k).Tag Then
                                 Dim myNode As TreeListNode = DownloadTree.Nodes(k)
                                 DownloadTree.DeleteNode(myNode)
-                                NativeNetwork.DownloadItems(i).IsFailed = True
+                                NativeNetwork.DownloadItems(i).IsRemoved = True
                                 GoTo L0
                             End If
                         Next
@@ -165,26 +165,26 @@ L0:
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                    If NativeNetwork.DownloadItems(i).IsFailed = False Then
-                        If NativeNetwork.DownloadItems(i).Priority = 1 Then
+                    If NativeNetwork.DownloadItems(i).IsRemoved = False Then
+                        If NativeNetwork.DownloadItems(i).ConversionState = 1 Then
                             processingCount += 1
                         End If
 
                     End If
                 End If
             Next
-            If NativeNetwork.DefaultPriority > 1 Then
+            If NativeNetwork.ParallelConversions > 1 Then
                 SubtitleCheck.Enabled = False
-                AppGlobals.AutoResume = False
-                SubtitleCheck.Checked = AppGlobals.AutoResume
+                AppGlobals.DeleteRawFile = False
+                SubtitleCheck.Checked = AppGlobals.DeleteRawFile
             Else
                 If processingCount > 1 Then
                     SubtitleCheck.Enabled = False
-                    AppGlobals.AutoResume = False
-                    SubtitleCheck.Checked = AppGlobals.AutoResume
+                    AppGlobals.DeleteRawFile = False
+                    SubtitleCheck.Checked = AppGlobals.DeleteRawFile
                 Else
                     SubtitleCheck.Enabled = True
-                    SubtitleCheck.Checked = AppGlobals.AutoResume
+                    SubtitleCheck.Checked = AppGlobals.DeleteRawFile
                 End If
             End If
             If AppGlobals.IsLoading = True Then Exit Sub
@@ -193,10 +193,10 @@ L0:
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                    If NativeNetwork.DownloadItems(i).Downloaded = 1 And NativeNetwork.DownloadItems(i).IsPaused = False Then
+                    If NativeNetwork.DownloadItems(i).State = 1 And NativeNetwork.DownloadItems(i).IsStopped = False Then
                         reCount += 1
                     End If
-                    If NativeNetwork.DownloadItems(i).IsFailed = False Then workingCount += 1
+                    If NativeNetwork.DownloadItems(i).IsRemoved = False Then workingCount += 1
                 End If
             Next
             If AppGlobals.IsLoading = True Then Exit Sub
@@ -206,8 +206,8 @@ L0:
                     If AppGlobals.IsLoading = True Then Exit Sub
                     If Not NativeNetwork.DownloadItems(i) Is Nothing Then
 
-                        If NativeNetwork.DownloadItems(i).Downloaded = 0 And NativeNetwork.DownloadItems(i).IsPaused = False And NativeNetwork.DownloadItems(i).IsCompleted = False Then
-                            If Not NativeNetwork.DownloadItems(i).IsRetrying Then
+                        If NativeNetwork.DownloadItems(i).State = 0 And NativeNetwork.DownloadItems(i).IsStopped = False And NativeNetwork.DownloadItems(i).RemoveRequested = False Then
+                            If Not NativeNetwork.DownloadItems(i).NeedsResolve Then
                                 NativeNetwork.DownloadItems(i).StartDownload()
                                 Exit For
                             End If
@@ -219,64 +219,64 @@ L0:
             For local1 As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(local1) Is Nothing Then
-                    If NativeNetwork.DownloadItems(local1).IsEnabled = True Then
+                    If NativeNetwork.DownloadItems(local1).IsRowPending = True Then
                         Continue For
 
                     End If
-                    If NativeNetwork.DownloadItems(local1).IsFailed = False Then
+                    If NativeNetwork.DownloadItems(local1).IsRemoved = False Then
                         For listCounter As Integer = 0 To DownloadTree.Nodes.Count - 1
                             If AppGlobals.IsLoading = True Then Exit Sub
-                            If NativeNetwork.DownloadItems(local1).Quality = DownloadTree.Nodes(listCounter).Tag Then
-                                If NativeNetwork.DownloadItems(local1).Downloaded = 2 Then
+                            If NativeNetwork.DownloadItems(local1).RowId = DownloadTree.Nodes(listCounter).Tag Then
+                                If NativeNetwork.DownloadItems(local1).State = 2 Then
                                     'converting file
-                                    If NativeNetwork.DownloadItems(local1).Priority = 2 Then
-                                        If NativeNetwork.DownloadItems(local1).IsResumable Then
-                                            NativeNetwork.DownloadItems(local1).Cookie = NativeNetwork.DownloadItems(local1).Converter.OutputPath
+                                    If NativeNetwork.DownloadItems(local1).ConversionState = 2 Then
+                                        If NativeNetwork.DownloadItems(local1).HasConversion Then
+                                            NativeNetwork.DownloadItems(local1).TransferPath = NativeNetwork.DownloadItems(local1).Converter.OutputPath
                                         End If
                                         Dim fiile As Int64 = 0 'get information of file 
-                                        If System.IO.File.Exists(NativeNetwork.DownloadItems(local1).Cookie) Then
-                                            Dim myFile As New System.IO.FileInfo(NativeNetwork.DownloadItems(local1).Cookie)
+                                        If System.IO.File.Exists(NativeNetwork.DownloadItems(local1).TransferPath) Then
+                                            Dim myFile As New System.IO.FileInfo(NativeNetwork.DownloadItems(local1).TransferPath)
                                             fiile = myFile.Length
                                         Else
                                             fiile = 0
                                         End If
                                         If fiile < 1024 Then 'no file or something wrong with converting 
-                                            NativeNetwork.DownloadItems(local1).Downloaded = 6
-                                            System.IO.File.Delete(NativeNetwork.DownloadItems(local1).Cookie) 'delete  file 
+                                            NativeNetwork.DownloadItems(local1).State = 6
+                                            System.IO.File.Delete(NativeNetwork.DownloadItems(local1).TransferPath) 'delete  file 
                                             Dim localString As String
-                                            If NativeNetwork.DownloadItems(local1).IsResumable Then
+                                            If NativeNetwork.DownloadItems(local1).HasConversion Then
                                                 localString = Localization.OutputMissingText
                                             Else
                                                 localString = Localization.ConvertFailedText
                                             End If
-                                            modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 4, localString, StringTable.GetString(2053698110), 0, _accentColor, String.Empty, NativeNetwork.DownloadItems(local1).Referer)
-                                            NativeNetwork.DownloadItems(local1).Downloaded = 11 'state of convert failed 
+                                            modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 4, localString, StringTable.GetString(2053698110), 0, _accentColor, String.Empty, NativeNetwork.DownloadItems(local1).Title)
+                                            NativeNetwork.DownloadItems(local1).State = 11 'state of convert failed 
                                         Else  'all is good 
-                                            modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 2, Localization.ConvertDoneText, StringTable.GetString(2053698110), 100, _doneColor, String.Empty, NativeNetwork.DownloadItems(local1).Referer)
-                                            NativeNetwork.DownloadItems(local1).Downloaded = 10
+                                            modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 2, Localization.ConvertDoneText, StringTable.GetString(2053698110), 100, _doneColor, String.Empty, NativeNetwork.DownloadItems(local1).Title)
+                                            NativeNetwork.DownloadItems(local1).State = 10
                                         End If
-                                    ElseIf NativeNetwork.DownloadItems(local1).Priority = 1 Then
-                                        modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 1, Localization.ConvertProgressText & StringTable.GetString(2053693600) & NativeNetwork.DownloadItems(local1).Retries & StringTable.GetString(2053698058), NativeNetwork.DownloadItems(local1).MaxRetries.ToString() + StringTable.GetString(2053698055), NativeNetwork.DownloadItems(local1).MaxRetries.ToString(), _doneColor, NativeNetwork.FormatRemaining(NativeNetwork.DownloadItems(local1).BytesWritten), NativeNetwork.DownloadItems(local1).Referer)
+                                    ElseIf NativeNetwork.DownloadItems(local1).ConversionState = 1 Then
+                                        modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 1, Localization.ConvertProgressText & StringTable.GetString(2053693600) & NativeNetwork.DownloadItems(local1).ConvertedSeconds & StringTable.GetString(2053698058), NativeNetwork.DownloadItems(local1).ConversionPercent.ToString() + StringTable.GetString(2053698055), NativeNetwork.DownloadItems(local1).ConversionPercent.ToString(), _doneColor, NativeNetwork.FormatRemaining(NativeNetwork.DownloadItems(local1).ConversionSecondsLeft), NativeNetwork.DownloadItems(local1).Title)
                                     Else
-                                        modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
+                                        modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
                                     End If
-                                    If processingCount < NativeNetwork.DefaultPriority AndAlso (NativeNetwork.DownloadItems(local1).Priority = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
-                                        NativeNetwork.DownloadItems(local1).Priority = 1
+                                    If processingCount < NativeNetwork.ParallelConversions AndAlso (NativeNetwork.DownloadItems(local1).ConversionState = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
+                                        NativeNetwork.DownloadItems(local1).ConversionState = 1
                                         NativeNetwork.DownloadItems(local1).StartConversion()
                                         Exit Sub
                                     Else
-                                        If NativeNetwork.DownloadItems(local1).IsQueued Then
-                                            System.IO.File.Move(NativeNetwork.DownloadItems(local1).Cookie, NativeNetwork.DownloadItems(local1).ErrorMessage)
-                                            NativeNetwork.DownloadItems(local1).Cookie = NativeNetwork.DownloadItems(local1).ErrorMessage
-                                            NativeNetwork.DownloadItems(local1).IsQueued = False
+                                        If NativeNetwork.DownloadItems(local1).IsMovePending Then
+                                            System.IO.File.Move(NativeNetwork.DownloadItems(local1).TransferPath, NativeNetwork.DownloadItems(local1).MovedPath)
+                                            NativeNetwork.DownloadItems(local1).TransferPath = NativeNetwork.DownloadItems(local1).MovedPath
+                                            NativeNetwork.DownloadItems(local1).IsMovePending = False
                                         End If
                                     End If
-                                ElseIf NativeNetwork.DownloadItems(local1).Downloaded = 6 Then
+                                ElseIf NativeNetwork.DownloadItems(local1).State = 6 Then
                                     'cancel 
-                                    NativeNetwork.DownloadItems(local1).Extension = Localization.CancelledText
-                                    NativeNetwork.DownloadItems(local1).IsPaused = True
-                                    NativeNetwork.DownloadItems(local1).Downloaded = 6
-                                    modifyListItem(NativeNetwork.DownloadItems(local1).Quality, 4, NativeNetwork.DownloadItems(local1).Extension, 0, 0, _accentColor, String.Empty, String.Empty)
+                                    NativeNetwork.DownloadItems(local1).StatusText = Localization.CancelledText
+                                    NativeNetwork.DownloadItems(local1).IsStopped = True
+                                    NativeNetwork.DownloadItems(local1).State = 6
+                                    modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 4, NativeNetwork.DownloadItems(local1).StatusText, 0, 0, _accentColor, String.Empty, String.Empty)
                                 End If
                             End If
                         Next
@@ -348,7 +348,7 @@ L0:
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
                     NativeNetwork.DownloadItems(i).StopDownload()
                     NativeNetwork.DownloadItems(i).ReleaseResources()
-                    NativeNetwork.DownloadItems(i).IsCompleted = True
+                    NativeNetwork.DownloadItems(i).RemoveRequested = True
                 End If
 
 
@@ -363,7 +363,7 @@ L0:
     Private Sub StartQueuedDownloads()
         Try
             changeStateMultiple(False)
-            For i As Integer = 0 To NativeNetwork.ProxyList.Length - 1
+            For i As Integer = 0 To NativeNetwork.MultiLinkUrls.Length - 1
                 If NativeNetwork.IsUpdating = False AndAlso i = 5 Then
                     MsgBox(Localization.DownloadLimitText, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
                     Exit Sub
@@ -372,31 +372,31 @@ L0:
                     MsgBox(Localization.DownloadLimitText, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
                     Exit Sub
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698113))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053698113))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053698130))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698178))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053698178))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053698193))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053698246))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053698246))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053700907))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700894))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053700894))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053700969))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053701034))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053701034))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053701028))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053701102))) > 0 Then
-                    NativeNetwork.ProxyList(i) = StringTable.GetString(2053701107) + NativeNetwork.ProxyList(i).ToLower()
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053701102))) > 0 Then
+                    NativeNetwork.MultiLinkUrls(i) = StringTable.GetString(2053701107) + NativeNetwork.MultiLinkUrls(i).ToLower()
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700643))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053700643))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053700657))
                 End If
-                If InStr(LCase(NativeNetwork.ProxyList(i).ToLower()), LCase(StringTable.GetString(2053700734))) > 0 Then
+                If InStr(LCase(NativeNetwork.MultiLinkUrls(i).ToLower()), LCase(StringTable.GetString(2053700734))) > 0 Then
                     NativeNetwork.GetWebData(StringTable.GetString(2053700686))
                 End If
-                downloadURLAsync(NativeNetwork.ProxyList(i), NativeNetwork.ProxyList(i), False)
+                downloadURLAsync(NativeNetwork.MultiLinkUrls(i), NativeNetwork.MultiLinkUrls(i), False)
             Next
 
         Catch ex As Exception
@@ -418,7 +418,7 @@ L0:
     End Function
 
     Public Function hostreplaceWrongCharacters(ByVal filename As String) As String Implements Interfaces.IHost.replaceWrongCharacters
-        Return NativeNetwork.ReplaceInvalidChars(filename)
+        Return NativeNetwork.FormatTitle(filename)
     End Function
 
     Public Function hostHTMLtoString(ByRef VideoSource As String) As String Implements Interfaces.IHost.HTMLtoString

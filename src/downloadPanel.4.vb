@@ -15,11 +15,11 @@ Partial Public Class downloadPanel
         If QualityCombo.Text = StringTable.wl(2053695130) Then
             QualityCombo.Text = StringTable.wl(2053699443)
         End If
-        AppGlobals.SavePath = QualityCombo.Text
+        AppGlobals.ChosenFormat = QualityCombo.Text
         ' The text is upper-cased before matching, so each table entry must be upper-case to be
         ' chosen. Text that matches no entry applies no preset and leaves the current settings in
         ' place.
-        Select Case AppGlobals.SavePath.ToUpper
+        Select Case AppGlobals.ChosenFormat.ToUpper
             Case StringTable.wl(2053699443)
                 AppGlobals.ApplyFormatPreset5()
             Case StringTable.wl(2053699158)
@@ -67,33 +67,33 @@ Partial Public Class downloadPanel
         ' An empty INI value means the key is unset. In that case the current global value is kept
         ' rather than cleared.
         If proxy_address <> String.Empty Then
-            AppGlobals.ProxyAddress = proxy_address
+            AppGlobals.FormatExtension = proxy_address
         End If
         If proxy_user <> String.Empty Then
-            AppGlobals.ProxyUser = proxy_user
+            AppGlobals.VideoCodec = proxy_user
         End If
         If proxy_auth <> String.Empty Then
-            AppGlobals.ProxyAuthToken = proxy_auth
+            AppGlobals.AudioCodec = proxy_auth
         End If
         If user_agent <> String.Empty Then
-            AppGlobals.UserAgent = user_agent
+            AppGlobals.VideoBitRate = user_agent
         End If
         If cookie_data <> String.Empty Then
-            AppGlobals.CookieData = cookie_data
+            AppGlobals.AudioBitRate = cookie_data
         End If
         If default_referer <> String.Empty Then
-            AppGlobals.DefaultReferer = default_referer
+            AppGlobals.ExtraOptions = default_referer
         End If
         If proxy_port <> String.Empty Then
-            AppGlobals.ProxyPort = proxy_port
+            AppGlobals.FrameSize = proxy_port
         End If
         If max_file_size <> String.Empty Then
             ' Val reads only the leading number, so "12abc" gives 12 and text with no leading
             ' digits gives 0.
-            AppGlobals.MaxFileSizeMb = CLng(Val(max_file_size))
+            AppGlobals.SampleRate = CLng(Val(max_file_size))
         End If
         If min_chunk <> String.Empty Then
-            AppGlobals.MinChunkKb = CLng(Val(min_chunk))
+            AppGlobals.AudioChannels = CLng(Val(min_chunk))
         End If
         AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), QualityCombo.Text)
     End Sub
@@ -103,17 +103,17 @@ Partial Public Class downloadPanel
         ' rejected path.
         _cancelRequested = False
         Dim fromMultiFrm As Form = CType(AppShell.Forms.MultiLinkForm, Form)
-        ' ShowDialog blocks until the dialog closes. ProxyList is read only after that, so it must
+        ' ShowDialog blocks until the dialog closes. MultiLinkUrls is read only after that, so it must
         ' be filled by the time the dialog returns.
         fromMultiFrm.ShowDialog()
-        If NativeNetwork.ProxyList Is Nothing Then
+        If NativeNetwork.MultiLinkUrls Is Nothing Then
             Exit Sub
         End If
-        If NativeNetwork.ProxyList.Length > 0 Then
+        If NativeNetwork.MultiLinkUrls.Length > 0 Then
             ' Keyword filtering is skipped while an update runs, but the download thread is still
             ' started.
             If Not NativeNetwork.IsUpdating Then
-                NativeNetwork.ProxyList = FilterNewUrls(NativeNetwork.ProxyList)
+                NativeNetwork.MultiLinkUrls = FilterNewUrls(NativeNetwork.MultiLinkUrls)
                 If _activeCount > 0 Then
                     MsgBox(_activeCount.ToString & StringTable.wl(2053693600) & Localization.ExcludedLinksText, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, StringTable.wl(2053695034))
                     _activeCount = 0
@@ -138,7 +138,7 @@ Partial Public Class downloadPanel
 
             Dim arrayCout As Long
             arrayCout = NativeNetwork.DownloadItems.Length - 1
-            NativeNetwork.PrepareDownloadList()
+            NativeNetwork.PrepareItems()
             Dim dqiv As New DownloadItem()
             Dim ext As String = StringTable.wl(2053701601)
             title = NativeNetwork.SanitizeFileName(title, ext)
@@ -147,20 +147,20 @@ Partial Public Class downloadPanel
             If title.Length > 255 Then title = title.Substring(0, 255)
             title = title.Trim
             If title.Length = 0 Then title = StringTable.wl(2053701170)
-            dqiv.Initialize(url, title, NativeNetwork.LastUrl & title & StringTable.wl(2053698042), path, False)
-            ' The index was taken from the length before PrepareDownloadList and this ReDim, so
+            dqiv.Initialize(url, title, NativeNetwork.DownloadFolder & title & StringTable.wl(2053698042), path, False)
+            ' The index was taken from the length before PrepareItems and this ReDim, so
             ' the item goes into the slot at the old length minus one. The slot added here is left
             ' as Nothing, and every lookup loop skips Nothing entries.
             ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
             NativeNetwork.DownloadItems(CInt(arrayCout)) = dqiv
-            NativeNetwork.DownloadItems(CInt(arrayCout)).IsEnabled = False
+            NativeNetwork.DownloadItems(CInt(arrayCout)).IsRowPending = False
             AddListItem(path, title, url, NativeNetwork.DownloadItems(CInt(arrayCout)))
         Else
             Dim lastPos As Long
             ' This is a true append: the new last index equals the old length.
-            lastPos = NativeNetwork.FileFilters.Length
-            ReDim Preserve NativeNetwork.FileFilters(CInt(lastPos))
-            NativeNetwork.FileFilters(CInt(lastPos)) = path
+            lastPos = NativeNetwork.FailedLinks.Length
+            ReDim Preserve NativeNetwork.FailedLinks(CInt(lastPos))
+            NativeNetwork.FailedLinks(CInt(lastPos)) = path
             If _cancelRequested Then
                 MsgBox(Localization.LinkErrorText & StringTable.wl(2053693600) & path)
             End If
@@ -174,12 +174,12 @@ Partial Public Class downloadPanel
         If p = 0 Then
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                    ' Items are matched by their Quality value against the id the downloader
+                    ' Items are matched by their RowId value against the id the downloader
                     ' reports. Only the first match is updated.
-                    If NativeNetwork.DownloadItems(i).Quality = u Then
+                    If NativeNetwork.DownloadItems(i).RowId = u Then
                         ' Status 0 stores 2. Any other status stores 6 and deletes the file at the
-                        ' item's Cookie path if it exists.
-                        NativeNetwork.DownloadItems(i).Downloaded = 2
+                        ' item's TransferPath path if it exists.
+                        NativeNetwork.DownloadItems(i).State = 2
                         Exit For
                     End If
                 End If
@@ -188,11 +188,11 @@ Partial Public Class downloadPanel
             Try
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1
                     If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                        If NativeNetwork.DownloadItems(i).Quality = u Then
-                            NativeNetwork.DownloadItems(i).Downloaded = 6
-                            Dim fi As New IO.FileInfo(NativeNetwork.DownloadItems(i).Cookie)
+                        If NativeNetwork.DownloadItems(i).RowId = u Then
+                            NativeNetwork.DownloadItems(i).State = 6
+                            Dim fi As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
                             If fi.Exists Then
-                                IO.File.Delete(NativeNetwork.DownloadItems(i).Cookie)
+                                IO.File.Delete(NativeNetwork.DownloadItems(i).TransferPath)
                             End If
                             Exit For
                         End If
@@ -201,14 +201,14 @@ Partial Public Class downloadPanel
             Catch ex As Exception
                 ' When the loop throws, i still holds the index it had reached. A leftover file
                 ' under 1024 bytes is deleted, and a larger one is kept.
-                Dim fi2 As New IO.FileInfo(NativeNetwork.DownloadItems(i).Cookie)
+                Dim fi2 As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
                 If fi2.Length < 1024 Then
-                    IO.File.Delete(NativeNetwork.DownloadItems(i).Cookie)
+                    IO.File.Delete(NativeNetwork.DownloadItems(i).TransferPath)
                 End If
             End Try
-            ' After Exit For, i is the index of the item whose Quality matched u. Its LastBytes is
+            ' After Exit For, i is the index of the item whose RowId matched u. Its Percent is
             ' shown next to the error text.
-            modifyListItem(u, 4, NativeNetwork.GetErrorMessage(p), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).LastBytes, _accentColor, String.Empty, String.Empty)
+            modifyListItem(u, 4, NativeNetwork.GetErrorMessage(p), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).Percent, _accentColor, String.Empty, String.Empty)
         End If
     End Sub
     Private Sub UpdateProgress(ByVal uid As String, ByVal u As String, ByVal f As String, _
@@ -218,12 +218,12 @@ Partial Public Class downloadPanel
         Dim i As Integer
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                If NativeNetwork.DownloadItems(i).Quality = uid Then
-                    ' p1 is stored in Size and p2 in TotalBytes. The text shows p2 first, then p1,
+                If NativeNetwork.DownloadItems(i).RowId = uid Then
+                    ' p1 is stored in Size and p2 in BytesDone. The text shows p2 first, then p1,
                     ' then the speed.
                     NativeNetwork.DownloadItems(i).Size = CLng(p1)
-                    NativeNetwork.DownloadItems(i).TotalBytes = CLng(p2)
-                    NativeNetwork.DownloadItems(i).LastBytes = pe
+                    NativeNetwork.DownloadItems(i).BytesDone = CLng(p2)
+                    NativeNetwork.DownloadItems(i).Percent = pe
                     Exit For
                 End If
             End If
@@ -243,12 +243,12 @@ Partial Public Class downloadPanel
         Dim i As Integer
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                If NativeNetwork.DownloadItems(i).Quality = uid Then
-                    ' total goes to Size, done goes to TotalBytes, and the percent is kept in
-                    ' LastBytes. The failure row later shows that LastBytes value.
+                If NativeNetwork.DownloadItems(i).RowId = uid Then
+                    ' total goes to Size, done goes to BytesDone, and the percent is kept in
+                    ' Percent. The failure row later shows that Percent value.
                     NativeNetwork.DownloadItems(i).Size = CLng(total)
-                    NativeNetwork.DownloadItems(i).TotalBytes = CLng(done)
-                    NativeNetwork.DownloadItems(i).LastBytes = percent
+                    NativeNetwork.DownloadItems(i).BytesDone = CLng(done)
+                    NativeNetwork.DownloadItems(i).Percent = percent
                     Exit For
                 End If
             End If
@@ -267,8 +267,8 @@ Partial Public Class downloadPanel
             Dim i As Integer
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                    If NativeNetwork.DownloadItems(i).Quality = uid Then
-                        NativeNetwork.DownloadItems(i).Downloaded = 2
+                    If NativeNetwork.DownloadItems(i).RowId = uid Then
+                        NativeNetwork.DownloadItems(i).State = 2
                         Exit For
                     End If
                 End If
@@ -277,8 +277,8 @@ Partial Public Class downloadPanel
             Dim i As Integer
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                    If NativeNetwork.DownloadItems(i).Quality = uid Then
-                        NativeNetwork.DownloadItems(i).Downloaded = 6
+                    If NativeNetwork.DownloadItems(i).RowId = uid Then
+                        NativeNetwork.DownloadItems(i).State = 6
                         Exit For
                     End If
                 End If
@@ -286,7 +286,7 @@ Partial Public Class downloadPanel
             ' Any exception from updating the row is swallowed, so this end callback does not
             ' throw from here.
             Try
-                modifyListItem(uid, 4, NativeNetwork.GetErrorMessage(status), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).LastBytes, _accentColor, String.Empty, String.Empty)
+                modifyListItem(uid, 4, NativeNetwork.GetErrorMessage(status), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).Percent, _accentColor, String.Empty, String.Empty)
             Catch ex As Exception
             End Try
         End If
@@ -303,14 +303,14 @@ Partial Public Class downloadPanel
                 If NativeNetwork.DownloadItems(k) IsNot Nothing Then
                     Dim itm As TreeListNode
                     itm = DownloadTree.Selection(i)
-                    ' A tree node's Tag is compared with the item's Quality. Each selected node
+                    ' A tree node's Tag is compared with the item's RowId. Each selected node
                     ' cancels at most one item.
-                    If NativeNetwork.DownloadItems(k).Quality = itm.Tag Then
-                        ' The transfer is cancelled and stopped before IsCompleted is set, so the
+                    If NativeNetwork.DownloadItems(k).RowId = itm.Tag Then
+                        ' The transfer is cancelled and stopped before RemoveRequested is set, so the
                         ' item is already halted once it is marked.
                         NativeNetwork.DownloadItems(k).CancelTransfer()
                         NativeNetwork.DownloadItems(k).StopTransfer()
-                        NativeNetwork.DownloadItems(k).IsCompleted = True
+                        NativeNetwork.DownloadItems(k).RemoveRequested = True
                         Exit For
                     End If
                 End If
@@ -579,7 +579,7 @@ Partial Public Class downloadPanel
                 ' Both sides are lower-cased, so the fragment matches in any case. Only URLs that
                 ' contain it cost a page download.
                 If InStr(LCase(u(i).ToLower), LCase(StringTable.wl(2053685380))) > 0 Then
-                    s2 = NativeNetwork.GetPageContent(u(i))
+                    s2 = NativeNetwork.GetWebData(u(i))
                     ss = NormalizeTitle(s2)
                     ' A page whose title holds the marker is left out and counted in
                     ' _matchedCount. A Nothing entry is never fetched and is kept in the result.

@@ -139,15 +139,15 @@ Partial Public Class downloadPanel
                                 videoTitle = StringTable.GetString(2053701170)
                             End If
 
-                            ' The destination is LastUrl, then the title, then a fixed suffix. A
+                            ' The destination is DownloadFolder, then the title, then a fixed suffix. A
                             ' change to the title rules above changes the file path.
-                            video.Initialize(icon, videoTitle, NativeNetwork.LastUrl & videoTitle & StringTable.GetString(2053698042), inURL, False)
+                            video.Initialize(icon, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
 
                             ' ReDim Preserve with upper bound Length grows the array by exactly
                             ' one element.
                             ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
                             NativeNetwork.DownloadItems(index) = video
-                            NativeNetwork.DownloadItems(index).IsEnabled = False
+                            NativeNetwork.DownloadItems(index).IsRowPending = False
                             AddListItem(inURL, videoTitle, icon, NativeNetwork.DownloadItems(index))
                             AppGlobals.IsLoading = False
 
@@ -186,11 +186,11 @@ Partial Public Class downloadPanel
                         videoTitle = StringTable.GetString(2053701170)
                     End If
 
-                    video.Initialize(videoLink, videoTitle, NativeNetwork.LastUrl & videoTitle & StringTable.GetString(2053698042), inURL, False)
+                    video.Initialize(videoLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
 
                     ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
                     NativeNetwork.DownloadItems(index) = video
-                    NativeNetwork.DownloadItems(index).IsEnabled = False
+                    NativeNetwork.DownloadItems(index).IsRowPending = False
                     AddListItem(inURL, videoTitle, videoLink, NativeNetwork.DownloadItems(index))
                     AppGlobals.IsLoading = False
 
@@ -327,15 +327,15 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub SetCellEditor(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs) Handles DownloadTree.CustomNodeCellEdit
-        ' Items are matched by comparing Quality with the node's Tag. The failure states 1 and 6
-        ' are tested before Priority, so a failed item always shows the failed editor.
+        ' Items are matched by comparing RowId with the node's Tag. The failure states 1 and 6
+        ' are tested before ConversionState, so a failed item always shows the failed editor.
         If e.Column.FieldName = StringTable.GetString(2053697076) Then
             Dim i As Integer = 0
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If e.Node.Tag = NativeNetwork.DownloadItems(i).Quality Then
-                    If NativeNetwork.DownloadItems(i).Downloaded = 1 Or NativeNetwork.DownloadItems(i).Downloaded = 6 Then
+                If e.Node.Tag = NativeNetwork.DownloadItems(i).RowId Then
+                    If NativeNetwork.DownloadItems(i).State = 1 Or NativeNetwork.DownloadItems(i).State = 6 Then
                         e.RepositoryItem = IdleEditor
-                    ElseIf NativeNetwork.DownloadItems(i).Priority = 1 Then
+                    ElseIf NativeNetwork.DownloadItems(i).ConversionState = 1 Then
                         e.RepositoryItem = Me.ProgressEditor
                     Else
                         e.RepositoryItem = EtaEditor
@@ -353,13 +353,13 @@ Partial Public Class downloadPanel
             Exit Sub
         Else
             Dim i As Integer = 0
-            ' Every item whose Quality matches a selected node's Tag is handled, not just the
+            ' Every item whose RowId matches a selected node's Tag is handled, not just the
             ' first one. The work grows with selection count times item count.
             For i = 0 To DownloadTree.Selection.Count - 1
                 Dim j As Integer = 0
                 For j = 0 To NativeNetwork.DownloadItems.Length - 1
                     If Not NativeNetwork.DownloadItems(j) Is Nothing Then
-                        If NativeNetwork.DownloadItems(j).Quality = DownloadTree.Selection.Item(i).Tag Then
+                        If NativeNetwork.DownloadItems(j).RowId = DownloadTree.Selection.Item(i).Tag Then
                             NativeNetwork.DownloadItems(j).Unblock()
                             NativeNetwork.DownloadItems(j).ResetDestinationPath()
                         End If
@@ -382,7 +382,7 @@ Partial Public Class downloadPanel
                 Dim j As Integer = 0
                 For j = 0 To NativeNetwork.DownloadItems.Length - 1
                     If Not NativeNetwork.DownloadItems(j) Is Nothing Then
-                        If NativeNetwork.DownloadItems(j).Quality = DownloadTree.Nodes(i).Tag Then
+                        If NativeNetwork.DownloadItems(j).RowId = DownloadTree.Nodes(i).Tag Then
                             NativeNetwork.DownloadItems(j).Unblock()
                             NativeNetwork.DownloadItems(j).ResetDestinationPath()
                         End If
@@ -461,11 +461,11 @@ Partial Public Class downloadPanel
 
             If DownloadTree.Selection.Count = 1 Then
                 Dim i As Integer = 0
-                ' The loop does not stop at the first match, so each matching item with Downloaded
-                ' above 2 and Priority not 1 adds its own Start entry.
+                ' The loop does not stop at the first match, so each matching item with State
+                ' above 2 and ConversionState not 1 adds its own Start entry.
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = focusedNode.Tag Then
-                        If NativeNetwork.DownloadItems(i).Downloaded > 2 And Not NativeNetwork.DownloadItems(i).Priority = 1 Then
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = focusedNode.Tag Then
+                        If NativeNetwork.DownloadItems(i).State > 2 And Not NativeNetwork.DownloadItems(i).ConversionState = 1 Then
                             Dim menuItem9_resume As DevExpress.Utils.Menu.DXMenuItem
                             menuItem9_resume = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuStart, New System.EventHandler(AddressOf Me.StartItem))
                             menuItem9_resume.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
@@ -510,8 +510,8 @@ Partial Public Class downloadPanel
             ' matches. Any exception ends the method without a message.
             AppShell.Forms.MainForm.changeGroup(StringTable.GetString(2053688705))
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
-                    AppGlobals._browserPanel.Navigate(NativeNetwork.DownloadItems(i).Url)
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = node.Tag.ToString() Then
+                    AppGlobals._browserPanel.Navigate(NativeNetwork.DownloadItems(i).PageUrl)
                     Exit Sub
                 End If
             Next
@@ -533,9 +533,9 @@ Partial Public Class downloadPanel
                 Exit Sub
             End If
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                ' Only the first item with a matching Quality is started. Exceptions are
+                ' Only the first item with a matching RowId is started. Exceptions are
                 ' swallowed.
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = node.Tag.ToString() Then
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = node.Tag.ToString() Then
                     NativeNetwork.DownloadItems(i).Start()
                     Exit Sub
                 End If
@@ -569,10 +569,10 @@ Partial Public Class downloadPanel
             End Try
             Try
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                    ' Empty slots and failed items are skipped. Each Url is followed by the same
+                    ' Empty slots and failed items are skipped. Each PageUrl is followed by the same
                     ' separator string.
-                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso Not NativeNetwork.DownloadItems(i).IsFailed Then
-                        writer.Write(NativeNetwork.DownloadItems(i).Url)
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso Not NativeNetwork.DownloadItems(i).IsRemoved Then
+                        writer.Write(NativeNetwork.DownloadItems(i).PageUrl)
                         writer.Write(StringTable.GetString(2053698019))
                     End If
                 Next
@@ -596,11 +596,11 @@ Partial Public Class downloadPanel
         Else
             Dim i As Integer = 0
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso (NativeNetwork.DownloadItems(i).Downloaded = 6 Or NativeNetwork.DownloadItems(i).Downloaded = 11) Then
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso (NativeNetwork.DownloadItems(i).State = 6 Or NativeNetwork.DownloadItems(i).State = 11) Then
                     Dim j As Integer = 0
                     For j = 0 To DownloadTree.Nodes.Count - 1
-                        If NativeNetwork.DownloadItems(i).Quality = DownloadTree.Nodes(j).Tag Then
-                            NativeNetwork.DownloadItems(i).IsCompleted = True
+                        If NativeNetwork.DownloadItems(i).RowId = DownloadTree.Nodes(j).Tag Then
+                            NativeNetwork.DownloadItems(i).RemoveRequested = True
                             Exit For
                         End If
                     Next
@@ -618,7 +618,7 @@ Partial Public Class downloadPanel
             Dim i As Integer = 0
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 ' Only the first selected node is used, and only the first matching item is shown.
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = DownloadTree.Selection.Item(0).Tag Then
                     AppShell.Forms.TextViewForm.ContentTextBox.Text = NativeNetwork.DownloadItems(i).GetSummary()
                     AppShell.Forms.TextViewForm.Show()
                     Exit For
@@ -637,9 +637,9 @@ Partial Public Class downloadPanel
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 ' There is no Exit For, so each matching item opens the modal dialog in turn. The
                 ' dialog's edits are not read back here.
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
-                    AppShell.Forms.LinkEditForm.UrlTextBox.Text = NativeNetwork.DownloadItems(i).Url
-                    AppShell.Forms.LinkEditForm.NameTextBox.Text = NativeNetwork.DownloadItems(i).Name
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = DownloadTree.Selection.Item(0).Tag Then
+                    AppShell.Forms.LinkEditForm.UrlTextBox.Text = NativeNetwork.DownloadItems(i).PageUrl
+                    AppShell.Forms.LinkEditForm.NameTextBox.Text = NativeNetwork.DownloadItems(i).MediaLink
                     AppShell.Forms.LinkEditForm.ShowDialog()
                 End If
             Next
@@ -654,15 +654,15 @@ Partial Public Class downloadPanel
         Else
             Dim i As Integer = 0
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Quality = DownloadTree.Selection.Item(0).Tag Then
-                    ' Only the first matching item is considered. If its Priority is not 2,
+                If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = DownloadTree.Selection.Item(0).Tag Then
+                    ' Only the first matching item is considered. If its ConversionState is not 2,
                     ' nothing opens.
-                    If NativeNetwork.DownloadItems(i).Priority <> 2 Then
+                    If NativeNetwork.DownloadItems(i).ConversionState <> 2 Then
                         Exit For
                     End If
                     Try
-                        ' The Cookie value is handed to the shell. A launch failure is ignored.
-                        Process.Start(NativeNetwork.DownloadItems(i).Cookie)
+                        ' The TransferPath value is handed to the shell. A launch failure is ignored.
+                        Process.Start(NativeNetwork.DownloadItems(i).TransferPath)
                     Catch ex As Exception
 
                     End Try
@@ -679,11 +679,11 @@ Partial Public Class downloadPanel
 
         ' check if link already exists. If it exists, download is not viable
         Dim i As Integer = 0
-        ' The duplicate test compares Url exactly with each stored item. Unlike downloadURL, there
+        ' The duplicate test compares PageUrl exactly with each stored item. Unlike downloadURL, there
         ' is no five-item limit, no IsExcluded check and no timer start.
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                If NativeNetwork.DownloadItems(i).Url = inURL Then
+                If NativeNetwork.DownloadItems(i).PageUrl = inURL Then
                     Exit Sub
                 End If
             End If
@@ -718,22 +718,22 @@ Partial Public Class downloadPanel
 
         ' The first argument is empty and the last is True, where both downloadURL branches pass
         ' False.
-        video.Initialize(String.Empty, title, NativeNetwork.LastUrl & title & StringTable.GetString(2053698042), inURL, True)
+        video.Initialize(String.Empty, title, NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042), inURL, True)
 
         ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
         NativeNetwork.DownloadItems(index) = video
-        NativeNetwork.DownloadItems(index).IsEnabled = False
+        NativeNetwork.DownloadItems(index).IsRowPending = False
         AddListItem(inURL, title, String.Empty, NativeNetwork.DownloadItems(index))
 
     End Sub
 
     ''' <summary>
-    ''' Only the first item whose Url matches is changed.
+    ''' Only the first item whose PageUrl matches is changed.
     ''' </summary>
     Private Sub RenameItem(ByVal itemId As Integer, ByVal url As String, ByVal title As String, ByVal newName As String) Handles asyncDownloaderLink.linkResolved
         Dim i As Integer = 0
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
-            If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).Url = url Then
+            If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).PageUrl = url Then
                 title = NativeNetwork.FormatTitle(title, StringTable.GetString(2053701601))
                 If title.Length() > 255 Then
                     title = title.Substring(0, 255)
@@ -746,28 +746,28 @@ Partial Public Class downloadPanel
                 ' for the fixed unavailable title.
                 If newName.Length = 0 Then
                     title = Localization.UnavailableTitle
-                    NativeNetwork.DownloadItems(i).Referer = title
-                    NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.GetString(2053698042))
-                    modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
-                    NativeNetwork.DownloadItems(i).Extension = Localization.UnavailableExtension
-                    NativeNetwork.DownloadItems(i).IsPaused = True
-                    ' Downloaded is 6 while modifyListItem runs and 11 afterwards. That is the
+                    NativeNetwork.DownloadItems(i).Title = title
+                    NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042))
+                    modifyListItemTitle(NativeNetwork.DownloadItems(i).RowId, title)
+                    NativeNetwork.DownloadItems(i).StatusText = Localization.UnavailableExtension
+                    NativeNetwork.DownloadItems(i).IsStopped = True
+                    ' State is 6 while modifyListItem runs and 11 afterwards. That is the
                     ' value MarkRetryItems and SetCellEditor later see.
-                    NativeNetwork.DownloadItems(i).Downloaded = 6
-                    NativeNetwork.DownloadItems(i).IsCancelled = False
-                    NativeNetwork.DownloadItems(i).IsRetrying = False
-                    modifyListItem(NativeNetwork.DownloadItems(i).Quality, 4, NativeNetwork.DownloadItems(i).Extension, StringTable.GetString(2053698078), 0, _accentColor, String.Empty, String.Empty)
-                    NativeNetwork.DownloadItems(i).Downloaded = 11
+                    NativeNetwork.DownloadItems(i).State = 6
+                    NativeNetwork.DownloadItems(i).IsResolving = False
+                    NativeNetwork.DownloadItems(i).NeedsResolve = False
+                    modifyListItem(NativeNetwork.DownloadItems(i).RowId, 4, NativeNetwork.DownloadItems(i).StatusText, StringTable.GetString(2053698078), 0, _accentColor, String.Empty, String.Empty)
+                    NativeNetwork.DownloadItems(i).State = 11
                     Exit For
                 End If
                 ' For a normal rename, the destination follows the formatted title, while Name
                 ' takes newName, so the two can differ.
-                NativeNetwork.DownloadItems(i).Referer = title
-                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.GetString(2053698042))
-                modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
-                NativeNetwork.DownloadItems(i).Name = newName
-                NativeNetwork.DownloadItems(i).IsCancelled = False
-                NativeNetwork.DownloadItems(i).IsRetrying = False
+                NativeNetwork.DownloadItems(i).Title = title
+                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042))
+                modifyListItemTitle(NativeNetwork.DownloadItems(i).RowId, title)
+                NativeNetwork.DownloadItems(i).MediaLink = newName
+                NativeNetwork.DownloadItems(i).IsResolving = False
+                NativeNetwork.DownloadItems(i).NeedsResolve = False
                 Exit For
             End If
         Next

@@ -57,7 +57,7 @@ Partial Public Class downloadPanel
 
 
     ''' <summary>
-    ''' Resolves links for queued items flagged IsRetrying. Items with a local script are all
+    ''' Resolves links for queued items flagged NeedsResolve. Items with a local script are all
     ''' handled in one pass. Otherwise at most one other item is handled per call.
     ''' </summary>
     Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnimationTimer.Tick
@@ -73,7 +73,7 @@ Partial Public Class downloadPanel
 
         ' Null slots in NativeNetwork.DownloadItems are skipped here and in the loop below.
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
-            If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso NativeNetwork.DownloadItems(i).IsCancelled Then
+            If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso NativeNetwork.DownloadItems(i).IsResolving Then
                 cancelledCount = cancelledCount + 1
             End If
         Next
@@ -82,18 +82,18 @@ Partial Public Class downloadPanel
         ' waiting on the async lookup started below.
         If cancelledCount < 2 Then
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso (NativeNetwork.DownloadItems(i).IsRetrying And Not NativeNetwork.DownloadItems(i).IsCancelled) Then
+                If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso (NativeNetwork.DownloadItems(i).NeedsResolve And Not NativeNetwork.DownloadItems(i).IsResolving) Then
                     scriptPath = String.Empty
                     ' With no local script copy, the item goes to the marker check or to the async
                     ' lookup instead.
-                    If TryFindLocalCopy(NativeNetwork.DownloadItems(i).Url, scriptPath) Then
+                    If TryFindLocalCopy(NativeNetwork.DownloadItems(i).PageUrl, scriptPath) Then
                         ' If compiling fails or no script is loaded, both flags stay unchanged, so
                         ' the item is tried again on the next call.
                         If CompileScript(scriptPath) Then
                             title = String.Empty
                             linkUrl = String.Empty
                             If _downloadScript IsNot Nothing Then
-                                _downloadScript.getDownloadLink(NativeNetwork.DownloadItems(i).Url, linkUrl, title)
+                                _downloadScript.getDownloadLink(NativeNetwork.DownloadItems(i).PageUrl, linkUrl, title)
                                 AppGlobals.IsLoading = True
                                 lastIndex = NativeNetwork.DownloadItems.Length - 1
                                 NativeNetwork.PrepareItems()
@@ -112,25 +112,25 @@ Partial Public Class downloadPanel
                                 If title.Length = 0 Then
                                     title = StringTable.wl(2053688776)
                                 End If
-                                ' The path is NativeNetwork.LastUrl (the folder chosen in BrowseFolder),
+                                ' The path is NativeNetwork.DownloadFolder (the folder chosen in BrowseFolder),
                                 ' then the title, then a fixed suffix.
-                                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & title & StringTable.wl(2053698042))
-                                modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, title)
-                                NativeNetwork.DownloadItems(i).Referer = title
-                                NativeNetwork.DownloadItems(i).Name = linkUrl
+                                NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & title & StringTable.wl(2053698042))
+                                modifyListItemTitle(NativeNetwork.DownloadItems(i).RowId, title)
+                                NativeNetwork.DownloadItems(i).Title = title
+                                NativeNetwork.DownloadItems(i).MediaLink = linkUrl
                                 ' Clearing both flags keeps the item out of later passes.
-                                NativeNetwork.DownloadItems(i).IsCancelled = False
-                                NativeNetwork.DownloadItems(i).IsRetrying = False
+                                NativeNetwork.DownloadItems(i).IsResolving = False
+                                NativeNetwork.DownloadItems(i).NeedsResolve = False
                                 AppGlobals.IsLoading = False
                             End If
                         End If
                     Else
                         ' URLs containing this marker are resolved synchronously through
                         ' getWebLinkVimeo, and the loop stops after the first one.
-                        If InStr(LCase(NativeNetwork.DownloadItems(i).Url.ToLower()), LCase(StringTable.wl(2053686189))) > 0 Then
+                        If InStr(LCase(NativeNetwork.DownloadItems(i).PageUrl.ToLower()), LCase(StringTable.wl(2053686189))) > 0 Then
                             vimeoTitle = String.Empty
                             vimeoLink = String.Empty
-                            vimeoLink = getWebLinkVimeo(NativeNetwork.DownloadItems(i).Url, vimeoTitle)
+                            vimeoLink = getWebLinkVimeo(NativeNetwork.DownloadItems(i).PageUrl, vimeoTitle)
                             AppGlobals.IsLoading = True
                             vimeoLastIndex = NativeNetwork.DownloadItems.Length - 1
                             NativeNetwork.PrepareItems()
@@ -144,20 +144,20 @@ Partial Public Class downloadPanel
                             If vimeoTitle.Length = 0 Then
                                 vimeoTitle = StringTable.wl(2053688776)
                             End If
-                            NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.LastUrl & vimeoTitle & StringTable.wl(2053698042))
-                            modifyListItemTitle(NativeNetwork.DownloadItems(i).Quality, vimeoTitle)
-                            NativeNetwork.DownloadItems(i).Referer = vimeoTitle
-                            NativeNetwork.DownloadItems(i).Name = vimeoLink
-                            NativeNetwork.DownloadItems(i).IsCancelled = False
-                            NativeNetwork.DownloadItems(i).IsRetrying = False
+                            NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & vimeoTitle & StringTable.wl(2053698042))
+                            modifyListItemTitle(NativeNetwork.DownloadItems(i).RowId, vimeoTitle)
+                            NativeNetwork.DownloadItems(i).Title = vimeoTitle
+                            NativeNetwork.DownloadItems(i).MediaLink = vimeoLink
+                            NativeNetwork.DownloadItems(i).IsResolving = False
+                            NativeNetwork.DownloadItems(i).NeedsResolve = False
                             AppGlobals.IsLoading = False
                             Exit For
                         End If
                         ' The item is flagged cancelled before the async call, so later passes
                         ' skip it and it counts toward the limit above. The loop then stops, so
                         ' only one lookup starts per call.
-                        NativeNetwork.DownloadItems(i).IsCancelled = True
-                        myDownloaderAsync.getVideoLinkAsync(NativeNetwork.DownloadItems(i).Url)
+                        NativeNetwork.DownloadItems(i).IsResolving = True
+                        myDownloaderAsync.getVideoLinkAsync(NativeNetwork.DownloadItems(i).PageUrl)
                         Exit For
                     End If
                 End If
@@ -174,30 +174,30 @@ Partial Public Class downloadPanel
             MainApp.aus().avg().Show()
             Return
         End If
-        ' Only an exact match is copied into AppGlobals.SavePath and disables ClearButton. Any other
+        ' Only an exact match is copied into AppGlobals.ChosenFormat and disables ClearButton. Any other
         ' value fetches the format instead.
         If QualityCombo.Text = StringTable.wl(2053699138) Then
-            AppGlobals.SavePath = QualityCombo.Text
+            AppGlobals.ChosenFormat = QualityCombo.Text
             ClearButton.Enabled = False
         Else
             ClearButton.Enabled = True
             retrieveFormat()
         End If
         If QualityCombo.Text = StringTable.wl(2053697903) Then
-            AppGlobals.IsDebugMode = True
+            AppGlobals.KeepIntermediateFiles = True
         Else
-            AppGlobals.IsDebugMode = False
+            AppGlobals.KeepIntermediateFiles = False
         End If
-        ' This runs on every change that gets past the early return, even when AppGlobals.SavePath
+        ' This runs on every change that gets past the early return, even when AppGlobals.ChosenFormat
         ' was not changed above.
-        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), AppGlobals.SavePath)
+        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), AppGlobals.ChosenFormat)
     End Sub
 
 
     Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SubtitleCheck.CheckedChanged
-        AppGlobals.AutoResume = SubtitleCheck.Checked
+        AppGlobals.DeleteRawFile = SubtitleCheck.Checked
         ' blankScreen runs only when the box is cleared and a video is current.
-        If Not AppGlobals.AutoResume AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
+        If Not AppGlobals.DeleteRawFile AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
             AppGlobals.CurrentVideo.blankScreen()
         End If
     End Sub
@@ -217,16 +217,16 @@ Partial Public Class downloadPanel
 
     Private Sub BrowseFolder(ByVal sender As System.Object, _
                              ByVal e As System.EventArgs) Handles SelectFolderButton.Click
-        ' Exceptions are discarded. If one occurs after LastUrl is set, tbDownloadDir still shows
+        ' Exceptions are discarded. If one occurs after DownloadFolder is set, LocationTextBox still shows
         ' the old folder.
         Try
             FolderDialog.ShowDialog()
             ' An empty path, as after cancelling the dialog, leaves the saved folder unchanged.
             If (FolderDialog.SelectedPath <> String.Empty) Then
-                NativeNetwork.LastUrl = FolderDialog.SelectedPath & IO.Path.DirectorySeparatorChar
-                NativeNetwork.FormatTitle(NativeNetwork.LastUrl)
-                AppDataPaths.ReadIniObject(StringTable.wl(2053699093), StringTable.wl(2053699168), NativeNetwork.LastUrl)
-                LocationTextBox.Text = NativeNetwork.LastUrl
+                NativeNetwork.DownloadFolder = FolderDialog.SelectedPath & IO.Path.DirectorySeparatorChar
+                NativeNetwork.FormatTitle(NativeNetwork.DownloadFolder)
+                AppDataPaths.ReadIniObject(StringTable.wl(2053699093), StringTable.wl(2053699168), NativeNetwork.DownloadFolder)
+                LocationTextBox.Text = NativeNetwork.DownloadFolder
             End If
 
         Catch ex As Exception
@@ -240,12 +240,12 @@ Partial Public Class downloadPanel
                                     ByVal e As System.EventArgs) Handles BrowseButton.Click
         Dim i As Long
         ' The returned value is not used.
-        i = AppDataPaths.OpenWithShell(NativeNetwork.LastUrl, NativeNetwork.LastUrl, String.Empty)
+        i = AppDataPaths.OpenWithShell(NativeNetwork.DownloadFolder, NativeNetwork.DownloadFolder, String.Empty)
     End Sub
 
     Private Sub ShowOptionsPanel(ByVal sender As System.Object, _
                                  ByVal e As System.EventArgs) Handles ClearButton.Click
-        MainApp.aus().avh().Show()
+        MainApp.aus().GetFormatOptionsForm().Show()
 
     End Sub
 

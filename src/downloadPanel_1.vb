@@ -104,8 +104,8 @@ Partial Public Class downloadPanel
             ' Runs after LoadLanguage, so the panel texts are set from the language just loaded.
             setMainLanguage()
             NativeNetwork.LoadState()
-            ' Read after LoadState, which restores the last address into LastUrl.
-            LocationTextBox.Text = NativeNetwork.LastUrl
+            ' Read after LoadState, which reads the download folder into DownloadFolder.
+            LocationTextBox.Text = NativeNetwork.DownloadFolder
             downloaderLink = New videoDownloaderLib.linkClass()
             myDownloader.setLicenceKey(0, 0, 0, 0)
             asyncDownloaderLink = New videoDownloaderLib.linkClass()
@@ -113,7 +113,7 @@ Partial Public Class downloadPanel
             ' ReDim with an upper bound of 0 leaves one element at index 0, not an empty array.
             ' Any previous contents are dropped.
             ReDim NativeNetwork.DownloadItems(0)
-            ReDim NativeNetwork.FileFilters(0)
+            ReDim NativeNetwork.FailedLinks(0)
             NativeNetwork.ActivePanel = Me
             AppGlobals.Initialize()
             Dim storedVersion As String = AppDataPaths.ReadIniString(StringTable.GetString(2053696538), StringTable.GetString(2053693635), String.Empty)

@@ -1,28 +1,28 @@
 Public Class DownloadItem
-    Public Name As String
-    Public Url As String
-    Public Referer As String
-    Public Cookie As String
+    Public MediaLink As String
+    Public PageUrl As String
+    Public Title As String
+    Public TransferPath As String
     Public Size As Long
     ''' <summary>
     ''' Byte counts are Long so files over 2 GB (2,147,483,647 bytes) do not overflow.
     ''' </summary>
-    Public Downloaded As Long = 0
-    Public IsPaused As Boolean = False
-    Public Extension As String
-    Public Quality As String
+    Public State As Long = 0
+    Public IsStopped As Boolean = False
+    Public StatusText As String
+    Public RowId As String
     Public Speed As Long
     Public ElapsedSeconds As Long
-    Public TotalBytes As Long
+    Public BytesDone As Long
     Public Destination As String
-    Public LastBytes As Long
+    Public Percent As Long
     Public StartedAt As Date
-    Public IsCompleted As Boolean = False
-    Public IsFailed As Boolean = False
-    Public IsEnabled As Boolean = True
-    Public IsQueued As Boolean = False
-    Public ErrorMessage As String = String.Empty
-    Public Priority As Integer = 0
+    Public RemoveRequested As Boolean = False
+    Public IsRemoved As Boolean = False
+    Public IsRowPending As Boolean = True
+    Public IsMovePending As Boolean = False
+    Public MovedPath As String = String.Empty
+    Public ConversionState As Integer = 0
     ''' <summary>
     ''' Each new item reads its default folder from the string table when it is constructed.
     ''' </summary>
@@ -34,15 +34,15 @@ Public Class DownloadItem
     ''' </summary>
     Friend WithEvents myConverter As ExternalDownloader
     Friend WithEvents myRtmpDownload As rtmpDownload
-    Public Retries As Integer
-    Public MaxRetries As Integer
+    Public ConvertedSeconds As Integer
+    Public ConversionPercent As Integer
     Public BytesRead As Long
-    Public BytesWritten As Long
-    Public IsResumable As Boolean
+    Public ConversionSecondsLeft As Long
+    Public HasConversion As Boolean
     Private strTitle As String
     Private blnHaveTitle As Boolean = False
-    Public IsRetrying As Boolean = False
-    Public IsCancelled As Boolean = False
+    Public NeedsResolve As Boolean = False
+    Public IsResolving As Boolean = False
 
     Private Delegate Sub StatusHandler(ByVal input_file As String, ByVal output_file As String)
 End Class

@@ -28,7 +28,7 @@ Public Class rtmpDownload
         Dim status As Integer = 0
         Try
             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(url), HttpWebRequest)
-            If NativeNetwork.IsShuttingDown Then
+            If NativeNetwork.ProxyEnabled Then
                 request.Proxy = New WebProxy(NativeNetwork.ProxyHost)
                 Dim user() As String = (NativeNetwork.ProxyUserName & ":").Split(":"c)
                 request.Proxy.Credentials = New NetworkCredential(user(0), user(1))

@@ -11,7 +11,7 @@ Public Class ConversionTests
                Dim index As Integer = Panel.QualityCombo.Items.IndexOf(StringTable.GetString(format))
                If index >= 0 Then Panel.QualityCombo.SelectedIndex = index Else Panel.QualityCombo.Text = StringTable.GetString(format)
            End Sub)
-        Assert.Equal(StringTable.GetString(format), AppGlobals.SavePath)
+        Assert.Equal(StringTable.GetString(format), AppGlobals.ChosenFormat)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -33,12 +33,12 @@ Public Class ConversionTests
         Dim clip As String = Path.Combine(Harness.Root, "clip.avi")
         Run("ffmpeg", "-y -f lavfi -i testsrc=duration=1:size=160x120:rate=10 -f lavfi -i sine=duration=1 -c:v mpeg4 -c:a pcm_s16le """ & clip & """")
         ChooseFormat(2053699443)
-        Assert.Equal("mp4", AppGlobals.ProxyAddress)
+        Assert.Equal("mp4", AppGlobals.FormatExtension)
         DownloadTests.Paste(DownloadTests.ServePage("owl", "Owl video", File.ReadAllBytes(clip)))
         Assert.True(WaitUntil(Function() DownloadTests.RowText("Owl video") = Localization.ConvertDoneText, 60), DownloadTests.RowText("Owl video"))
-        Dim converted As String = Path.Combine(NativeNetwork.LastUrl, "Owl video" & StringTable.GetString(2053698042) & ".mp4")
+        Dim converted As String = Path.Combine(NativeNetwork.DownloadFolder, "Owl video" & StringTable.GetString(2053698042) & ".mp4")
         Assert.Contains("mp4", Run("ffprobe", "-v error -show_entries format=format_name -of csv=p=0 """ & converted & """"))
-        Assert.False(File.Exists(Path.Combine(NativeNetwork.LastUrl, "Owl video" & StringTable.GetString(2053698042))))
+        Assert.False(File.Exists(Path.Combine(NativeNetwork.DownloadFolder, "Owl video" & StringTable.GetString(2053698042))))
     End Sub
 
     <Fact>
@@ -56,7 +56,7 @@ Public Class ConversionTests
         Dim bytes As Byte() = DownloadTests.RandomBytes(4000, 12)
         DownloadTests.Paste(DownloadTests.ServePage("elk", "Elk video", bytes))
         Assert.True(WaitUntil(Function() DownloadTests.RowText("Elk video") = Localization.ConvertDoneText), DownloadTests.RowText("Elk video"))
-        Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Elk video" & StringTable.GetString(2053698042))))
+        Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(NativeNetwork.DownloadFolder, "Elk video" & StringTable.GetString(2053698042))))
     End Sub
 
     <Fact>
@@ -98,7 +98,7 @@ Public Class ConversionTests
                Harness.Main().changeGroup(MainForm.DownloadGroup)
                Panel.ClearButton.PerformClick()
            End Sub)
-        Dim options As FormatOptionsForm = Ui(Function() MainApp.aus().avh())
+        Dim options As FormatOptionsForm = Ui(Function() MainApp.aus().GetFormatOptionsForm())
         Assert.True(Ui(Function() options.Visible))
         Ui(Sub()
                Dim boxes As TextBox() = options.Controls.OfType(Of TableLayoutPanel).Single().Controls.OfType(Of TextBox).ToArray()
@@ -106,7 +106,7 @@ Public Class ConversionTests
                boxes(0).Text = "mkv"
                options.Controls.OfType(Of Button).Single().PerformClick()
            End Sub)
-        Assert.Equal("mkv", AppGlobals.ProxyAddress)
+        Assert.Equal("mkv", AppGlobals.FormatExtension)
         AppDataPaths.ReadIniObject(StringTable.GetString(2053699443) & StringTable.GetString(2053696777), StringTable.GetString(2053701438), String.Empty)
     End Sub
 

@@ -26,7 +26,7 @@ Public Class DownloadTests
     ''' </summary>
     Friend Shared Sub ClearRows()
         Ui(Sub() Panel.cancelEvrything())
-        Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Referer & "," & d.Downloaded & "," & d.IsCompleted & "," & d.IsFailed & "," & d.IsEnabled)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
+        Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Title & "," & d.State & "," & d.RemoveRequested & "," & d.IsRemoved & "," & d.IsRowPending)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
         WaitUntil(Function() NativeNetwork.DownloadItems.Length = 1)
         ConversionTests.ChooseFormat(2053699138)
     End Sub
@@ -56,8 +56,8 @@ Public Class DownloadTests
         Paste(ServePage("cat", "Cat video", first))
         Paste(ServePage("dog", "Dog video", second))
         Assert.True(WaitUntil(Function() RowText("Cat video") = Localization.ConvertDoneText AndAlso RowText("Dog video") = Localization.ConvertDoneText), RowText("Cat video") & " / " & RowText("Dog video") & " msgs:" & String.Join(";", Harness.Messages) & " items:" & NativeNetwork.DownloadItems.Length & " rows:" & Ui(Function() Panel.DownloadTree.Nodes.Count))
-        Assert.Equal(first, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Cat video" & StringTable.GetString(2053698042))))
-        Assert.Equal(second, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Dog video" & StringTable.GetString(2053698042))))
+        Assert.Equal(first, File.ReadAllBytes(Path.Combine(NativeNetwork.DownloadFolder, "Cat video" & StringTable.GetString(2053698042))))
+        Assert.Equal(second, File.ReadAllBytes(Path.Combine(NativeNetwork.DownloadFolder, "Dog video" & StringTable.GetString(2053698042))))
         Assert.Contains("2", Ui(Function() Panel.StatusItem.Caption))
     End Sub
 

@@ -28,7 +28,7 @@ Public Class ScriptTests
         Try
             DownloadTests.Paste(page)
             Assert.True(WaitUntil(Function() DownloadTests.RowText("Script Newt & pond") = Localization.ConvertDoneText, 60), String.Join(";", Harness.Messages))
-            Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(NativeNetwork.LastUrl, "Script Newt & pond" & StringTable.GetString(2053698042))))
+            Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(NativeNetwork.DownloadFolder, "Script Newt & pond" & StringTable.GetString(2053698042))))
         Finally
             File.Delete(ScriptPath)
         End Try

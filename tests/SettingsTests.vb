@@ -45,7 +45,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub TheChosenFolderIsShownUsedAndRestored()
         DownloadTests.ClearRows()
-        Dim previous As String = NativeNetwork.LastUrl
+        Dim previous As String = NativeNetwork.DownloadFolder
         Dim folder As String = Path.Combine(Harness.Root, "chosen")
         Directory.CreateDirectory(folder)
         Try
@@ -58,13 +58,13 @@ Public Class SettingsTests
             Assert.Equal(folder & Path.DirectorySeparatorChar, Ui(Function() Panel.LocationTextBox.Text))
             Dim bytes As Byte() = DownloadTests.RandomBytes(3000, 30)
             DownloadTests.Paste(DownloadTests.ServePage("mole", "Mole video", bytes))
-            Assert.True(WaitUntil(Function() DownloadTests.RowText("Mole video") = Localization.ConvertDoneText), DownloadTests.RowText("Mole video") & "|" & AppGlobals.SavePath & "|" & AppGlobals.ProxyAddress & "|" & NativeNetwork.IsShuttingDown & "|" & String.Join(";", Harness.Messages))
+            Assert.True(WaitUntil(Function() DownloadTests.RowText("Mole video") = Localization.ConvertDoneText), DownloadTests.RowText("Mole video") & "|" & AppGlobals.ChosenFormat & "|" & AppGlobals.FormatExtension & "|" & NativeNetwork.ProxyEnabled & "|" & String.Join(";", Harness.Messages))
             Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(folder, "Mole video" & StringTable.GetString(2053698042))))
-            NativeNetwork.LastUrl = previous
+            NativeNetwork.DownloadFolder = previous
             NativeNetwork.LoadState()
-            Assert.Equal(folder & Path.DirectorySeparatorChar, NativeNetwork.LastUrl)
+            Assert.Equal(folder & Path.DirectorySeparatorChar, NativeNetwork.DownloadFolder)
         Finally
-            NativeNetwork.LastUrl = previous
+            NativeNetwork.DownloadFolder = previous
             AppDataPaths.ReadIniObject(StringTable.GetString(2053699093), StringTable.GetString(2053699168), previous)
         End Try
     End Sub
@@ -73,7 +73,7 @@ Public Class SettingsTests
     Public Sub SavedSettingsRoundTripAndTheProxyReachesBothDownloaders()
         Dim loadSettings As Reflection.MethodInfo = GetType(downloadPanel).GetMethod("LoadSettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Try
-            NativeNetwork.IsShuttingDown = True
+            NativeNetwork.ProxyEnabled = True
             NativeNetwork.ProxyHost = "127.0.0.1:3128"
             NativeNetwork.ThreadCount = 1
             Ui(Sub()
@@ -83,13 +83,13 @@ Public Class SettingsTests
                    Catch ex As NullReferenceException
                    End Try
                End Sub)
-            NativeNetwork.IsShuttingDown = False
+            NativeNetwork.ProxyEnabled = False
             NativeNetwork.ProxyHost = String.Empty
             NativeNetwork.ThreadCount = 2
-            AppGlobals.AutoResume = False
+            AppGlobals.DeleteRawFile = False
             Ui(Sub() loadSettings.Invoke(Panel, Nothing))
-            Assert.True(AppGlobals.AutoResume)
-            Assert.True(NativeNetwork.IsShuttingDown)
+            Assert.True(AppGlobals.DeleteRawFile)
+            Assert.True(NativeNetwork.ProxyEnabled)
             Assert.Equal(1, NativeNetwork.ThreadCount)
             For Each link As videoDownloaderLib.DownloadLink In {Panel.myDownloader, Panel.myDownloaderAsync}
                 Assert.Equal({"1", "127.0.0.1:3128"}, {CStr(link.isUsingProxy), link.proxyName})
