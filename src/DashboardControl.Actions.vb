@@ -10,104 +10,104 @@ Partial Public NotInheritable Class DashboardControl
     Inherits UserControl
 
     ''' <summary>
-    ''' Writes the search text, limit, sort and view, one flag per known group-combo item, then the
+    ''' Writes the search text, limit, sort and view, one flag per known sites-combo item, then the
     ''' download-all flag. All values go to the same section.
     ''' </summary>
     Public Sub SaveSettings()
 
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673458), GetSearchBox().Text)
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673411), GetLimitSpin().Text)
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673425), GetSortCombo().Text)
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672992), GetViewCombo().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673458), SearchBox().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673411), LimitSpin().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673425), SortCombo().Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672992), ViewCombo().Text)
 
         Dim i As Integer = 0
 
-        While (i < GetGroupCombo().CheckBoxItems.Count)
+        While (i < SitesCombo().CheckBoxItems.Count)
 
             ' Each of the ten known item texts maps to its own key. A checked item writes one
             ' value and an unchecked item the other. Items whose text matches none of them are not
             ' written.
-            If CType(GetGroupCombo().CheckBoxItems(i), PresentationControls.CheckBoxComboBoxItem).CheckState = CheckState.Checked Then
+            If CType(SitesCombo().CheckBoxItems(i), PresentationControls.CheckBoxComboBoxItem).CheckState = CheckState.Checked Then
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673009), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672965), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673067), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673087), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673026), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673046), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673124), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673103), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673107), StringTable.GetString(2053699101))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673191), StringTable.GetString(2053699101))
                 End If
 
             Else
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673009), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671449) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053672965), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671498) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673067), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671492) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673087), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671535) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673026), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053669601) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673046), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671545) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673124), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053672577) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673103), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671370) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673107), StringTable.GetString(2053699146))
                 End If
 
-                If GetGroupCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
+                If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671057) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673191), StringTable.GetString(2053699146))
                 End If
 
@@ -173,13 +173,13 @@ Partial Public NotInheritable Class DashboardControl
 
             Dim resizer As ImageResizer = New ImageResizer
             ' The image is redrawn to the picture box's current size with a corner radius of 5.
-            Dim img As Bitmap = resizer.CreateRoundedCorners(original, GetLogoPictureBox().Width, GetLogoPictureBox().Height, 5)
+            Dim img As Bitmap = resizer.CreateRoundedCorners(original, PreviewPictureBox().Width, PreviewPictureBox().Height, 5)
             original.Dispose()
             ms.Dispose()
 
             ' Shown on the window's thread, and only while this is still the latest selection's load.
             Dim loader As Thread = Thread.CurrentThread
-            GetLogoPictureBox().Invoke(Sub() If _loadThread Is loader Then GetLogoPictureBox().Image = img)
+            PreviewPictureBox().Invoke(Sub() If _loadThread Is loader Then PreviewPictureBox().Image = img)
 
         Catch ex As Exception
 
@@ -189,7 +189,7 @@ Partial Public NotInheritable Class DashboardControl
 
     Private Sub OnSelectionPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles _treeVideos.DoubleClick
 
-        If GetNavigationTree().Selection.Count = 0 Then : Return : End If
+        If ResultsTree().Selection.Count = 0 Then : Return : End If
         PlayCurrentVideo()
 
     End Sub
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class DashboardControl
     Private Sub AnimatePanelSlide(ByVal sender As Object, ByVal e As System.EventArgs) Handles _timerAnimate.Tick
 
         ' The timer is re-enabled on every tick and only turned off by the snap below.
-        GetRefreshTimer().Enabled = True
+        GetAnimationTimer().Enabled = True
 
         Dim a As Integer = CInt(GetDetailSplitter().Width / 10)
 
@@ -216,7 +216,7 @@ Partial Public NotInheritable Class DashboardControl
             If GetDetailSplitter().Left <= 10 Then
                 GetDetailSplitter().Left = 0
                 GetDetailSplitter().Dock = DockStyle.Fill
-                GetRefreshTimer().Enabled = False
+                GetAnimationTimer().Enabled = False
 
             End If
         End If
@@ -229,23 +229,23 @@ Partial Public NotInheritable Class DashboardControl
     ''' </summary>
     Public Sub SelectNodeByTag(ByVal e As String)
 
-        If GetNavigationTree() Is Nothing Then : Return : End If
-        If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+        If ResultsTree() Is Nothing Then : Return : End If
+        If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
         Dim i As Integer = 0
 
-        While (i < GetNavigationTree().Nodes.Count)
-            GetNavigationTree().Nodes.Item(i).Selected = False
+        While (i < ResultsTree().Nodes.Count)
+            ResultsTree().Nodes.Item(i).Selected = False
             i = i + 1
         End While
 
         Dim j As Integer = 0
 
-        While (j < GetNavigationTree().Nodes.Count)
+        While (j < ResultsTree().Nodes.Count)
 
-            If GetNavigationTree().Nodes.Item(j).Item(7) = e Then
+            If ResultsTree().Nodes.Item(j).Item(7) = e Then
 
-                DisplayNode(GetNavigationTree().Nodes.Item(j))
+                DisplayNode(ResultsTree().Nodes.Item(j))
 
                 ' Leaving the loop here keeps j at the match. j equal to Nodes.Count below means
                 ' no match.
@@ -255,9 +255,9 @@ Partial Public NotInheritable Class DashboardControl
             j = j + 1
         End While
 
-        If j < GetNavigationTree().Nodes.Count Then
-            GetNavigationTree().Nodes.Item(j).Selected = True
-            GetNavigationTree().MakeNodeVisible(GetNavigationTree().Nodes.Item(j))
+        If j < ResultsTree().Nodes.Count Then
+            ResultsTree().Nodes.Item(j).Selected = True
+            ResultsTree().MakeNodeVisible(ResultsTree().Nodes.Item(j))
         End If
 
     End Sub
@@ -277,11 +277,11 @@ Partial Public NotInheritable Class DashboardControl
 
                 GetDetailSplitter().Dock = DockStyle.None
 
-                GetRefreshTimer().Enabled = True
+                GetAnimationTimer().Enabled = True
 
             End If
 
-            If GetNavigationTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
+            If ResultsTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
             If e Is Nothing Then : ClearDetails() : Return : End If
 
             Dim link As String
@@ -301,14 +301,14 @@ Partial Public NotInheritable Class DashboardControl
             End If
 
             _playerPanel.ResetPlayer()
-            GetLogoPictureBox().Visible = True
+            PreviewPictureBox().Visible = True
 
             _playerPanel.Visible = False
-            GetLogoPictureBox().Image = Nothing
-            GetLogoPictureBox().BackColor = Color.Black
+            PreviewPictureBox().Image = Nothing
+            PreviewPictureBox().BackColor = Color.Black
             ' Column 7 is kept in the picture box Tag. PlayCurrentVideo and
             ' OnDownloadCurrentClicked read it from there rather than from the node.
-            GetLogoPictureBox().Tag = e.Item(7).ToString
+            PreviewPictureBox().Tag = e.Item(7).ToString
 
             ' The thumbnail is fetched off the UI thread so selection does not wait on the
             ' network. A new thread starts on every call, and the field only keeps the latest one.
@@ -316,18 +316,18 @@ Partial Public NotInheritable Class DashboardControl
             _loadThread.Name = "THUMBNAIL"
             _loadThread.Start(link)
 
-            GetFilterLabel().Text = e.Item(0).ToString
-            GetFilterLabel().Tag = e.Item(5).ToString
-            GetSizeBox().Tag = e.Item(8).ToString
-            GetErrorLabel().Text = e.Item(2).ToString
-            GetSummaryLabel().Text = e.Item(3).ToString
-            GetCountLabel().Text = e.Item(1).ToString
+            DetailTitleLabel().Text = e.Item(0).ToString
+            DetailTitleLabel().Tag = e.Item(5).ToString
+            DownloadCurrentButton().Tag = e.Item(8).ToString
+            DetailDurationLabel().Text = e.Item(2).ToString
+            DetailPublishedLabel().Text = e.Item(3).ToString
+            DetailDescriptionLabel().Text = e.Item(1).ToString
 
-            GetSizeLabel().Visible = True
-            GetHintLabel().Visible = True
-            GetDateLabel().Visible = True
-            GetSizeBox().Visible = True
-            GetCloseButton().Visible = True
+            DurationCaptionLabel().Visible = True
+            PublishedCaptionLabel().Visible = True
+            OpenPageButton().Visible = True
+            DownloadCurrentButton().Visible = True
+            PlayButton().Visible = True
 
         Catch ex As Exception
 
@@ -338,7 +338,7 @@ Partial Public NotInheritable Class DashboardControl
     Private Sub OnFocusedNodeChanged(ByVal sender As Object, ByVal e As FocusedNodeChangedEventArgs) Handles _treeVideos.FocusedNodeChanged
 
         ' An empty list clears the details instead of showing the focused node.
-        If GetNavigationTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
+        If ResultsTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
         DisplayNode(e.Node)
 
     End Sub
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class DashboardControl
             Dim NodeCurent As TreeListNode = Nothing
             ' The menu acts on the first selected node, not the node under the cursor. Every menu
             ' item carries that node in its Tag.
-            NodeCurent = GetNavigationTree().Selection.Item(0)
+            NodeCurent = ResultsTree().Selection.Item(0)
             If NodeCurent Is Nothing Then : Exit Sub : End If
 
             Dim menu As New TreeListMenu(TryCast(sender, TreeList))
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class DashboardControl
 
         node.TreeList.DeleteNode(node)
         ' The status text is rebuilt from the root-node count left after the delete.
-        AppShell.GetInstance().GetMainForm().changestatusNbVideoText(GetNavigationTree().Nodes.Count.ToString & StringTable.GetString(2053693600) & Localization.VideoCountSuffix)
+        AppShell.GetInstance().GetMainForm().changestatusNbVideoText(ResultsTree().Nodes.Count.ToString & StringTable.GetString(2053693600) & Localization.VideoCountSuffix)
 
     End Sub
 
@@ -443,11 +443,11 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnOpenPageClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonPage.Click
+    Private Sub OnOpenPageClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonOpenPage.Click
 
         AppShell.GetInstance().GetMainForm().changeGroup(StringTable.GetString(2053688705))
 
-        AppGlobals._browserPanel.SearchVideo(CStr(GetLogoPictureBox().Tag))
+        AppGlobals._browserPanel.SearchVideo(CStr(PreviewPictureBox().Tag))
 
     End Sub
 
@@ -466,7 +466,7 @@ Partial Public NotInheritable Class DashboardControl
             Return
         End If
 
-        ' Column 0 and column 7 of the node are passed, matching the picture box Tag and filter
+        ' Column 0 and column 7 of the node are passed, matching the picture box Tag and title
         ' label used by OnDownloadCurrentClicked.
         AppGlobals.DownloadPanel.downloadURLAsync(node(0).ToString, node(7).ToString, True)
 
@@ -475,14 +475,14 @@ Partial Public NotInheritable Class DashboardControl
     Private Sub OnCheckAllClicked(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Try
-            If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+            If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
             Dim i As Integer
             Dim MyNode As TreeListNode
 
-            For i = 0 To GetNavigationTree().Nodes.Count - 1
+            For i = 0 To ResultsTree().Nodes.Count - 1
 
-                MyNode = GetNavigationTree().Nodes(i)
+                MyNode = ResultsTree().Nodes(i)
                 MyNode.Checked = True
 
             Next
@@ -496,13 +496,13 @@ Partial Public NotInheritable Class DashboardControl
 
         Try
 
-            If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+            If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
             Dim i As Integer
             Dim ss As TreeListNode
 
-            For i = 0 To GetNavigationTree().Nodes.Count - 1
-                ss = GetNavigationTree().Nodes(i)
+            For i = 0 To ResultsTree().Nodes.Count - 1
+                ss = ResultsTree().Nodes(i)
                 ss.Checked = False
             Next
 
@@ -512,14 +512,14 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnDownloadCurrentClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonView.Click
+    Private Sub OnDownloadCurrentClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonDownloadCurrent.Click
 
         If (NativeNetwork.IsUpdating = False) And AppGlobals.DownloadPanel.GetDownloadList().Nodes.Count >= 5 Then
             MsgBox(Localization.DownloadLimitMessage, MsgBoxStyle.Exclamation, StringTable.GetString(2053695034))
             Return
         End If
 
-        AppGlobals.DownloadPanel.downloadURLAsync(GetFilterLabel().Text, CStr(GetLogoPictureBox().Tag), True)
+        AppGlobals.DownloadPanel.downloadURLAsync(DetailTitleLabel().Text, CStr(PreviewPictureBox().Tag), True)
 
     End Sub
 
@@ -528,13 +528,13 @@ Partial Public NotInheritable Class DashboardControl
         Try
             ' View index 0 means the tree list. Any other view downloads the gallery's checked
             ' items instead.
-            If GetViewCombo().SelectedIndex = 0 Then
+            If ViewCombo().SelectedIndex = 0 Then
 
-                If GetNavigationTree().Nodes.Count = 0 Then : Return : End If
+                If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
                 Dim i As Integer
 
-                For i = 0 To GetNavigationTree().Nodes.Count - 1
+                For i = 0 To ResultsTree().Nodes.Count - 1
 
                     ' The cap is checked before the Checked/Selected test. Once the download list
                     ' holds five rows, the loop stops with the message even if the current node
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class DashboardControl
                         Return
                     End If
 
-                    Dim currentVideoNode As TreeListNode = GetNavigationTree().Nodes(i)
+                    Dim currentVideoNode As TreeListNode = ResultsTree().Nodes(i)
                     ' In tree view a node is downloaded when it is either checked or selected.
                     If currentVideoNode.Checked Or currentVideoNode.Selected Then
                         AppGlobals.DownloadPanel.downloadURLAsync(currentVideoNode(0).ToString, currentVideoNode(7).ToString, True)
@@ -585,7 +585,7 @@ Partial Public NotInheritable Class DashboardControl
         ' exists.
         ClearDetails()
 
-        GetNavigationTree().Nodes.Clear()
+        ResultsTree().Nodes.Clear()
 
         AppShell.GetInstance().GetMainForm().changestatusNbVideoText(String.Empty)
 
@@ -603,7 +603,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Private Sub OnPlayButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonFive.Click
+    Private Sub OnPlayButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles _buttonPlay.Click
         OnPlayRequested(sender, e)
     End Sub
 
@@ -617,7 +617,7 @@ Partial Public NotInheritable Class DashboardControl
             Me.Invoke(d, New Object() {e})
 
         Else
-            GetLogoPictureBox().Visible = False
+            PreviewPictureBox().Visible = False
             _playerPanel.Visible = True
             _playerPanel.ShowQualities(e)
 
@@ -649,22 +649,22 @@ Partial Public NotInheritable Class DashboardControl
 
     Private Sub PlayCurrentVideo()
 
-        ' Filter tags "F" and "D", or the audio-only option, ask the downloader for the link
+        ' Site tags "F" and "D", or the audio-only option, ask the downloader for the link
         ' asynchronously. Other rows open the player's quality list directly from the stored tags.
-        If (GetFilterLabel().Tag = "F" Or _audioOnlyItem.Checked Or GetFilterLabel().Tag = "D") Then
+        If (DetailTitleLabel().Tag = "F" Or _audioOnlyItem.Checked Or DetailTitleLabel().Tag = "D") Then
 
             Try
                 Dim b As videoDownloaderLib.Ilink = CType(GetDownloader(), videoDownloaderLib.Ilink)
-                b.getVideoLinkAsync(CStr(GetLogoPictureBox().Tag))
+                b.getVideoLinkAsync(CStr(PreviewPictureBox().Tag))
             Catch ex As Exception
 
             End Try
 
         Else
 
-            GetLogoPictureBox().Visible = False
+            PreviewPictureBox().Visible = False
             _playerPanel.Visible = True
-            _playerPanel.ShowQualities(CStr(GetLogoPictureBox().Tag), CStr(GetFilterLabel().Tag), CStr(GetSizeBox().Tag))
+            _playerPanel.ShowQualities(CStr(PreviewPictureBox().Tag), CStr(DetailTitleLabel().Tag), CStr(DownloadCurrentButton().Tag))
 
         End If
 

@@ -14,19 +14,11 @@ Partial Public NotInheritable Class DashboardControl
         Return _textSearch
     End Function
 
-    Private Function GetSearchBox() As TextBox
-        Return _textSearch
-    End Function
-
     Private Function SearchButton() As DevExpress.XtraEditors.SimpleButton
-        Return _buttonFirst
+        Return _buttonSearch
     End Function
 
     Private Function LimitSpin() As DevExpress.XtraEditors.SpinEdit
-        Return _spinMaxResults
-    End Function
-
-    Private Function GetLimitSpin() As DevExpress.XtraEditors.SpinEdit
         Return _spinMaxResults
     End Function
 
@@ -34,116 +26,60 @@ Partial Public NotInheritable Class DashboardControl
         Return _comboSort
     End Function
 
-    Private Function GetSortCombo() As ComboBox
-        Return _comboSort
-    End Function
-
     Private Function ViewCombo() As ComboBox
         Return _comboViewMode
     End Function
 
-    Private Function GetViewCombo() As ComboBox
-        Return _comboViewMode
-    End Function
-
-    Private Function GroupCombo() As PresentationControls.CheckBoxComboBox
+    Private Function SitesCombo() As PresentationControls.CheckBoxComboBox
         Return _comboSources
     End Function
 
-    Private Function GetGroupCombo() As PresentationControls.CheckBoxComboBox
-        Return _comboSources
-    End Function
-
-    Private Function NavigationTree() As DevExpress.XtraTreeList.TreeList
+    Private Function ResultsTree() As DevExpress.XtraTreeList.TreeList
         Return _treeVideos
     End Function
 
-    Private Function GetNavigationTree() As DevExpress.XtraTreeList.TreeList
-        Return _treeVideos
+    Private Function DownloadCurrentButton() As DevExpress.XtraEditors.DropDownButton
+        Return _buttonDownloadCurrent
     End Function
 
-    Private Function MenuButton() As DevExpress.XtraEditors.DropDownButton
-        Return _buttonView
-    End Function
-
-    Private Function GetSizeBox() As DevExpress.XtraEditors.DropDownButton
-        Return _buttonView
-    End Function
-
-    Private Function LogoPictureBox() As PictureBox
+    Private Function PreviewPictureBox() As PictureBox
         Return _pictureBoxPreview
     End Function
 
-    Private Function GetLogoPictureBox() As PictureBox
-        Return _pictureBoxPreview
-    End Function
-
-    Private Function FilterLabel() As DevExpress.XtraEditors.LabelControl
+    Private Function DetailTitleLabel() As DevExpress.XtraEditors.LabelControl
         Return _labelDetailTitle
     End Function
 
-    Private Function GetFilterLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDetailTitle
-    End Function
-
-    Private Function CountLabel() As DevExpress.XtraEditors.LabelControl
+    Private Function DetailDescriptionLabel() As DevExpress.XtraEditors.LabelControl
         Return _labelDetailDescription
     End Function
 
-    Private Function GetCountLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDetailDescription
-    End Function
-
-    Private Function ErrorLabel() As DevExpress.XtraEditors.LabelControl
+    Private Function DetailDurationLabel() As DevExpress.XtraEditors.LabelControl
         Return _labelDetailDuration
     End Function
 
-    Private Function GetErrorLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDetailDuration
-    End Function
-
-    Private Function SummaryLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDetailView
-    End Function
-
-    Private Function GetSummaryLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDetailView
+    Private Function DetailPublishedLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelDetailPublished
     End Function
 
     Private Function DurationCaptionLabel() As DevExpress.XtraEditors.LabelControl
         Return _labelDurationText
     End Function
 
-    Private Function GetSizeLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelDurationText
+    Private Function PublishedCaptionLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelPublishedText
     End Function
 
-    Private Function HintLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelViewsText
+    Private Function OpenPageButton() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonOpenPage
     End Function
 
-    Private Function GetHintLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelViewsText
+    Private Function PlayButton() As DevExpress.XtraEditors.SimpleButton
+        Return _buttonPlay
     End Function
 
-    Private Function OpenPageLabel() As DevExpress.XtraEditors.SimpleButton
-        Return _buttonPage
-    End Function
-
-    Private Function GetDateLabel() As DevExpress.XtraEditors.SimpleButton
-        Return _buttonPage
-    End Function
-
-    Private Function CloseButton() As DevExpress.XtraEditors.SimpleButton
-        Return _buttonFive
-    End Function
-
-    Private Function GetCloseButton() As DevExpress.XtraEditors.SimpleButton
-        Return _buttonFive
-    End Function
-
-    Private Function MessageLabel() As DevExpress.XtraEditors.LabelControl
-        Return _labelStatus
+    Private Function IntroLabel() As DevExpress.XtraEditors.LabelControl
+        Return _labelIntro
     End Function
 
     Private Function KeywordsCaptionLabel() As Label
@@ -151,14 +87,14 @@ Partial Public NotInheritable Class DashboardControl
     End Function
 
     Private Function SortCaptionLabel() As Label
-        Return _labelSearchHint
+        Return _labelSortText
     End Function
 
     Private Function LimitCaptionLabel() As Label
-        Return _labelSourceHint
+        Return _labelLimitText
     End Function
 
-    Private Function TitleLabel() As DevExpress.XtraEditors.LabelControl
+    Private Function SitesCaptionLabel() As DevExpress.XtraEditors.LabelControl
         Return _labelSourceFilter
     End Function
 
@@ -170,7 +106,7 @@ Partial Public NotInheritable Class DashboardControl
         Return _splitMain
     End Function
 
-    Private Function GetRefreshTimer() As Timer
+    Private Function GetAnimationTimer() As Timer
         Return _timerAnimate
     End Function
 

@@ -3,17 +3,17 @@ Partial Public NotInheritable Class DashboardControl
 
     Friend WithEvents _layoutMain As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents _layoutFilters As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents _labelSourceHint As System.Windows.Forms.Label
-    Friend WithEvents _labelSearchHint As System.Windows.Forms.Label
+    Friend WithEvents _labelLimitText As System.Windows.Forms.Label
+    Friend WithEvents _labelSortText As System.Windows.Forms.Label
     Friend WithEvents _layoutToolbar As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents _labelStatus As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents _labelIntro As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _splitMain As DevExpress.XtraEditors.SplitContainerControl
     Friend WithEvents _treeVideos As DevExpress.XtraTreeList.TreeList
     Friend WithEvents _columnTitle As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents _columnDescription As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents _columnDuration As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents _columnViews As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents _columnAdded As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents _columnAuthor As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents _columnPublished As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents _columnSource As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents _columnImage As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents _columnUrl As DevExpress.XtraTreeList.Columns.TreeListColumn
@@ -28,8 +28,8 @@ Partial Public NotInheritable Class DashboardControl
     Friend WithEvents _layoutDetailRow1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents _labelDetailDescription As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _layoutDetailRow2 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents _labelViewsText As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents _labelDetailView As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents _labelPublishedText As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents _labelDetailPublished As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _labelDurationText As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _labelDetailDuration As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _imagesSmall As System.Windows.Forms.ImageList
@@ -41,18 +41,18 @@ Partial Public NotInheritable Class DashboardControl
     Friend WithEvents _progressBarRepo2 As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
     Friend WithEvents _spinMaxResults As DevExpress.XtraEditors.SpinEdit
     Friend WithEvents _pictureBoxPreview As System.Windows.Forms.PictureBox
-    Friend WithEvents _columnEmbed As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents _buttonView As DevExpress.XtraEditors.DropDownButton
+    Friend WithEvents _columnVideoId As DevExpress.XtraTreeList.Columns.TreeListColumn
+    Friend WithEvents _buttonDownloadCurrent As DevExpress.XtraEditors.DropDownButton
     Friend WithEvents _menuPlay As DevExpress.XtraBars.PopupMenu
     Friend WithEvents _layoutSortRow As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents _comboSort As System.Windows.Forms.ComboBox
     Friend WithEvents _labelSourceFilter As DevExpress.XtraEditors.LabelControl
     Friend WithEvents _comboSources As PresentationControls.CheckBoxComboBox
-    Friend WithEvents _buttonFirst As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents _buttonSearch As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents _buttonSecond As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents _buttonThird As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents _timerAnimate As System.Windows.Forms.Timer
-    Friend WithEvents _buttonPage As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents _buttonOpenPage As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents _comboViewMode As System.Windows.Forms.ComboBox
     Friend WithEvents _infoLabel As DevExpress.XtraEditors.LabelControl
 
@@ -68,30 +68,30 @@ Partial Public NotInheritable Class DashboardControl
         Me._labelSearch = New System.Windows.Forms.Label()
         Me._layoutSearchRow = New System.Windows.Forms.TableLayoutPanel()
         Me._textSearch = New System.Windows.Forms.TextBox()
-        Me._buttonFirst = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonSearch = New DevExpress.XtraEditors.SimpleButton()
         Me._layoutSortBar = New System.Windows.Forms.TableLayoutPanel()
-        Me._labelSearchHint = New System.Windows.Forms.Label()
+        Me._labelSortText = New System.Windows.Forms.Label()
         Me._layoutSortRow = New System.Windows.Forms.TableLayoutPanel()
         Me._comboSort = New System.Windows.Forms.ComboBox()
-        Me._labelSourceHint = New System.Windows.Forms.Label()
+        Me._labelLimitText = New System.Windows.Forms.Label()
         Me._spinMaxResults = New DevExpress.XtraEditors.SpinEdit()
         Me._comboViewMode = New System.Windows.Forms.ComboBox()
         Me._layoutFilters = New System.Windows.Forms.TableLayoutPanel()
         Me._labelSourceFilter = New DevExpress.XtraEditors.LabelControl()
         Me._comboSources = New PresentationControls.CheckBoxComboBox()
-        Me._labelStatus = New DevExpress.XtraEditors.LabelControl()
+        Me._labelIntro = New DevExpress.XtraEditors.LabelControl()
         Me._infoLabel = New DevExpress.XtraEditors.LabelControl()
         Me._splitMain = New DevExpress.XtraEditors.SplitContainerControl()
         Me._treeVideos = New DevExpress.XtraTreeList.TreeList()
         Me._columnTitle = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._columnDescription = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._columnDuration = New DevExpress.XtraTreeList.Columns.TreeListColumn()
-        Me._columnAdded = New DevExpress.XtraTreeList.Columns.TreeListColumn()
-        Me._columnViews = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnPublished = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnAuthor = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._columnSource = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._columnImage = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._columnUrl = New DevExpress.XtraTreeList.Columns.TreeListColumn()
-        Me._columnEmbed = New DevExpress.XtraTreeList.Columns.TreeListColumn()
+        Me._columnVideoId = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me._imagesSmall = New System.Windows.Forms.ImageList(Me._components)
         Me._progressBarRepo1 = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
         Me._progressBarRepo2 = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
@@ -104,13 +104,13 @@ Partial Public NotInheritable Class DashboardControl
         Me._labelDurationText = New DevExpress.XtraEditors.LabelControl()
         Me._labelDetailDuration = New DevExpress.XtraEditors.LabelControl()
         Me._layoutDetailRow2 = New System.Windows.Forms.TableLayoutPanel()
-        Me._labelViewsText = New DevExpress.XtraEditors.LabelControl()
-        Me._labelDetailView = New DevExpress.XtraEditors.LabelControl()
+        Me._labelPublishedText = New DevExpress.XtraEditors.LabelControl()
+        Me._labelDetailPublished = New DevExpress.XtraEditors.LabelControl()
         Me._labelDetailDescription = New DevExpress.XtraEditors.LabelControl()
         Me._layoutPlayerBar = New System.Windows.Forms.TableLayoutPanel()
-        Me._buttonView = New DevExpress.XtraEditors.DropDownButton()
-        Me._buttonFive = New DevExpress.XtraEditors.SimpleButton()
-        Me._buttonPage = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonDownloadCurrent = New DevExpress.XtraEditors.DropDownButton()
+        Me._buttonPlay = New DevExpress.XtraEditors.SimpleButton()
+        Me._buttonOpenPage = New DevExpress.XtraEditors.SimpleButton()
         Me._buttonDownload = New DevExpress.XtraEditors.SimpleButton()
         Me._buttonSecond = New DevExpress.XtraEditors.SimpleButton()
         Me._buttonThird = New DevExpress.XtraEditors.SimpleButton()
@@ -121,28 +121,28 @@ Partial Public NotInheritable Class DashboardControl
         '
         'search bar: keywords, sort, limit, view and sites, over the intro and info texts
         '
-        AddRow(Me._layoutSearchRow, Me._textSearch, Me._buttonFirst)
+        AddRow(Me._layoutSearchRow, Me._textSearch, Me._buttonSearch)
         Me._layoutSearchRow.ColumnStyles(0).SizeType = SizeType.Percent
         Me._layoutSearchRow.ColumnStyles(0).Width = 100
         Me._layoutSearchRow.ColumnStyles(1).SizeType = SizeType.Absolute
         Me._layoutSearchRow.ColumnStyles(1).Width = 90
         AddRow(Me._layoutSearchBar, Me._labelSearch, Me._layoutSearchRow)
-        AddRow(Me._layoutSortRow, Me._comboSort, Me._labelSourceHint, Me._spinMaxResults, Me._comboViewMode)
-        AddRow(Me._layoutSortBar, Me._labelSearchHint, Me._layoutSortRow)
+        AddRow(Me._layoutSortRow, Me._comboSort, Me._labelLimitText, Me._spinMaxResults, Me._comboViewMode)
+        AddRow(Me._layoutSortBar, Me._labelSortText, Me._layoutSortRow)
         AddRow(Me._layoutFilters, Me._labelSourceFilter, Me._comboSources, Me._infoLabel)
         Me._comboSort.DropDownStyle = ComboBoxStyle.DropDownList
         Me._comboViewMode.DropDownStyle = ComboBoxStyle.DropDownList
         Me._comboViewMode.Items.AddRange(New Object() {String.Empty, String.Empty})
         Me._layoutToolbar.Dock = DockStyle.Fill
         Me._layoutToolbar.ColumnCount = 1
-        Me._layoutToolbar.Controls.Add(Me._labelStatus, 0, 0)
+        Me._layoutToolbar.Controls.Add(Me._labelIntro, 0, 0)
         Me._layoutToolbar.Controls.Add(Me._layoutSearchBar, 0, 1)
         Me._layoutToolbar.Controls.Add(Me._layoutSortBar, 0, 2)
         Me._layoutToolbar.Controls.Add(Me._layoutFilters, 0, 3)
         '
         'results: the tree's nine columns in the order AddResultNode fills them
         '
-        Me._treeVideos.Columns.AddRange(New DevExpress.XtraTreeList.Columns.TreeListColumn() {Me._columnTitle, Me._columnDescription, Me._columnDuration, Me._columnAdded, Me._columnViews, Me._columnSource, Me._columnImage, Me._columnUrl, Me._columnEmbed})
+        Me._treeVideos.Columns.AddRange(New DevExpress.XtraTreeList.Columns.TreeListColumn() {Me._columnTitle, Me._columnDescription, Me._columnDuration, Me._columnPublished, Me._columnAuthor, Me._columnSource, Me._columnImage, Me._columnUrl, Me._columnVideoId})
         For index As Integer = 0 To 8
             Me._treeVideos.Columns(index).Visible = index < 5
             Me._treeVideos.Columns(index).VisibleIndex = If(index < 5, index, -1)
@@ -165,8 +165,8 @@ Partial Public NotInheritable Class DashboardControl
         Me._layoutPlayer.Dock = DockStyle.Fill
         Me._layoutPlayer.Controls.Add(Me._pictureBoxPreview, 0, 0)
         AddRow(Me._layoutDetailRow1, Me._labelDurationText, Me._labelDetailDuration)
-        AddRow(Me._layoutDetailRow2, Me._labelViewsText, Me._labelDetailView)
-        AddRow(Me._layoutPlayerBar, Me._buttonFive, Me._buttonView, Me._buttonPage, Me._buttonDownload)
+        AddRow(Me._layoutDetailRow2, Me._labelPublishedText, Me._labelDetailPublished)
+        AddRow(Me._layoutPlayerBar, Me._buttonPlay, Me._buttonDownloadCurrent, Me._buttonOpenPage, Me._buttonDownload)
         Me._layoutPlayerBar.Height = 30
         Me._labelDetailDescription.AutoSize = False
         Me._labelDetailDescription.Height = 60
@@ -181,9 +181,9 @@ Partial Public NotInheritable Class DashboardControl
         Me._panelDetails.Dock = DockStyle.Fill
         Me._panelDetails.Controls.Add(Me._splitDetails)
         Me._timerAnimate.Interval = 20
-        Me._buttonFirst.Text = "Search"
-        Me._buttonPage.Text = "Open page"
-        Me._buttonFive.Text = "Play"
+        Me._buttonSearch.Text = "Search"
+        Me._buttonOpenPage.Text = "Open page"
+        Me._buttonPlay.Text = "Play"
         Me._buttonDownload.Text = "Download checked"
         '
         'DashboardControl

@@ -36,16 +36,16 @@ Partial Public NotInheritable Class DashboardControl
         End If
 
         ' Val(value) = 1 checks the item, and any other stored text unchecks it. When the key is
-        ' missing, only this first group item defaults to checked.
+        ' missing, only this first site item defaults to checked.
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673009), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Checked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671439)).CheckState = CheckState.Checked
         End If
 
         ' The same pattern repeats for each remaining site item, each defaulting to unchecked when
@@ -53,100 +53,100 @@ Partial Public NotInheritable Class DashboardControl
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053672965), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671449)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673067), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671498)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673087), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671492)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673026), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671535)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673046), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053669601)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673124), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671545)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673103), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053672577)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673107), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671370)).CheckState = CheckState.Unchecked
         End If
 
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673191), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Checked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Checked
             Else
-                GroupCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Unchecked
+                SitesCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Unchecked
             End If
         Else
-            GroupCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Unchecked
+            SitesCombo.CheckBoxItems(StringTable.GetString(2053671057)).CheckState = CheckState.Unchecked
         End If
 
         ' A stored 1 or a missing key checks the first download item. Any other value checks the
@@ -172,7 +172,7 @@ Partial Public NotInheritable Class DashboardControl
         _menuSort.Items(index).Tag = StringTable.GetString(2053673741)
         index = _menuSort.Items.Add(_audioOnlyItem)
         _menuSort.Items(index).Tag = StringTable.GetString(2053673746)
-        MenuButton.DropDownControl = _menuSort
+        DownloadCurrentButton.DropDownControl = _menuSort
     End Sub
 
     ''' <summary>
@@ -209,12 +209,12 @@ Partial Public NotInheritable Class DashboardControl
     End Sub
 
     ''' <summary>
-    ''' Requires NavigationTree to have at least five columns and ViewCombo to already hold two
+    ''' Requires ResultsTree to have at least five columns and ViewCombo to already hold two
     ''' items, since both are assigned by index. Setting SortCombo.Text here replaces any sort
     ''' restored by InitializeView.
     ''' </summary>
     Public Sub ApplyLocalizedText()
-        MessageLabel.Text = Localization.IntroText
+        IntroLabel.Text = Localization.IntroText
         SearchButton.Text = Localization.SearchButtonText
         KeywordsCaptionLabel.Text = Localization.KeywordsCaptionText
         SortCaptionLabel.Text = Localization.SortCaptionText
@@ -224,16 +224,16 @@ Partial Public NotInheritable Class DashboardControl
         SortCombo.Items.Add(Localization.PublishedText)
         SortCombo.Items.Add(Localization.RatingText)
         SortCombo.Text = Localization.RelevanceText
-        TitleLabel.Text = Localization.HeaderText
-        NavigationTree.Columns(0).Caption = Localization.TitleText
-        NavigationTree.Columns(1).Caption = Localization.DescriptionText
-        NavigationTree.Columns(2).Caption = Localization.DurationText
-        NavigationTree.Columns(3).Caption = Localization.PublishedText
-        NavigationTree.Columns(4).Caption = Localization.AuthorText
+        SitesCaptionLabel.Text = Localization.HeaderText
+        ResultsTree.Columns(0).Caption = Localization.TitleText
+        ResultsTree.Columns(1).Caption = Localization.DescriptionText
+        ResultsTree.Columns(2).Caption = Localization.DurationText
+        ResultsTree.Columns(3).Caption = Localization.PublishedText
+        ResultsTree.Columns(4).Caption = Localization.AuthorText
         DurationCaptionLabel.Text = Localization.DurationText & StringTable.GetString(2053688461)
-        HintLabel.Text = Localization.PublishedText & StringTable.GetString(2053688461)
-        MenuButton.Text = Localization.DownloadText
-        OpenPageLabel.Text = Localization.OpenPageText
+        PublishedCaptionLabel.Text = Localization.PublishedText & StringTable.GetString(2053688461)
+        DownloadCurrentButton.Text = Localization.DownloadText
+        OpenPageButton.Text = Localization.OpenPageText
         ViewCombo.Items(0) = Localization.ListViewText
         ViewCombo.Items(1) = Localization.GalleryViewText
     End Sub
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' Ignores the request while a search is still running. The cancel flag is cleared before the
     ''' empty-keyword check, so a rejected start still leaves it cleared.
     ''' </summary>
-    Public Sub StartSearch() Handles _buttonFirst.Click
+    Public Sub StartSearch() Handles _buttonSearch.Click
         If _searchService IsNot Nothing AndAlso _searchService.IsSearching Then
             Return
         End If
@@ -262,22 +262,22 @@ Partial Public NotInheritable Class DashboardControl
             Return
         End If
         ClearDetails()
-        NavigationTree.Nodes.Clear()
+        ResultsTree.Nodes.Clear()
         AppShell.GetInstance().GetMainForm().changestatusNbVideoText(String.Empty)
         If _gallery IsNot Nothing Then
             _gallery.ClearItems()
         End If
 
-        ' Builds the site list from the checked group items in list order, joined by a separator.
+        ' Builds the site list from the checked site items in list order, joined by a separator.
         ' If nothing is checked, the list stays empty.
         Dim index As Integer
         Dim sites As String = String.Empty
-        For index = 0 To GroupCombo.CheckBoxItems.Count - 1
-            If GroupCombo.CheckBoxItems(index).CheckState = CheckState.Checked Then
+        For index = 0 To SitesCombo.CheckBoxItems.Count - 1
+            If SitesCombo.CheckBoxItems(index).CheckState = CheckState.Checked Then
                 If sites.Length > 0 Then
                     sites &= StringTable.GetString(2053697595)
                 End If
-                sites &= GroupCombo.CheckBoxItems(index).Text.ToString()
+                sites &= SitesCombo.CheckBoxItems(index).Text.ToString()
             End If
         Next
         ' Val yields 0 for a non-numeric limit. SelectedIndex follows the item order set in
@@ -293,13 +293,13 @@ Partial Public NotInheritable Class DashboardControl
         If Me.InvokeRequired Then
             Me.Invoke(New AddResultNodeHandler(AddressOf AddResultNode), New Object() {url, title, description, thumbnailUrl, author, published, duration, site, videoId})
         Else
-            NavigationTree.BeginUnboundLoad()
+            ResultsTree.BeginUnboundLoad()
             Dim parentNode As TreeListNode = Nothing
             Try
                 ' The column order is 0 title, 1 description, 2 duration, 3 published, 4 author, 5
                 ' site (upper case), 6 thumbnail, 7 url, 8 videoId. OnViewSelectionChanged reads
                 ' nodes back by these indices, so both places must change together.
-                Dim node As TreeListNode = NavigationTree.AppendNode(New Object() {title, description, duration, published, author, site.ToUpper(), thumbnailUrl, url, videoId}, parentNode)
+                Dim node As TreeListNode = ResultsTree.AppendNode(New Object() {title, description, duration, published, author, site.ToUpper(), thumbnailUrl, url, videoId}, parentNode)
                 ' The site is compared in upper case against each known name to pick its icon. An
                 ' unmatched site keeps the tree's default image. Image indices 6, 8 and 9 are not
                 ' used here.
@@ -373,13 +373,13 @@ Partial Public NotInheritable Class DashboardControl
             End Try
             ' Any exception from appending or styling the node is swallowed above, so
             ' EndUnboundLoad still pairs with BeginUnboundLoad.
-            NavigationTree.EndUnboundLoad()
+            ResultsTree.EndUnboundLoad()
             ' The gallery receives items live only while it is the active view. Otherwise it is
             ' filled from the tree when the view switches.
             If ViewCombo.SelectedIndex = 1 Then
                 _gallery.AddItem(url, title, description, thumbnailUrl, author, published, duration, site, videoId)
             End If
-            AppShell.GetInstance().GetMainForm().changestatusNbVideoText(NavigationTree.Nodes.Count.ToString() & StringTable.GetString(2053693600) & Localization.VideosText)
+            AppShell.GetInstance().GetMainForm().changestatusNbVideoText(ResultsTree.Nodes.Count.ToString() & StringTable.GetString(2053693600) & Localization.VideosText)
         End If
     End Sub
 
@@ -390,14 +390,14 @@ Partial Public NotInheritable Class DashboardControl
     ''' </summary>
     Private Sub OnViewSelectionChanged(sender As Object, e As EventArgs) Handles _comboViewMode.SelectedIndexChanged
         If ViewCombo.SelectedIndex = 0 Then
-            NavigationTree.Visible = True
+            ResultsTree.Visible = True
             _gallery.Visible = False
         ElseIf ViewCombo.SelectedIndex = 1 Then
-            NavigationTree.Visible = False
+            ResultsTree.Visible = False
             _gallery.Visible = True
-            If NavigationTree.Nodes.Count > 0 Then
-                For index As Integer = 0 To NavigationTree.Nodes.Count - 1
-                    _gallery.AddItem(CStr(NavigationTree.Nodes(index)(7)), CStr(NavigationTree.Nodes(index)(0)), CStr(NavigationTree.Nodes(index)(1)), CStr(NavigationTree.Nodes(index)(6)), CStr(NavigationTree.Nodes(index)(4)), CStr(NavigationTree.Nodes(index)(3)), CStr(NavigationTree.Nodes(index)(2)), CStr(NavigationTree.Nodes(index)(5)), CStr(NavigationTree.Nodes(index)(8)))
+            If ResultsTree.Nodes.Count > 0 Then
+                For index As Integer = 0 To ResultsTree.Nodes.Count - 1
+                    _gallery.AddItem(CStr(ResultsTree.Nodes(index)(7)), CStr(ResultsTree.Nodes(index)(0)), CStr(ResultsTree.Nodes(index)(1)), CStr(ResultsTree.Nodes(index)(6)), CStr(ResultsTree.Nodes(index)(4)), CStr(ResultsTree.Nodes(index)(3)), CStr(ResultsTree.Nodes(index)(2)), CStr(ResultsTree.Nodes(index)(5)), CStr(ResultsTree.Nodes(index)(8)))
                 Next
             End If
         End If
@@ -413,7 +413,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' </summary>
     Private Sub FinishSearch() Handles _searchService.SearchEnd
         Try
-            AppShell.GetInstance().GetMainForm().changestatusNbVideoText(NavigationTree.Nodes.Count.ToString() & StringTable.GetString(2053693600) & Localization.VideosText)
+            AppShell.GetInstance().GetMainForm().changestatusNbVideoText(ResultsTree.Nodes.Count.ToString() & StringTable.GetString(2053693600) & Localization.VideosText)
         Catch ex As Exception
         Finally
             SetSearchState(True, String.Empty)
@@ -464,15 +464,15 @@ Partial Public NotInheritable Class DashboardControl
     ''' a new search shows no stale selection.
     ''' </summary>
     Private Sub ClearDetails()
-        LogoPictureBox.Image = Nothing
-        FilterLabel.Text = String.Empty
-        ErrorLabel.Text = String.Empty
-        SummaryLabel.Text = String.Empty
-        CountLabel.Text = String.Empty
+        PreviewPictureBox.Image = Nothing
+        DetailTitleLabel.Text = String.Empty
+        DetailDurationLabel.Text = String.Empty
+        DetailPublishedLabel.Text = String.Empty
+        DetailDescriptionLabel.Text = String.Empty
         DurationCaptionLabel.Visible = False
-        HintLabel.Visible = False
-        OpenPageLabel.Visible = False
-        MenuButton.Visible = False
-        CloseButton.Visible = False
+        PublishedCaptionLabel.Visible = False
+        OpenPageButton.Visible = False
+        DownloadCurrentButton.Visible = False
+        PlayButton.Visible = False
     End Sub
 End Class

@@ -22,7 +22,7 @@ Partial Public NotInheritable Class DashboardControl
     'Requerido por el Diseñador de Windows Forms
     Private _components As System.ComponentModel.IContainer
 
-    Friend WithEvents _buttonFive As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents _buttonPlay As DevExpress.XtraEditors.SimpleButton
 
 #Region "Declarations"
     Dim _playerPanel As PlayerPanel

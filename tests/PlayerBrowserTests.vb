@@ -11,7 +11,7 @@ Public Class PlayerBrowserTests
                Dashboard._textSearch.Text = name & " keyword"
                Dashboard.StartSearch()
            End Sub)
-        Assert.True(WaitUntil(Function() Dashboard._treeVideos.Nodes.Count = 1 AndAlso Dashboard._buttonFirst.Enabled))
+        Assert.True(WaitUntil(Function() Dashboard._treeVideos.Nodes.Count = 1 AndAlso Dashboard._buttonSearch.Enabled))
         Ui(Sub() Dashboard._treeVideos.FocusedNode = Dashboard._treeVideos.Nodes(0))
         Return page
     End Function
@@ -23,7 +23,7 @@ Public Class PlayerBrowserTests
     <Fact>
     Public Sub PlayingAResultHandsItsVideoToTheRenderer()
         Dim page As String = SearchOne("heron", "Heron fishing")
-        Ui(Sub() Dashboard._buttonFive.PerformClick())
+        Ui(Sub() Dashboard._buttonPlay.PerformClick())
         Assert.True(Ui(Function() Player().Visible))
         Assert.Equal(page.Replace(".html", ".mp4"), Player().Renderer.CurrentLink)
         Assert.True(Player().Renderer.IsPlaying)
@@ -33,12 +33,12 @@ Public Class PlayerBrowserTests
     Public Sub AudioOnlyAsksTheDownloaderForTheLink()
         Dim page As String = SearchOne("crane", "Crane dance")
         Ui(Sub()
-               Dim audioOnly As DevExpress.Utils.Menu.DXMenuCheckItem = DirectCast(Dashboard._buttonView.DropDownControl, DevExpress.Utils.Menu.DXPopupMenu).Items(1)
+               Dim audioOnly As DevExpress.Utils.Menu.DXMenuCheckItem = DirectCast(Dashboard._buttonDownloadCurrent.DropDownControl, DevExpress.Utils.Menu.DXPopupMenu).Items(1)
                audioOnly.Checked = True
-               Dashboard._buttonFive.PerformClick()
+               Dashboard._buttonPlay.PerformClick()
            End Sub)
         Assert.True(WaitUntil(Function() Player().Renderer.CurrentLink = page.Replace(".html", ".mp4")))
-        Ui(Sub() DirectCast(DirectCast(Dashboard._buttonView.DropDownControl, DevExpress.Utils.Menu.DXPopupMenu).Items(0), DevExpress.Utils.Menu.DXMenuCheckItem).Checked = True)
+        Ui(Sub() DirectCast(DirectCast(Dashboard._buttonDownloadCurrent.DropDownControl, DevExpress.Utils.Menu.DXPopupMenu).Items(0), DevExpress.Utils.Menu.DXMenuCheckItem).Checked = True)
     End Sub
 
     <Fact>
@@ -79,7 +79,7 @@ Public Class PlayerBrowserTests
         Ui(Sub()
                main.changeGroup(MainForm.SearchGroup)
                main.Browser.txtNavigate.Text = String.Empty
-               Dashboard._buttonPage.PerformClick()
+               Dashboard._buttonOpenPage.PerformClick()
            End Sub)
         Assert.True(Ui(Function() main.Browser.Visible))
         Assert.Equal(page, Ui(Function() main.Browser.txtNavigate.Text))

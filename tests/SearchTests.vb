@@ -19,9 +19,9 @@ Public Class SearchTests
         Ui(Sub()
                Harness.Main().changeGroup(MainForm.SearchGroup)
                Dashboard._textSearch.Text = keywords
-               Dashboard._buttonFirst.PerformClick()
+               Dashboard._buttonSearch.PerformClick()
            End Sub)
-        WaitUntil(Function() Not Dashboard._searchService.IsSearching AndAlso Dashboard._buttonFirst.Enabled)
+        WaitUntil(Function() Not Dashboard._searchService.IsSearching AndAlso Dashboard._buttonSearch.Enabled)
         Return Ui(Function() Dashboard._treeVideos.Nodes.Count)
     End Function
 
@@ -72,7 +72,7 @@ Public Class SearchTests
         Assert.True(WaitUntil(Function() DownloadTests.Rows() = 1))
         Ui(Sub()
                Dashboard._treeVideos.FocusedNode = Dashboard._treeVideos.Nodes(1)
-               Dashboard._buttonView.PerformClick()
+               Dashboard._buttonDownloadCurrent.PerformClick()
                Dashboard._treeVideos.Nodes(2).Checked = True
                Dashboard._treeVideos.Nodes(3).Checked = True
                Dashboard._treeVideos.Nodes(4).Checked = True
