@@ -179,7 +179,7 @@ Partial Public NotInheritable Class DashboardControl
 
             ' Shown on the window's thread, and only while this is still the latest selection's load.
             Dim loader As Thread = Thread.CurrentThread
-            PreviewPictureBox().Invoke(Sub() If _loadThread Is loader Then PreviewPictureBox().Image = img)
+            PreviewPictureBox().Invoke(Sub() If _thumbnailThread Is loader Then PreviewPictureBox().Image = img)
 
         Catch ex As Exception
 
@@ -204,9 +204,9 @@ Partial Public NotInheritable Class DashboardControl
         ' The timer is re-enabled on every tick and only turned off by the snap below.
         GetAnimationTimer().Enabled = True
 
-        Dim a As Integer = CInt(GetDetailSplitter().Width / 10)
+        Dim stepWidth As Integer = CInt(GetDetailSplitter().Width / 10)
 
-        GetDetailSplitter().Left -= a
+        GetDetailSplitter().Left -= stepWidth
         If (GetDetailSplitter().Left) <= (GetDetailSplitter().Width * -1) Then
             GetDetailSplitter().Left = GetDetailSplitter().Width
             _isPanelOpen = False
@@ -225,9 +225,9 @@ Partial Public NotInheritable Class DashboardControl
 
     ''' <summary>
     ''' Only root nodes are searched. All of them are deselected first, so when no column 7 value
-    ''' equals e nothing stays selected and the details are left unchanged.
+    ''' equals url nothing stays selected and the details are left unchanged.
     ''' </summary>
-    Public Sub SelectNodeByTag(ByVal e As String)
+    Public Sub SelectNodeByTag(ByVal url As String)
 
         If ResultsTree() Is Nothing Then : Return : End If
         If ResultsTree().Nodes.Count = 0 Then : Return : End If
@@ -243,7 +243,7 @@ Partial Public NotInheritable Class DashboardControl
 
         While (j < ResultsTree().Nodes.Count)
 
-            If ResultsTree().Nodes.Item(j).Item(7) = e Then
+            If ResultsTree().Nodes.Item(j).Item(7) = url Then
 
                 DisplayNode(ResultsTree().Nodes.Item(j))
 
@@ -262,7 +262,7 @@ Partial Public NotInheritable Class DashboardControl
 
     End Sub
 
-    Public Sub DisplayNode(ByVal e As TreeListNode)
+    Public Sub DisplayNode(ByVal node As TreeListNode)
 
         Try
 
@@ -282,22 +282,22 @@ Partial Public NotInheritable Class DashboardControl
             End If
 
             If ResultsTree().Nodes.Count = 0 Then : ClearDetails() : Return : End If
-            If e Is Nothing Then : ClearDetails() : Return : End If
+            If node Is Nothing Then : ClearDetails() : Return : End If
 
             Dim link As String
 
-            If e.Item(5).ToString = "S" Then
-                If e.Item(6).ToString.StartsWith("!!") Then
+            If node.Item(5).ToString = "S" Then
+                If node.Item(6).ToString.StartsWith("!!") Then
 
-                    link = "old://" & e.Item(6).ToString
+                    link = "old://" & node.Item(6).ToString
 
                 Else
 
-                    link = e.Item(6).ToString
+                    link = node.Item(6).ToString
 
                 End If
             Else
-                link = e.Item(6).ToString
+                link = node.Item(6).ToString
             End If
 
             _playerPanel.ResetPlayer()
@@ -308,20 +308,20 @@ Partial Public NotInheritable Class DashboardControl
             PreviewPictureBox().BackColor = Color.Black
             ' Column 7 is kept in the picture box Tag. PlayCurrentVideo and
             ' OnDownloadCurrentClicked read it from there rather than from the node.
-            PreviewPictureBox().Tag = e.Item(7).ToString
+            PreviewPictureBox().Tag = node.Item(7).ToString
 
             ' The thumbnail is fetched off the UI thread so selection does not wait on the
             ' network. A new thread starts on every call, and the field only keeps the latest one.
-            _loadThread = New Thread(AddressOf LoadThumbnail)
-            _loadThread.Name = "THUMBNAIL"
-            _loadThread.Start(link)
+            _thumbnailThread = New Thread(AddressOf LoadThumbnail)
+            _thumbnailThread.Name = "THUMBNAIL"
+            _thumbnailThread.Start(link)
 
-            DetailTitleLabel().Text = e.Item(0).ToString
-            DetailTitleLabel().Tag = e.Item(5).ToString
-            DownloadCurrentButton().Tag = e.Item(8).ToString
-            DetailDurationLabel().Text = e.Item(2).ToString
-            DetailPublishedLabel().Text = e.Item(3).ToString
-            DetailDescriptionLabel().Text = e.Item(1).ToString
+            DetailTitleLabel().Text = node.Item(0).ToString
+            DetailTitleLabel().Tag = node.Item(5).ToString
+            DownloadCurrentButton().Tag = node.Item(8).ToString
+            DetailDurationLabel().Text = node.Item(2).ToString
+            DetailPublishedLabel().Text = node.Item(3).ToString
+            DetailDescriptionLabel().Text = node.Item(1).ToString
 
             DurationCaptionLabel().Visible = True
             PublishedCaptionLabel().Visible = True
@@ -352,51 +352,51 @@ Partial Public NotInheritable Class DashboardControl
 
         If e.Button = MouseButtons.Right Then
 
-            Dim NodeCurent As TreeListNode = Nothing
+            Dim selectedNode As TreeListNode = Nothing
             ' The menu acts on the first selected node, not the node under the cursor. Every menu
             ' item carries that node in its Tag.
-            NodeCurent = ResultsTree().Selection.Item(0)
-            If NodeCurent Is Nothing Then : Exit Sub : End If
+            selectedNode = ResultsTree().Selection.Item(0)
+            If selectedNode Is Nothing Then : Exit Sub : End If
 
             Dim menu As New TreeListMenu(TryCast(sender, TreeList))
 
-            Dim btn_remove As New DXMenuItem(Localization.RemoveItemText)
-            btn_remove.Tag = NodeCurent
-            btn_remove.Image = ImageResources.GetBitmap55()
-            AddHandler btn_remove.Click, AddressOf OnDeleteClicked
-            menu.Items.Add(btn_remove)
+            Dim removeMenuItem As New DXMenuItem(Localization.RemoveItemText)
+            removeMenuItem.Tag = selectedNode
+            removeMenuItem.Image = ImageResources.GetBitmap55()
+            AddHandler removeMenuItem.Click, AddressOf OnDeleteClicked
+            menu.Items.Add(removeMenuItem)
 
-            Dim btn_supp_tout As New DXMenuItem(Localization.ClearAllText)
-            btn_supp_tout.Tag = NodeCurent
-            btn_supp_tout.Image = ImageResources.GetBitmap26()
-            AddHandler btn_supp_tout.Click, AddressOf OnClearClicked
-            menu.Items.Add(btn_supp_tout)
+            Dim clearAllMenuItem As New DXMenuItem(Localization.ClearAllText)
+            clearAllMenuItem.Tag = selectedNode
+            clearAllMenuItem.Image = ImageResources.GetBitmap26()
+            AddHandler clearAllMenuItem.Click, AddressOf OnClearClicked
+            menu.Items.Add(clearAllMenuItem)
 
-            Dim dmenu1 As New DXMenuItem(Localization.CheckAllText)
-            dmenu1.Tag = NodeCurent
-            dmenu1.BeginGroup = True
-            dmenu1.Image = ImageResources.GetBitmap22()
-            AddHandler dmenu1.Click, AddressOf OnCheckAllClicked
-            menu.Items.Add(dmenu1)
+            Dim checkAllMenuItem As New DXMenuItem(Localization.CheckAllText)
+            checkAllMenuItem.Tag = selectedNode
+            checkAllMenuItem.BeginGroup = True
+            checkAllMenuItem.Image = ImageResources.GetBitmap22()
+            AddHandler checkAllMenuItem.Click, AddressOf OnCheckAllClicked
+            menu.Items.Add(checkAllMenuItem)
 
-            Dim dmenu8 As New DXMenuItem(Localization.UncheckAllText)
-            dmenu8.Tag = NodeCurent
-            dmenu8.Image = ImageResources.GetBitmap64()
-            AddHandler dmenu8.Click, AddressOf OnUncheckAllClicked
-            menu.Items.Add(dmenu8)
+            Dim uncheckAllMenuItem As New DXMenuItem(Localization.UncheckAllText)
+            uncheckAllMenuItem.Tag = selectedNode
+            uncheckAllMenuItem.Image = ImageResources.GetBitmap64()
+            AddHandler uncheckAllMenuItem.Click, AddressOf OnUncheckAllClicked
+            menu.Items.Add(uncheckAllMenuItem)
 
-            Dim dmenu2 As New DXMenuItem(Localization.ChangeGroupText)
-            dmenu2.Tag = NodeCurent
-            dmenu2.Image = ImageResources.GetBitmap67()
-            dmenu2.BeginGroup = True
-            AddHandler dmenu2.Click, AddressOf OnChangeGroupClicked
-            menu.Items.Add(dmenu2)
+            Dim changeGroupMenuItem As New DXMenuItem(Localization.ChangeGroupText)
+            changeGroupMenuItem.Tag = selectedNode
+            changeGroupMenuItem.Image = ImageResources.GetBitmap67()
+            changeGroupMenuItem.BeginGroup = True
+            AddHandler changeGroupMenuItem.Click, AddressOf OnChangeGroupClicked
+            menu.Items.Add(changeGroupMenuItem)
 
-            Dim dmenu3 As New DXMenuItem(Localization.DownloadText)
-            dmenu3.Tag = NodeCurent
-            dmenu3.Image = ImageResources.GetBitmap25()
-            AddHandler dmenu3.Click, AddressOf OnDownloadClicked
-            menu.Items.Add(dmenu3)
+            Dim downloadMenuItem As New DXMenuItem(Localization.DownloadText)
+            downloadMenuItem.Tag = selectedNode
+            downloadMenuItem.Image = ImageResources.GetBitmap25()
+            AddHandler downloadMenuItem.Click, AddressOf OnDownloadClicked
+            menu.Items.Add(downloadMenuItem)
 
             menu.Show(e.Location)
 
@@ -478,12 +478,12 @@ Partial Public NotInheritable Class DashboardControl
             If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
             Dim i As Integer
-            Dim MyNode As TreeListNode
+            Dim node As TreeListNode
 
             For i = 0 To ResultsTree().Nodes.Count - 1
 
-                MyNode = ResultsTree().Nodes(i)
-                MyNode.Checked = True
+                node = ResultsTree().Nodes(i)
+                node.Checked = True
 
             Next
         Catch ex As Exception
@@ -499,11 +499,11 @@ Partial Public NotInheritable Class DashboardControl
             If ResultsTree().Nodes.Count = 0 Then : Return : End If
 
             Dim i As Integer
-            Dim ss As TreeListNode
+            Dim node As TreeListNode
 
             For i = 0 To ResultsTree().Nodes.Count - 1
-                ss = ResultsTree().Nodes(i)
-                ss.Checked = False
+                node = ResultsTree().Nodes(i)
+                node.Checked = False
             Next
 
         Catch ex As Exception
@@ -607,28 +607,28 @@ Partial Public NotInheritable Class DashboardControl
         OnPlayRequested(sender, e)
     End Sub
 
-    Private Sub SetStatusText(ByVal e As String)
+    Private Sub ShowResolvedLink(ByVal link As String)
 
         ' Calls from other threads are marshalled to the UI thread. Invoke blocks the caller until
         ' the player has been updated.
         If Me.InvokeRequired Then
 
-            Dim d As New SetTextDelegate(AddressOf SetStatusText)
-            Me.Invoke(d, New Object() {e})
+            Dim d As New ShowResolvedLinkHandler(AddressOf ShowResolvedLink)
+            Me.Invoke(d, New Object() {link})
 
         Else
             PreviewPictureBox().Visible = False
             _playerPanel.Visible = True
-            _playerPanel.ShowQualities(e)
+            _playerPanel.ShowQualities(link)
 
         End If
 
     End Sub
 
-    Private Sub LaunchProcess(ByVal maQualite As Integer, ByVal ss As String, ByVal by As String, ByVal Tag As String)
+    Private Sub LaunchProcess(ByVal maQualite As Integer, ByVal ss As String, ByVal by As String, ByVal arguments As String)
 
         Try
-            ' viXy.exe is started from the startup folder with Tag as its arguments. It runs
+            ' viXy.exe is started from the startup folder with arguments as its parameters. It runs
             ' without a window, its output is not captured, and it is not waited for.
             Dim vixy As New Process()
 
@@ -637,7 +637,7 @@ Partial Public NotInheritable Class DashboardControl
             vixy.StartInfo.RedirectStandardError = False
             vixy.StartInfo.CreateNoWindow = True
             vixy.StartInfo.FileName = "viXy.exe"
-            vixy.StartInfo.Arguments = Tag
+            vixy.StartInfo.Arguments = arguments
             vixy.StartInfo.WorkingDirectory = Application.StartupPath
             vixy.Start()
 
@@ -654,8 +654,8 @@ Partial Public NotInheritable Class DashboardControl
         If (DetailTitleLabel().Tag = "F" Or _audioOnlyItem.Checked Or DetailTitleLabel().Tag = "D") Then
 
             Try
-                Dim b As videoDownloaderLib.Ilink = CType(GetDownloader(), videoDownloaderLib.Ilink)
-                b.getVideoLinkAsync(CStr(PreviewPictureBox().Tag))
+                Dim resolver As videoDownloaderLib.Ilink = CType(GetDownloader(), videoDownloaderLib.Ilink)
+                resolver.getVideoLinkAsync(CStr(PreviewPictureBox().Tag))
             Catch ex As Exception
 
             End Try

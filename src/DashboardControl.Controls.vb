@@ -7,8 +7,8 @@ Partial Public NotInheritable Class DashboardControl
 
     Private Delegate Sub AddResultNodeHandler(ByVal url As String, ByVal title As String, ByVal description As String, ByVal thumbnailUrl As String, ByVal author As String, ByVal published As String, ByVal duration As String, ByVal site As String, ByVal videoId As String)
     Private Delegate Sub SetPageStatusHandler(ByVal text As String)
-    Private Delegate Sub BoolStringCallback(ByVal enabled As Boolean, ByVal status As String)
-    Private Delegate Sub SetTextDelegate(ByVal text As String)
+    Private Delegate Sub SetSearchStateHandler(ByVal enabled As Boolean, ByVal status As String)
+    Private Delegate Sub ShowResolvedLinkHandler(ByVal link As String)
 
     Private Function SearchBox() As TextBox
         Return _textSearch
@@ -126,7 +126,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' The link the downloader found for the result being played goes to the player.
     ''' </summary>
     Private Sub OnLinkResolved(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal link As String) Handles _downloader.linkResolved
-        If status = 1 Then SetStatusText(link)
+        If status = 1 Then ShowResolvedLink(link)
     End Sub
 
 End Class

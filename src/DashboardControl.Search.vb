@@ -154,58 +154,58 @@ Partial Public NotInheritable Class DashboardControl
         value = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), StringTable.GetString(2053673163), String.Empty)
         If value.Length > 0 Then
             If Val(value) = 1 Then
-                _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), True, Nothing, AddressOf OnGridModeClick)
-                _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), False, Nothing, AddressOf OnListModeClick)
+                _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), True, Nothing, AddressOf OnDownloadAllItemClick)
+                _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), False, Nothing, AddressOf OnAudioOnlyItemClick)
             Else
-                _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), False, Nothing, AddressOf OnGridModeClick)
-                _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), True, Nothing, AddressOf OnListModeClick)
+                _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), False, Nothing, AddressOf OnDownloadAllItemClick)
+                _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), True, Nothing, AddressOf OnAudioOnlyItemClick)
             End If
         Else
-            _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), True, Nothing, AddressOf OnGridModeClick)
-            _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), False, Nothing, AddressOf OnListModeClick)
+            _downloadAllItem = New DXMenuCheckItem(StringTable.GetString(2053673182), True, Nothing, AddressOf OnDownloadAllItemClick)
+            _audioOnlyItem = New DXMenuCheckItem(StringTable.GetString(2053673767), False, Nothing, AddressOf OnAudioOnlyItemClick)
         End If
 
         ' The menu is built after both check items exist. Each Tag carries the identifier for its
         ' choice, separate from the localized caption.
-        _menuSort = New DXPopupMenu()
-        index = _menuSort.Items.Add(_downloadAllItem)
-        _menuSort.Items(index).Tag = StringTable.GetString(2053673741)
-        index = _menuSort.Items.Add(_audioOnlyItem)
-        _menuSort.Items(index).Tag = StringTable.GetString(2053673746)
-        DownloadCurrentButton.DropDownControl = _menuSort
+        _menuDownload = New DXPopupMenu()
+        index = _menuDownload.Items.Add(_downloadAllItem)
+        _menuDownload.Items(index).Tag = StringTable.GetString(2053673741)
+        index = _menuDownload.Items.Add(_audioOnlyItem)
+        _menuDownload.Items(index).Tag = StringTable.GetString(2053673746)
+        DownloadCurrentButton.DropDownControl = _menuDownload
     End Sub
 
     ''' <summary>
     ''' The two check items behave as a radio pair, so exactly one stays checked after either is
-    ''' clicked. _isInitialized is held True while Checked is changed here, so any call back into
+    ''' clicked. _isUpdatingChecks is held True while Checked is changed here, so any call back into
     ''' either handler returns at once instead of recursing or undoing the change.
     ''' </summary>
-    Private Sub OnGridModeClick(sender As Object, e As EventArgs)
-        If _isInitialized Then
+    Private Sub OnDownloadAllItemClick(sender As Object, e As EventArgs)
+        If _isUpdatingChecks Then
             Return
         End If
-        _isInitialized = True
+        _isUpdatingChecks = True
         If _audioOnlyItem.Checked Then
             _audioOnlyItem.Checked = False
         End If
         If Not _downloadAllItem.Checked Then
             _downloadAllItem.Checked = True
         End If
-        _isInitialized = False
+        _isUpdatingChecks = False
     End Sub
 
-    Private Sub OnListModeClick(sender As Object, e As EventArgs)
-        If _isInitialized Then
+    Private Sub OnAudioOnlyItemClick(sender As Object, e As EventArgs)
+        If _isUpdatingChecks Then
             Return
         End If
-        _isInitialized = True
+        _isUpdatingChecks = True
         If _downloadAllItem.Checked Then
             _downloadAllItem.Checked = False
         End If
         If Not _audioOnlyItem.Checked Then
             _audioOnlyItem.Checked = True
         End If
-        _isInitialized = False
+        _isUpdatingChecks = False
     End Sub
 
     ''' <summary>
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' <summary>
     ''' Only raises the cancel flag. StartSearch clears it again before the next search.
     ''' </summary>
-    Public Sub MarkDirty()
+    Public Sub CancelSearch()
         If _searchService IsNot Nothing Then
             _searchService.CancelRequested = True
         End If
@@ -447,7 +447,7 @@ Partial Public NotInheritable Class DashboardControl
     ''' </summary>
     Private Sub SetSearchState(enabled As Boolean, status As String)
         If Me.InvokeRequired Then
-            Me.Invoke(New BoolStringCallback(AddressOf SetSearchState), New Object() {enabled, status})
+            Me.Invoke(New SetSearchStateHandler(AddressOf SetSearchState), New Object() {enabled, status})
         Else
             SearchButton.Enabled = enabled
             AppShell.GetInstance().GetMainForm().ReadyNavItem.Visible = enabled

@@ -30,19 +30,19 @@ Partial Public NotInheritable Class DashboardControl
 
     Dim _gallery As DownloadGallery
     Friend WithEvents _searchService As SearchService
-    Private _loadThread As System.Threading.Thread
+    Private _thumbnailThread As System.Threading.Thread
 
 
     Friend WithEvents _downloader As videoDownloaderLib.link
     Private _isPanelOpen As Boolean
-    Private _menuSort As DevExpress.Utils.Menu.DXPopupMenu
+    Private _menuDownload As DevExpress.Utils.Menu.DXPopupMenu
     Private _downloadAllItem As DevExpress.Utils.Menu.DXMenuCheckItem
     Private _audioOnlyItem As DevExpress.Utils.Menu.DXMenuCheckItem
 
 #End Region
 
 #Region "Class"
-    Private _isInitialized As Boolean = False
+    Private _isUpdatingChecks As Boolean = False
 
     <DllImport("user32.dll", EntryPoint:="SetParent")> _
     Public Shared Function SetParent(ByVal hW As System.IntPtr, ByVal hWp As IntPtr) As Integer
