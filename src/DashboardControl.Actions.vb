@@ -27,7 +27,7 @@ Partial Public NotInheritable Class DashboardControl
             ' Each of the ten known item texts maps to its own key. A checked item writes one
             ' value and an unchecked item the other. Items whose text matches none of them are not
             ' written.
-            If CType(SitesCombo().CheckBoxItems(i), PresentationControls.CheckBoxComboBoxItem).CheckState = CheckState.Checked Then
+            If SitesCombo().CheckBoxItems(i).CheckState = CheckState.Checked Then
 
                 If SitesCombo().CheckBoxItems(i).Text = StringTable.GetString(2053671439) Then
                     AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), StringTable.GetString(2053673009), StringTable.GetString(2053699101))
@@ -562,8 +562,8 @@ Partial Public NotInheritable Class DashboardControl
                         Return
                     End If
                     Dim link, title As String
-                    link = New String(CType(String.Empty, Char()))
-                    title = New String(CType(String.Empty, Char()))
+                    link = String.Empty
+                    title = String.Empty
                     ' Val turns the caption into a number, and a caption with no leading digits
                     ' gives 0. link and title start empty and are passed to GetItemLink before the
                     ' download call.
@@ -613,8 +613,7 @@ Partial Public NotInheritable Class DashboardControl
         ' the player has been updated.
         If Me.InvokeRequired Then
 
-            Dim d As New ShowResolvedLinkHandler(AddressOf ShowResolvedLink)
-            Me.Invoke(d, New Object() {link})
+            Me.Invoke(New ShowResolvedLinkHandler(AddressOf ShowResolvedLink), New Object() {link})
 
         Else
             PreviewPictureBox().Visible = False

@@ -277,7 +277,7 @@ Partial Public NotInheritable Class DashboardControl
                 If sites.Length > 0 Then
                     sites &= StringTable.GetString(2053697595)
                 End If
-                sites &= SitesCombo.CheckBoxItems(index).Text.ToString()
+                sites &= SitesCombo.CheckBoxItems(index).Text
             End If
         Next
         ' Val yields 0 for a non-numeric limit. SelectedIndex follows the item order set in

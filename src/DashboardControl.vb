@@ -94,12 +94,12 @@ Partial Public NotInheritable Class DashboardControl
             ' CheckBoxItems is looked up by the item text, so this only works after the
             ' Localization.OptionAll entry has been added above with the same string. The entry is
             ' left unchecked, disabled and greyed, so the user cannot toggle it.
-            CType(.CheckBoxItems(Localization.OptionAll), CheckBox).Checked = False
+            .CheckBoxItems(Localization.OptionAll).Checked = False
             .CheckBoxItems(Localization.OptionAll).Enabled = False
             .CheckBoxItems(Localization.OptionAll).ForeColor = Color.Gray
             ' The Localization.OptionNone entry is also unchecked and disabled. Unlike the "all"
             ' entry, its colour is not changed.
-            CType(.CheckBoxItems(Localization.OptionNone), CheckBox).Checked = False
+            .CheckBoxItems(Localization.OptionNone).Checked = False
             .CheckBoxItems(Localization.OptionNone).Enabled = False
             ' Twelve entries are added above, so a limit of 15 shows the whole list without
             ' scrolling.
