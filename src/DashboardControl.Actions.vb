@@ -209,10 +209,10 @@ Partial Public NotInheritable Class DashboardControl
         GetDetailSplitter().Left -= stepWidth
         If (GetDetailSplitter().Left) <= (GetDetailSplitter().Width * -1) Then
             GetDetailSplitter().Left = GetDetailSplitter().Width
-            _isPanelOpen = False
+            _isSlidingOut = False
         End If
 
-        If (_isPanelOpen = False) Then
+        If (_isSlidingOut = False) Then
             If GetDetailSplitter().Left <= 10 Then
                 GetDetailSplitter().Left = 0
                 GetDetailSplitter().Dock = DockStyle.Fill
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class DashboardControl
             ' no effect while Dock is Fill.
             If NativeNetwork.UseProxy = True Then
 
-                _isPanelOpen = True
+                _isSlidingOut = True
 
                 GetDetailSplitter().Width = GetMainSplitter().Panel2.Width
                 GetDetailSplitter().Height = GetMainSplitter().Panel2.Height

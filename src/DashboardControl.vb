@@ -34,7 +34,7 @@ Partial Public NotInheritable Class DashboardControl
 
 
     Friend WithEvents _downloader As videoDownloaderLib.link
-    Private _isPanelOpen As Boolean
+    Private _isSlidingOut As Boolean
     Private _menuDownload As DevExpress.Utils.Menu.DXPopupMenu
     Private _downloadAllItem As DevExpress.Utils.Menu.DXMenuCheckItem
     Private _audioOnlyItem As DevExpress.Utils.Menu.DXMenuCheckItem
