@@ -17,65 +17,65 @@ Partial Class BrowserPanel
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents PageLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents AddressBarLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents txtNavigate As System.Windows.Forms.TextBox
     Friend WithEvents WebBrowser As System.Windows.Forms.WebBrowser
-    Friend WithEvents Button5 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button1 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button2 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button3 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents GoButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents BackButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents ForwardButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents RefreshButton As DevExpress.XtraEditors.SimpleButton
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
-        Me.Button1 = New DevExpress.XtraEditors.SimpleButton()
-        Me.Button2 = New DevExpress.XtraEditors.SimpleButton()
-        Me.Button3 = New DevExpress.XtraEditors.SimpleButton()
+        Me.PageLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.AddressBarLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.BackButton = New DevExpress.XtraEditors.SimpleButton()
+        Me.ForwardButton = New DevExpress.XtraEditors.SimpleButton()
+        Me.RefreshButton = New DevExpress.XtraEditors.SimpleButton()
         Me.txtNavigate = New System.Windows.Forms.TextBox()
-        Me.Button5 = New DevExpress.XtraEditors.SimpleButton()
+        Me.GoButton = New DevExpress.XtraEditors.SimpleButton()
         Me.WebBrowser = New System.Windows.Forms.WebBrowser()
         Me.SuspendLayout()
         '
-        'TableLayoutPanel2: back, forward, refresh, the address and go
+        'AddressBarLayout: back, forward, refresh, the address and go
         '
-        Me.TableLayoutPanel2.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TableLayoutPanel2.ColumnCount = 5
-        Me.TableLayoutPanel2.RowCount = 1
-        For Each button As DevExpress.XtraEditors.SimpleButton In New DevExpress.XtraEditors.SimpleButton() {Me.Button1, Me.Button2, Me.Button3, Me.Button5}
+        Me.AddressBarLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AddressBarLayout.ColumnCount = 5
+        Me.AddressBarLayout.RowCount = 1
+        For Each button As DevExpress.XtraEditors.SimpleButton In New DevExpress.XtraEditors.SimpleButton() {Me.BackButton, Me.ForwardButton, Me.RefreshButton, Me.GoButton}
             button.Dock = System.Windows.Forms.DockStyle.Fill
         Next
-        Me.Button1.Text = "<"
-        Me.Button2.Text = ">"
-        Me.Button3.Text = "Refresh"
-        Me.Button5.Text = "Go"
+        Me.BackButton.Text = "<"
+        Me.ForwardButton.Text = ">"
+        Me.RefreshButton.Text = "Refresh"
+        Me.GoButton.Text = "Go"
         Me.txtNavigate.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
-        Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
-        Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 70.0!))
-        Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 60.0!))
-        Me.TableLayoutPanel2.Controls.Add(Me.Button1, 0, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.Button2, 1, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.Button3, 2, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.txtNavigate, 3, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.Button5, 4, 0)
+        Me.AddressBarLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
+        Me.AddressBarLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
+        Me.AddressBarLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 70.0!))
+        Me.AddressBarLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.AddressBarLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 60.0!))
+        Me.AddressBarLayout.Controls.Add(Me.BackButton, 0, 0)
+        Me.AddressBarLayout.Controls.Add(Me.ForwardButton, 1, 0)
+        Me.AddressBarLayout.Controls.Add(Me.RefreshButton, 2, 0)
+        Me.AddressBarLayout.Controls.Add(Me.txtNavigate, 3, 0)
+        Me.AddressBarLayout.Controls.Add(Me.GoButton, 4, 0)
         '
-        'TableLayoutPanel1: the address bar over the page
+        'PageLayout: the address bar over the page
         '
         Me.WebBrowser.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TableLayoutPanel1.ColumnCount = 1
-        Me.TableLayoutPanel1.RowCount = 2
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32.0!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.TableLayoutPanel2, 0, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.WebBrowser, 0, 1)
+        Me.PageLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PageLayout.ColumnCount = 1
+        Me.PageLayout.RowCount = 2
+        Me.PageLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32.0!))
+        Me.PageLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.PageLayout.Controls.Add(Me.AddressBarLayout, 0, 0)
+        Me.PageLayout.Controls.Add(Me.WebBrowser, 0, 1)
         '
         'BrowserPanel
         '
-        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Controls.Add(Me.PageLayout)
         Me.Name = "BrowserPanel"
         Me.Size = New System.Drawing.Size(800, 500)
         Me.ResumeLayout(False)

@@ -22,15 +22,15 @@ Public Class BrowserPanel
     ''' <summary>
     ''' Opens the page of a video found by the search panel, given by its address.
     ''' </summary>
-    Public Sub SearchVideo(ByVal id As String)
-        Navigate(id)
+    Public Sub SearchVideo(ByVal url As String)
+        Navigate(url)
     End Sub
 
     Private Sub InitializeBrowser()
         WebBrowser.ScriptErrorsSuppressed = True
     End Sub
 
-    Private Sub OnGo(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.Click
+    Private Sub OnGo(ByVal sender As Object, ByVal e As EventArgs) Handles GoButton.Click
         Navigate(txtNavigate.Text)
     End Sub
 
@@ -38,15 +38,15 @@ Public Class BrowserPanel
         If e.KeyCode = Keys.Enter Then Navigate(txtNavigate.Text)
     End Sub
 
-    Private Sub OnBack(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+    Private Sub OnBack(ByVal sender As Object, ByVal e As EventArgs) Handles BackButton.Click
         WebBrowser.GoBack()
     End Sub
 
-    Private Sub OnForward(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
+    Private Sub OnForward(ByVal sender As Object, ByVal e As EventArgs) Handles ForwardButton.Click
         WebBrowser.GoForward()
     End Sub
 
-    Private Sub OnRefresh(ByVal sender As Object, ByVal e As EventArgs) Handles Button3.Click
+    Private Sub OnRefresh(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshButton.Click
         WebBrowser.Refresh()
     End Sub
 

@@ -69,7 +69,7 @@ Public Class PlayerBrowserTests
         Dim address As String = Harness.ServerUrl() & "heron.html"
         Ui(Sub()
                main.Browser.txtNavigate.Text = address
-               main.Browser.Button5.PerformClick()
+               main.Browser.GoButton.PerformClick()
            End Sub)
         Assert.Equal(address, Ui(Function() main.Browser.txtNavigate.Text))
         Dim page As String = SearchOne("stork", "Stork nest")
