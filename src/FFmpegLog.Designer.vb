@@ -26,10 +26,10 @@ Partial Class FFmpegLog
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FFmpegLog))
         Me.RibbonControl1 = New DevExpress.XtraBars.Ribbon.RibbonControl()
         Me.StatusBarNbVideo = New DevExpress.XtraBars.BarStaticItem()
-        Me.BarButtonItem3 = New DevExpress.XtraBars.BarButtonItem()
+        Me.CleanLogItem = New DevExpress.XtraBars.BarButtonItem()
         Me.StatusBarPage = New DevExpress.XtraBars.BarStaticItem()
-        Me.BarButtonItem10 = New DevExpress.XtraBars.BarButtonItem()
-        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.HelpItem = New DevExpress.XtraBars.BarButtonItem()
+        Me.LogTextBox = New System.Windows.Forms.TextBox()
         CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -42,7 +42,7 @@ Partial Class FFmpegLog
         Me.RibbonControl1.ExpandCollapseItem.Id = 0
         Me.RibbonControl1.ExpandCollapseItem.Name = ""
         Me.RibbonControl1.Font = New System.Drawing.Font("Segoe UI", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.RibbonControl1.ExpandCollapseItem, Me.StatusBarNbVideo, Me.BarButtonItem3, Me.StatusBarPage, Me.BarButtonItem10})
+        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.RibbonControl1.ExpandCollapseItem, Me.StatusBarNbVideo, Me.CleanLogItem, Me.StatusBarPage, Me.HelpItem})
         Me.RibbonControl1.Location = New System.Drawing.Point(0, 0)
         Me.RibbonControl1.MaxItemId = 26
         Me.RibbonControl1.Name = "RibbonControl1"
@@ -63,12 +63,12 @@ Partial Class FFmpegLog
         Me.StatusBarNbVideo.Name = "statusBarNbVideo"
         Me.StatusBarNbVideo.TextAlignment = System.Drawing.StringAlignment.Near
         '
-        'BarButtonItem3
+        'CleanLogItem
         '
-        Me.BarButtonItem3.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
-        Me.BarButtonItem3.Caption = "Clean Log"
-        Me.BarButtonItem3.Id = 22
-        Me.BarButtonItem3.Name = "BarButtonItem3"
+        Me.CleanLogItem.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.CleanLogItem.Caption = "Clean Log"
+        Me.CleanLogItem.Id = 22
+        Me.CleanLogItem.Name = "BarButtonItem3"
         '
         'statusBarPage
         '
@@ -77,23 +77,23 @@ Partial Class FFmpegLog
         Me.StatusBarPage.Name = "statusBarPage"
         Me.StatusBarPage.TextAlignment = System.Drawing.StringAlignment.Near
         '
-        'BarButtonItem10
+        'HelpItem
         '
-        Me.BarButtonItem10.Caption = "Help"
-        Me.BarButtonItem10.Glyph = ImageResources.GetBitmap25()
-        Me.BarButtonItem10.Id = 25
-        Me.BarButtonItem10.Name = "BarButtonItem10"
+        Me.HelpItem.Caption = "Help"
+        Me.HelpItem.Glyph = ImageResources.GetBitmap25()
+        Me.HelpItem.Id = 25
+        Me.HelpItem.Name = "BarButtonItem10"
         '
-        'TextBox1
+        'LogTextBox
         '
-        Me.TextBox1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TextBox1.Location = New System.Drawing.Point(0, 49)
-        Me.TextBox1.Multiline = True
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.TextBox1.Size = New System.Drawing.Size(556, 222)
-        Me.TextBox1.TabIndex = 1
-        Me.TextBox1.TabStop = False
+        Me.LogTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.LogTextBox.Location = New System.Drawing.Point(0, 49)
+        Me.LogTextBox.Multiline = True
+        Me.LogTextBox.Name = "TextBox1"
+        Me.LogTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.LogTextBox.Size = New System.Drawing.Size(556, 222)
+        Me.LogTextBox.TabIndex = 1
+        Me.LogTextBox.TabStop = False
         '
         'FFmpegLog
         '
@@ -101,7 +101,7 @@ Partial Class FFmpegLog
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(556, 271)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.LogTextBox)
         Me.Controls.Add(Me.RibbonControl1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "FFmpegLog"
@@ -116,8 +116,8 @@ Partial Class FFmpegLog
     End Sub
     Friend WithEvents RibbonControl1 As DevExpress.XtraBars.Ribbon.RibbonControl
     Friend WithEvents StatusBarNbVideo As DevExpress.XtraBars.BarStaticItem
-    Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents CleanLogItem As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents StatusBarPage As DevExpress.XtraBars.BarStaticItem
-    Friend WithEvents BarButtonItem10 As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents HelpItem As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents LogTextBox As System.Windows.Forms.TextBox
 End Class

@@ -16,12 +16,12 @@ Partial Class FFmpegLog
     ''' </summary>
     Public ReadOnly Property ContentTextBox As TextBox
         Get
-            Return TextBox1
+            Return LogTextBox
         End Get
     End Property
 
-    Private Sub OnCleanLog(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem3.ItemClick
-        TextBox1.Clear()
+    Private Sub OnCleanLog(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles CleanLogItem.ItemClick
+        LogTextBox.Clear()
     End Sub
 
 End Class

@@ -31,7 +31,7 @@ Partial Class accounts
         Me.PageButtonItem = New DevExpress.XtraBars.BarButtonItem
         Me.TitleLabel = New DevExpress.XtraEditors.LabelControl
         Me.SubtitleLabel = New DevExpress.XtraEditors.LabelControl
-        Me.LabelControl3 = New DevExpress.XtraEditors.LabelControl
+        Me.LoginLabel = New DevExpress.XtraEditors.LabelControl
         Me.PasswordLabel = New DevExpress.XtraEditors.LabelControl
         Me.UserNameEdit = New DevExpress.XtraEditors.TextEdit
         Me.PasswordEdit = New DevExpress.XtraEditors.TextEdit
@@ -89,7 +89,7 @@ Partial Class accounts
         'PageButtonItem
         '
         Me.PageButtonItem.Caption = "BarButtonItem10"
-        Me.PageButtonItem.Glyph = CType(ImageResources.GetBitmap25(), System.Drawing.Image)
+        Me.PageButtonItem.Glyph = ImageResources.GetBitmap25()
         Me.PageButtonItem.Id = 25
         Me.PageButtonItem.Name = "BarButtonItem10"
         '
@@ -111,13 +111,13 @@ Partial Class accounts
         Me.SubtitleLabel.TabIndex = 5
         Me.SubtitleLabel.Text = "Make sure the username and password are correct !"
         '
-        'LabelControl3
+        'LoginLabel
         '
-        Me.LabelControl3.Location = New System.Drawing.Point(12, 116)
-        Me.LabelControl3.Name = "LabelControl3"
-        Me.LabelControl3.Size = New System.Drawing.Size(29, 13)
-        Me.LabelControl3.TabIndex = 6
-        Me.LabelControl3.Text = "Login:"
+        Me.LoginLabel.Location = New System.Drawing.Point(12, 116)
+        Me.LoginLabel.Name = "LabelControl3"
+        Me.LoginLabel.Size = New System.Drawing.Size(29, 13)
+        Me.LoginLabel.TabIndex = 6
+        Me.LoginLabel.Text = "Login:"
         '
         'PasswordLabel
         '
@@ -172,7 +172,7 @@ Partial Class accounts
         Me.Controls.Add(Me.PasswordEdit)
         Me.Controls.Add(Me.UserNameEdit)
         Me.Controls.Add(Me.PasswordLabel)
-        Me.Controls.Add(Me.LabelControl3)
+        Me.Controls.Add(Me.LoginLabel)
         Me.Controls.Add(Me.SubtitleLabel)
         Me.Controls.Add(Me.TitleLabel)
         Me.Controls.Add(Me.RibbonControl1)
@@ -195,7 +195,7 @@ Partial Class accounts
     Friend WithEvents PageButtonItem As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents TitleLabel As DevExpress.XtraEditors.LabelControl
     Friend WithEvents SubtitleLabel As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LabelControl3 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LoginLabel As DevExpress.XtraEditors.LabelControl
     Friend WithEvents PasswordLabel As DevExpress.XtraEditors.LabelControl
     Friend WithEvents UserNameEdit As DevExpress.XtraEditors.TextEdit
     Friend WithEvents PasswordEdit As DevExpress.XtraEditors.TextEdit

@@ -70,7 +70,7 @@ Public Class ConversionTests
         Dim log As FFmpegLog = Ui(Function() AppShell.Forms.TextViewForm)
         Try
             Assert.Contains("Invalid data", Ui(Function() log.ContentTextBox.Text))
-            Ui(Sub() log.BarButtonItem3.PerformClick())
+            Ui(Sub() log.CleanLogItem.PerformClick())
             Assert.Equal(String.Empty, Ui(Function() log.ContentTextBox.Text))
         Finally
             Ui(Sub() log.Hide())
