@@ -9,7 +9,7 @@ Public Class ExternalDownloader
     Public SpeedBytes As Long
     Public ElapsedTicks As Long
 
-    Public FileName As String
+    Public InputPath As String
     Public OutputPath As String
     Public Arguments As String
     Public WorkingDirectory As String
@@ -21,7 +21,7 @@ Public Class ExternalDownloader
     Private myProcess As Process = New Process()
     Public Succeeded As Boolean = False
 
-    Private mintConversionProgress As Integer
+    Private myConversionProgress As Integer
     Public LogPath As String = StringTable.wl(2053688772)
 
     Private myDel_Stop As StopHandler
@@ -42,7 +42,7 @@ Public Class ExternalDownloader
     ''' <summary>
     ''' Byte counts are Long so progress over 2 GB does not overflow.
     ''' </summary>
-    Public Delegate Sub ProgressHandler(ByVal progress As Integer, ByVal Seconds As Integer, ByVal duration As Long, ByVal bytes As Long)
+    Public Delegate Sub ProgressHandler(ByVal progress As Integer, ByVal seconds As Integer, ByVal duration As Long, ByVal bytes As Long)
     Public Delegate Sub StopHandler()
     Public Delegate Sub FinishHandler()
 
@@ -58,7 +58,7 @@ Public Class ExternalDownloader
     ''' own lines and calling finish when it ends; Succeeded tells how.
     ''' </summary>
     Public Sub Start(ByVal input As String, ByVal output As String, ByVal options As String, ByVal progress As ProgressHandler, ByVal finish As FinishHandler, ByVal stopped As StopHandler)
-        FileName = input
+        InputPath = input
         OutputPath = output
         Arguments = "-y -i """ & input & """ " & options & " """ & output & """"
         myDel_Progress = progress
@@ -97,10 +97,10 @@ Public Class ExternalDownloader
                     If text.Contains("Duration: ") Then duration = ReadTime(text, "Duration: ")
                     If text.Contains("time=") AndAlso duration > 0 Then
                         Dim seconds As Double = ReadTime(text, "time=")
-                        mintConversionProgress = CInt(Math.Min(100, seconds * 100 / duration))
+                        myConversionProgress = CInt(Math.Min(100, seconds * 100 / duration))
                         ElapsedTicks = (Date.Now - started).Ticks
                         If IO.File.Exists(OutputPath) Then BytesDone = New IO.FileInfo(OutputPath).Length
-                        If myDel_Progress IsNot Nothing Then myDel_Progress(mintConversionProgress, CInt(seconds), CLng(duration), BytesDone)
+                        If myDel_Progress IsNot Nothing Then myDel_Progress(myConversionProgress, CInt(seconds), CLng(duration), BytesDone)
                     End If
                 Else
                     line.Append(ChrW(c))
