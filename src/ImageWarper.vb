@@ -6,7 +6,7 @@ Public NotInheritable Class ImageWarper
 
     ' EN: result image
     ' IT: img distorta
-    Private frame01 As Image
+    Private resultImage As Image
 
     ' EN: current img
     ' IT: img corrente
@@ -25,7 +25,7 @@ Public NotInheritable Class ImageWarper
     '''Dim warper As New ImageWarper(oldImage)
     '''</example>
     Public Sub New(ByVal currentImage As Bitmap)
-        Me.frame01 = currentImage
+        Me.resultImage = currentImage
 
         currentFrame = currentImage
 
@@ -95,40 +95,40 @@ Public NotInheritable Class ImageWarper
 
         ' EN: Lines creation
         ' IT: Creazione delle linee
-        Dim lineOp As PointF() = {o, t}
+        Dim lineOt As PointF() = {o, t}
         Dim lineOs As PointF() = {o, s}
         Dim lineQs As PointF() = {s, q}
         Dim lineTq As PointF() = {q, t}
         Dim lineOq As PointF() = {o, q}
         Dim lineTs As PointF() = {s, t}
-        Dim x As New PointF()
+        Dim diagonalsCrossing As New PointF()
 
         ' EN: Angular coefficients of the lines
         ' IT: Coefficienti angolari delle rette
 
-        Dim d0p2 As Single = Me.DistanceFromLine(lineOq)
-        Dim d2pq As Single = Me.DistanceFromLine(lineTs)
-        Dim kvp0p2 As New KeyValuePair(Of PointF, Single)(o, d0p2)
-        Dim kvp2pq As New KeyValuePair(Of PointF, Single)(t, d2pq)
+        Dim slopeOq As Single = Me.SlopeOfLine(lineOq)
+        Dim slopeTs As Single = Me.SlopeOfLine(lineTs)
+        Dim diagonalOq As New KeyValuePair(Of PointF, Single)(o, slopeOq)
+        Dim diagonalTs As New KeyValuePair(Of PointF, Single)(t, slopeTs)
 
-        x = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {kvp0p2, kvp2pq}).Value
+        diagonalsCrossing = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {diagonalOq, diagonalTs}).Value
 
-        Dim d01 As Single = Me.DistanceFromLine(lineOp)
-        Dim d23 As Single = Me.DistanceFromLine(lineQs)
+        Dim slopeOt As Single = Me.SlopeOfLine(lineOt)
+        Dim slopeSq As Single = Me.SlopeOfLine(lineQs)
 
-        Dim dm13 As Single = Me.DistanceFromLine(lineOs)
-        Dim dm02 As Single = Me.DistanceFromLine(lineTq)
+        Dim slopeOs As Single = Me.SlopeOfLine(lineOs)
+        Dim slopeTq As Single = Me.SlopeOfLine(lineTq)
 
         ' k2 is where the lines along the top edge (o-t) and the bottom edge (q-s) meet, and k4 is
         ' where the left edge (o-s) and the right edge (t-q) meet. Either one is Nothing when its
         ' pair of lines has equal slopes.
-        Dim k2 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(t, d01), New KeyValuePair(Of PointF, Single)(q, d23)})
-        Dim k4 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(o, dm13), New KeyValuePair(Of PointF, Single)(t, dm02)})
+        Dim k2 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(t, slopeOt), New KeyValuePair(Of PointF, Single)(q, slopeSq)})
+        Dim k4 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(o, slopeOs), New KeyValuePair(Of PointF, Single)(t, slopeTq)})
 
         For yImg As Integer = 0 To Rect.Height - 1
             For xImg As Integer = 0 To Rect.Width - 1
 
-                Dim lineHp As PointF = New PointF(xImg, yImg)
+                Dim pixel As PointF = New PointF(xImg, yImg)
 
                 Dim m1, m3 As Single
 
@@ -138,66 +138,66 @@ Public NotInheritable Class ImageWarper
                 ' When the top and bottom edges are parallel, the line through the pixel takes
                 ' their common slope.
                 If Not k2.HasValue Then
-                    m1 = d01
+                    m1 = slopeOt
                 Else
-                    m1 = Me.DistanceFromLine(New PointF() {k2.Value, lineHp})
+                    m1 = Me.SlopeOfLine(New PointF() {k2.Value, pixel})
                 End If
 
                 If Not k4.HasValue Then
-                    m3 = dm02
+                    m3 = slopeTq
                 Else
-                    m3 = Me.DistanceFromLine(New PointF() {k4.Value, lineHp})
+                    m3 = Me.SlopeOfLine(New PointF() {k4.Value, pixel})
                 End If
 
-                Dim k7 As PointF = PointF.Empty
-                Dim r7 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(lineHp, m1), New KeyValuePair(Of PointF, Single)(o, dm13)})
+                Dim leftPoint As PointF = PointF.Empty
+                Dim leftCross As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(pixel, m1), New KeyValuePair(Of PointF, Single)(o, slopeOs)})
                 ' When the pixel's line is parallel to the line it should cross, there is no
                 ' crossing, and a corner stands in for it here and in the three blocks below.
-                If r7.HasValue Then
-                    k7 = r7.Value
+                If leftCross.HasValue Then
+                    leftPoint = leftCross.Value
                 Else
-                    k7 = o
+                    leftPoint = o
                 End If
 
-                Dim k8 As PointF = PointF.Empty
-                Dim r8 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(lineHp, m1), New KeyValuePair(Of PointF, Single)(t, dm02)})
-                If Not r8.HasValue Then
-                    k8 = q
+                Dim rightPoint As PointF = PointF.Empty
+                Dim rightCross As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(pixel, m1), New KeyValuePair(Of PointF, Single)(t, slopeTq)})
+                If Not rightCross.HasValue Then
+                    rightPoint = q
                 Else
-                    k8 = r8.Value
+                    rightPoint = rightCross.Value
                 End If
 
-                Dim k5 As PointF = PointF.Empty
-                Dim r5 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(lineHp, m3), New KeyValuePair(Of PointF, Single)(o, d01)})
-                If r5.HasValue Then
-                    k5 = r5.Value
+                Dim topPoint As PointF = PointF.Empty
+                Dim topCross As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(pixel, m3), New KeyValuePair(Of PointF, Single)(o, slopeOt)})
+                If topCross.HasValue Then
+                    topPoint = topCross.Value
                 Else
-                    k5 = t
+                    topPoint = t
                 End If
 
-                Dim k6 As PointF = PointF.Empty
-                Dim r6 As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(lineHp, m3), New KeyValuePair(Of PointF, Single)(s, d23)})
-                If r6.HasValue Then
-                    k6 = r6.Value
+                Dim bottomPoint As PointF = PointF.Empty
+                Dim bottomCross As PointF? = Me.IntersectionBetweenLines(New KeyValuePair(Of PointF, Single)() {New KeyValuePair(Of PointF, Single)(pixel, m3), New KeyValuePair(Of PointF, Single)(s, slopeSq)})
+                If bottomCross.HasValue Then
+                    bottomPoint = bottomCross.Value
                 Else
-                    k6 = s
+                    bottomPoint = s
                 End If
 
-                Dim dmin1 As Double
-                Dim dmin2 As Double
-                Dim dmin3 As Double
-                Dim dmin4 As Double
+                Dim toLeft As Double
+                Dim toRight As Double
+                Dim toTop As Double
+                Dim toBottom As Double
 
-                dmin1 = Me.DistanceFromPoints(k7, lineHp)
-                dmin2 = Me.DistanceFromPoints(k8, lineHp)
-                dmin3 = Me.DistanceFromPoints(k5, lineHp)
-                dmin4 = Me.DistanceFromPoints(k6, lineHp)
+                toLeft = Me.DistanceFromPoints(leftPoint, pixel)
+                toRight = Me.DistanceFromPoints(rightPoint, pixel)
+                toTop = Me.DistanceFromPoints(topPoint, pixel)
+                toBottom = Me.DistanceFromPoints(bottomPoint, pixel)
 
-                ' The pixel's place between k5 and k6, and between k7 and k8, picks the source
-                ' pixel. With dmin3 = 30, dmin4 = 90 and a height of 120, yf = Round(120 * 0.25) =
-                ' 30.
-                Dim yf As Integer = CInt(Math.Round(Rect.Height * (dmin3 / (dmin3 + dmin4))))
-                Dim xf As Integer = CInt(Math.Round(Rect.Width * (dmin1 / (dmin1 + dmin2))))
+                ' The pixel's place between topPoint and bottomPoint, and between leftPoint and
+                ' rightPoint, picks the source pixel. With toTop = 30, toBottom = 90 and a height of
+                ' 120, yf = Round(120 * 0.25) = 30.
+                Dim yf As Integer = CInt(Math.Round(Rect.Height * (toTop / (toTop + toBottom))))
+                Dim xf As Integer = CInt(Math.Round(Rect.Width * (toLeft / (toLeft + toRight))))
 
                 ' A ratio of exactly 1 gives Width or Height, one past the last pixel. Such pixels
                 ' are skipped and stay unset in distortedImage.
@@ -207,31 +207,31 @@ Public NotInheritable Class ImageWarper
                 End If
             Next
         Next
-        Dim cImage As New Bitmap(Rect.Width, Rect.Height)
-        Dim currentGraphics As Graphics = Graphics.FromImage(cImage)
+        Dim warpedImage As New Bitmap(Rect.Width, Rect.Height)
+        Dim currentGraphics As Graphics = Graphics.FromImage(warpedImage)
 
-        Dim m As New System.Drawing.Drawing2D.GraphicsPath()
+        Dim outline As New System.Drawing.Drawing2D.GraphicsPath()
 
-        m.AddLines(New PointF() {o, t, q, s})
-        m.CloseFigure()
+        outline.AddLines(New PointF() {o, t, q, s})
+        outline.CloseFigure()
 
-        ' Only the area inside the outline o, t, q, s is painted into cImage. Outside it, cImage
-        ' keeps the empty pixels of a new bitmap.
-        Dim clip As New Region(m)
+        ' Only the area inside the outline o, t, q, s is painted into warpedImage. Outside it,
+        ' warpedImage keeps the empty pixels of a new bitmap.
+        Dim clip As New Region(outline)
         currentGraphics.Clip = clip
 
         currentGraphics.DrawImage(distortedImage, 0, 0)
         clip.Dispose()
-        m.Dispose()
+        outline.Dispose()
 
-        frame01 = cImage
+        resultImage = warpedImage
 
         distortedImage.Dispose()
 
-        ' After Warp, frame01 and currentFrame are the same bitmap, and this is the one GetBitmap
+        ' After Warp, resultImage and currentFrame are the same bitmap, and this is the one GetBitmap
         ' returns. The scaled source it replaces, and that source's Graphics, are released.
         currentFrame.Dispose()
-        currentFrame = cImage
+        currentFrame = warpedImage
 
         Me.g.Dispose()
         Me.g = currentGraphics
@@ -250,27 +250,27 @@ Public NotInheritable Class ImageWarper
 
     ' EN: Intersection point between an array of lines
     ' IT: ritorna il punto di intersezione tra un array di rette
-    Private Function IntersectionBetweenLines(ByVal a As KeyValuePair(Of PointF, Single)()) As PointF?
+    Private Function IntersectionBetweenLines(ByVal lines As KeyValuePair(Of PointF, Single)()) As PointF?
 
         ' EN: Verify that the given "array" has  precisely 2 lines
         ' IT: verificare che il parametro abbia esattamente 2 rette
-        If a.Length <> 2 Then
+        If lines.Length <> 2 Then
             Throw New ArgumentException("Only intersection between two lines is supported", "lines")
         End If
 
-        Dim x1, x2, ip1, ip2, m1, m2 As Single
-        Dim y1, y2 As PointF
+        Dim b1, b2, crossX, crossY, m1, m2 As Single
+        Dim point1, point2 As PointF
 
-        y1 = a(0).Key
-        y2 = a(1).Key
-        m1 = a(0).Value
-        m2 = a(1).Value
+        point1 = lines(0).Key
+        point2 = lines(1).Key
+        m1 = lines(0).Value
+        m2 = lines(1).Value
 
         ' EN: The lines meet in their common point if they share it,
         ' there is no intersection point if they are parallel
         ' IT: le rette si incontrano nel punto comune se lo condividono,
         ' non esiste un punto di intersezione se sono parallele
-        If y1 = y2 Then Return y1
+        If point1 = point2 Then Return point1
 
         Dim p As New PointF()
 
@@ -278,32 +278,32 @@ Public NotInheritable Class ImageWarper
         ' crossing and Nothing is returned.
         If m1 = m2 Then Return Nothing
 
-        ' Single.Epsilon marks ip1 as not yet set. The two blocks below fill it only when one
+        ' Single.Epsilon marks crossX as not yet set. The two blocks below fill it only when one
         ' slope is infinite, meaning that line is vertical.
-        ip1 = Single.Epsilon
-        ip2 = Single.Epsilon
+        crossX = Single.Epsilon
+        crossY = Single.Epsilon
 
         If Single.IsInfinity(m1) Then
-            ip1 = y1.X
-            ip2 = y2.Y + m2 * (-y2.X + y1.X)
+            crossX = point1.X
+            crossY = point2.Y + m2 * (-point2.X + point1.X)
         End If
 
         If Single.IsInfinity(m2) Then
-            ip1 = y2.X
-            ip2 = y1.Y + m1 * (-y1.X + y2.X)
+            crossX = point2.X
+            crossY = point1.Y + m1 * (-point1.X + point2.X)
         End If
 
         ' Each line is taken as y = m*x + b. For example, slope 1 through (0,0) and slope -1
         ' through (0,2) meet at (1,1).
-        If ip1 = Single.Epsilon Then
-            x1 = y1.Y - m1 * y1.X
-            x2 = y2.Y - m2 * y2.X
-            ip1 = (x1 - x2) / (m2 - m1)
-            ip2 = m1 * ip1 + x1
+        If crossX = Single.Epsilon Then
+            b1 = point1.Y - m1 * point1.X
+            b2 = point2.Y - m2 * point2.X
+            crossX = (b1 - b2) / (m2 - m1)
+            crossY = m1 * crossX + b1
 
         End If
 
-        p = New PointF(ip1, ip2)
+        p = New PointF(crossX, crossY)
 
         Return p
     End Function
@@ -314,7 +314,7 @@ Public NotInheritable Class ImageWarper
     ''' </summary>
     ''' <param name="line">line composed by two points</param>
     ''' <returns>angular coefficient</returns>
-    Private Function DistanceFromLine(ByVal line As PointF()) As Single
+    Private Function SlopeOfLine(ByVal line As PointF()) As Single
 
         ' EN: If cond. (#2+#4) line.length must be = 2
         ' IT: COndizione di veridicità #2+#4 --> line.length deve essere uguale a 2
@@ -343,7 +343,7 @@ Public NotInheritable Class ImageWarper
         Return CSng(Math.Tan(phi))
     End Function
 
-    Private Function DistanceFromLine(ByVal point As PointF, ByVal pointA As PointF, ByVal pointB As PointF) As Double
+    Private Function AngleFromLine(ByVal point As PointF, ByVal pointA As PointF, ByVal pointB As PointF) As Double
 
         Dim phi1 As Double = AngleFromPoints(pointA, pointB)
         Dim phi2 As Double = AngleFromPoints(pointA, point)
@@ -352,7 +352,7 @@ Public NotInheritable Class ImageWarper
 
     End Function
 
-    ' Used by DistanceFromLine(PointF[])
+    ' Used by SlopeOfLine(PointF[])
     Private Function AngleFromPoints(ByVal pointA As PointF, ByVal pointB As PointF) As Double
 
         ' Horizontal and vertical pairs are answered exactly here. This also keeps the division
@@ -385,8 +385,8 @@ Public NotInheritable Class ImageWarper
 
     Public Sub Release()
         ' This disposes the bitmap that GetBitmap hands out, so that bitmap must not be used after
-        ' Release. frame01 and currentFrame may be the same object.
-        Me.frame01.Dispose()
+        ' Release. resultImage and currentFrame may be the same object.
+        Me.resultImage.Dispose()
         Me.currentFrame.Dispose()
         Me.g.Dispose()
     End Sub
