@@ -61,10 +61,10 @@ Public NotInheritable Class ProgressBarControl
         Dim myBrush As New SolidBrush(_BarColor)
 
         ' My floating point used to compute the bar length
-        ' currPart
+        ' filledShare
         ' Dichiaro una variabile decimale che uso come parametro per calcolare la lunghezza del bard
         ' An empty range (Maximum equal to Minimum) has no share to fill and counts as 0.
-        Dim currPart As Decimal = If(_Maximum = _Minimum, 0D, CDec((_Value - _Minimum) / _
+        Dim filledShare As Decimal = If(_Maximum = _Minimum, 0D, CDec((_Value - _Minimum) / _
                         (_Maximum - _Minimum)))
 
         ' Create a new rectangle bar width the same size, and then my control
@@ -74,7 +74,7 @@ Public NotInheritable Class ProgressBarControl
         ' The fill width is the share times the client width, and the share needs _Maximum above
         ' _Minimum. For example, Minimum 0, Maximum 200 and Value 50 give 0.25, and 0.25 * 182 =
         ' 45.5, which Convert.ToInt32 rounds to even, giving 46.
-        partRect.Width = Convert.ToInt32(currPart * partRect.Width)
+        partRect.Width = Convert.ToInt32(filledShare * partRect.Width)
 
         ' Fill the current part of the rectangle
         g.FillRectangle(myBrush, partRect)
@@ -86,14 +86,14 @@ Public NotInheritable Class ProgressBarControl
         ' DRAWING TEXT
         Dim font As Font = New Font("Times New Roman", 8, FontStyle.Regular, _
                                      GraphicsUnit.Point, CType(0, Byte))
-        Dim szz As SizeF = New SizeF
+        Dim textSize As SizeF = New SizeF
         ' The share times 100, converted to Integer on assignment, gives the label, for example 25
         ' %.
-        Dim prc As Integer = currPart * 100
-        szz = e.Graphics.MeasureString(prc.ToString + " %", font)
+        Dim percent As Integer = filledShare * 100
+        textSize = e.Graphics.MeasureString(percent.ToString + " %", font)
         ' The label is centred across the control's width and drawn in black 2 pixels from the
         ' top, over the bar.
-        g.DrawString(prc.ToString + " %", font, Brushes.Black, (Width / 2 - szz.Width / 2), 2)
+        g.DrawString(percent.ToString + " %", font, Brushes.Black, (Width / 2 - textSize.Width / 2), 2)
         ' dispose what was made here; the Graphics belongs to the caller
         myBrush.Dispose()
         font.Dispose()
@@ -195,33 +195,33 @@ Public NotInheritable Class ProgressBarControl
 
         ' Calculate how much of a step this is
 
-        Dim rPart As Rectangle = Me.ClientRectangle
-        Dim rOrig As Rectangle = Me.ClientRectangle
+        Dim newFill As Rectangle = Me.ClientRectangle
+        Dim oldFill As Rectangle = Me.ClientRectangle
 
-        ' rPart and rOrig hold the filled widths for the new value and the old value.
+        ' newFill and oldFill hold the filled widths for the new value and the old value.
         Dim percent As Decimal = If(_Maximum = _Minimum, 0D, CDec((_Value - _Minimum) / (_Maximum - _Minimum)))
-        rPart.Width = Convert.ToInt32(rPart.Width * percent)
+        newFill.Width = Convert.ToInt32(newFill.Width * percent)
 
         percent = If(_Maximum = _Minimum, 0D, CDec((oldValue - _Minimum) / (_Maximum - _Minimum)))
-        rOrig.Width = Convert.ToInt32(rOrig.Width * percent)
+        oldFill.Width = Convert.ToInt32(oldFill.Width * percent)
 
-        ' EN: jpassaggio stores the new
+        ' EN: changedStrip stores the new
         ' changed rectangle
-        ' IT: jpassaggio contiene il nuovo rettangolo modificato
-        Dim jpassaggio As Rectangle = New Rectangle
-        ' jpassaggio covers the strip between the old and new fill edges, whichever way the bar
+        ' IT: changedStrip contiene il nuovo rettangolo modificato
+        Dim changedStrip As Rectangle = New Rectangle
+        ' changedStrip covers the strip between the old and new fill edges, whichever way the bar
         ' moved. For example, widths 40 and 60 give X 40 and width 20.
-        If rPart.Width > rOrig.Width Then
+        If newFill.Width > oldFill.Width Then
 
-            jpassaggio.X = rOrig.Size.Width
-            jpassaggio.Width = rPart.Width - rOrig.Width
+            changedStrip.X = oldFill.Size.Width
+            changedStrip.Width = newFill.Width - oldFill.Width
         Else
-            jpassaggio.X = rPart.Size.Width
-            jpassaggio.Width = rOrig.Width - rPart.Width
+            changedStrip.X = newFill.Size.Width
+            changedStrip.Width = oldFill.Width - newFill.Width
         End If
 
         ' Set our height
-        jpassaggio.Height = Me.Height
+        changedStrip.Height = Me.Height
 
         ' Invalidate and Paint
         Invalidate()
