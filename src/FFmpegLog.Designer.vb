@@ -25,9 +25,9 @@ Partial Class FFmpegLog
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FFmpegLog))
         Me.RibbonControl1 = New DevExpress.XtraBars.Ribbon.RibbonControl()
-        Me.StatusBarNbVideo = New DevExpress.XtraBars.BarStaticItem()
+        Me.StatusVideoCount = New DevExpress.XtraBars.BarStaticItem()
         Me.CleanLogItem = New DevExpress.XtraBars.BarButtonItem()
-        Me.StatusBarPage = New DevExpress.XtraBars.BarStaticItem()
+        Me.StatusPageItem = New DevExpress.XtraBars.BarStaticItem()
         Me.HelpItem = New DevExpress.XtraBars.BarButtonItem()
         Me.LogTextBox = New System.Windows.Forms.TextBox()
         CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -42,7 +42,7 @@ Partial Class FFmpegLog
         Me.RibbonControl1.ExpandCollapseItem.Id = 0
         Me.RibbonControl1.ExpandCollapseItem.Name = ""
         Me.RibbonControl1.Font = New System.Drawing.Font("Segoe UI", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.RibbonControl1.ExpandCollapseItem, Me.StatusBarNbVideo, Me.CleanLogItem, Me.StatusBarPage, Me.HelpItem})
+        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.RibbonControl1.ExpandCollapseItem, Me.StatusVideoCount, Me.CleanLogItem, Me.StatusPageItem, Me.HelpItem})
         Me.RibbonControl1.Location = New System.Drawing.Point(0, 0)
         Me.RibbonControl1.MaxItemId = 26
         Me.RibbonControl1.Name = "RibbonControl1"
@@ -56,12 +56,12 @@ Partial Class FFmpegLog
         Me.RibbonControl1.Toolbar.ShowCustomizeItem = False
         Me.RibbonControl1.ToolbarLocation = DevExpress.XtraBars.Ribbon.RibbonQuickAccessToolbarLocation.Above
         '
-        'statusBarNbVideo
+        'StatusVideoCount
         '
-        Me.StatusBarNbVideo.Caption = "BarStaticItem"
-        Me.StatusBarNbVideo.Id = 21
-        Me.StatusBarNbVideo.Name = "statusBarNbVideo"
-        Me.StatusBarNbVideo.TextAlignment = System.Drawing.StringAlignment.Near
+        Me.StatusVideoCount.Caption = "BarStaticItem"
+        Me.StatusVideoCount.Id = 21
+        Me.StatusVideoCount.Name = "statusBarNbVideo"
+        Me.StatusVideoCount.TextAlignment = System.Drawing.StringAlignment.Near
         '
         'CleanLogItem
         '
@@ -70,12 +70,12 @@ Partial Class FFmpegLog
         Me.CleanLogItem.Id = 22
         Me.CleanLogItem.Name = "BarButtonItem3"
         '
-        'statusBarPage
+        'StatusPageItem
         '
-        Me.StatusBarPage.Caption = "BarStaticItem"
-        Me.StatusBarPage.Id = 23
-        Me.StatusBarPage.Name = "statusBarPage"
-        Me.StatusBarPage.TextAlignment = System.Drawing.StringAlignment.Near
+        Me.StatusPageItem.Caption = "BarStaticItem"
+        Me.StatusPageItem.Id = 23
+        Me.StatusPageItem.Name = "statusBarPage"
+        Me.StatusPageItem.TextAlignment = System.Drawing.StringAlignment.Near
         '
         'HelpItem
         '
@@ -115,9 +115,9 @@ Partial Class FFmpegLog
 
     End Sub
     Friend WithEvents RibbonControl1 As DevExpress.XtraBars.Ribbon.RibbonControl
-    Friend WithEvents StatusBarNbVideo As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents StatusVideoCount As DevExpress.XtraBars.BarStaticItem
     Friend WithEvents CleanLogItem As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents StatusBarPage As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents StatusPageItem As DevExpress.XtraBars.BarStaticItem
     Friend WithEvents HelpItem As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents LogTextBox As System.Windows.Forms.TextBox
 End Class
