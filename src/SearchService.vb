@@ -47,8 +47,8 @@ Public Class SearchService
                 End Using
                 For Each line As String In answer.Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     If CancelRequested Then Return
-                    Dim f As String() = line.TrimEnd(ControlChars.Cr).Split(ControlChars.Tab)
-                    If f.Length >= 9 Then RaiseEvent ViewReset(f(0), f(1), f(2), f(3), f(4), f(5), f(6), f(7), f(8))
+                    Dim fields As String() = line.TrimEnd(ControlChars.Cr).Split(ControlChars.Tab)
+                    If fields.Length >= 9 Then RaiseEvent ViewReset(fields(0), fields(1), fields(2), fields(3), fields(4), fields(5), fields(6), fields(7), fields(8))
                 Next
             Next
         Catch ex As Exception
