@@ -47,7 +47,7 @@ Public Class MainForm
 
         Dim page As New RibbonPage("Home")
         page.Groups.Add(NewGroup("View", Command(SearchGroup, Sub() changeGroup(SearchGroup)), Command(DownloadGroup, Sub() changeGroup(DownloadGroup)), Command("Browser", Sub() changeGroup(StringTable.GetString(2053688705)))))
-        page.Groups.Add(NewGroup("Download", Command("Several links", Sub() DownloadView.launchMultipleDownload()), Command("Selected results", Sub() Dashboard.DownloadSelected()), Command("Cancel all", Sub() DownloadView.cancelEvrything())))
+        page.Groups.Add(NewGroup("Download", Command("Several links", Sub() DownloadView.launchMultipleDownload()), Command("Selected results", Sub() Dashboard.DownloadSelected()), Command("Cancel all", Sub() DownloadView.CancelEverything())))
         page.Groups.Add(NewGroup("Tools", Command("Accounts", Sub() AppShell.Forms.LoginSettingsForm.ShowDialog(Me)), Command("Language", AddressOf ShowLanguages)))
         TweaksGroup.ItemLinks.Add(Command("Register", Sub() AppShell.Forms.RegisterForm.Show()))
         page.Groups.Add(TweaksGroup)

@@ -13,16 +13,16 @@ Partial Class downloadPanel
         Me.FooterLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.PreviewPicture = New System.Windows.Forms.PictureBox()
         Me.HeaderLayout = New System.Windows.Forms.TableLayoutPanel()
-        Me.QualityLayout = New System.Windows.Forms.TableLayoutPanel()
-        Me.QualityLabel = New System.Windows.Forms.Label()
-        Me.QualityCombo = New System.Windows.Forms.ComboBox()
-        Me.ClearButton = New DevExpress.XtraEditors.SimpleButton()
+        Me.FormatLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.FormatLabel = New System.Windows.Forms.Label()
+        Me.FormatCombo = New System.Windows.Forms.ComboBox()
+        Me.FormatOptionsButton = New DevExpress.XtraEditors.SimpleButton()
         Me.SettingsLayout = New System.Windows.Forms.TableLayoutPanel()
-        Me.UrlLabel = New System.Windows.Forms.Label()
+        Me.FolderLabel = New System.Windows.Forms.Label()
         Me.LocationTextBox = New System.Windows.Forms.TextBox()
-        Me.SubtitleCheck = New System.Windows.Forms.CheckBox()
+        Me.DeleteRawCheck = New System.Windows.Forms.CheckBox()
         Me.SelectFolderButton = New DevExpress.XtraEditors.SimpleButton()
-        Me.BrowseButton = New DevExpress.XtraEditors.SimpleButton()
+        Me.OpenFolderButton = New DevExpress.XtraEditors.SimpleButton()
         Me.DownloadTree = New DevExpress.XtraTreeList.TreeList()
         Me.NameColumn = New DevExpress.XtraTreeList.Columns.TreeListColumn()
         Me.InfoColumn = New DevExpress.XtraTreeList.Columns.TreeListColumn()
@@ -46,11 +46,11 @@ Partial Class downloadPanel
         Me.ThirdSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.PropertiesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FolderDialog = New System.Windows.Forms.FolderBrowserDialog()
-        Me.RefreshTimer = New System.Windows.Forms.Timer(Me._components)
+        Me.ClipboardTimer = New System.Windows.Forms.Timer(Me._components)
         Me.HintToolTip = New System.Windows.Forms.ToolTip(Me._components)
-        Me.ToolTipTimer = New System.Windows.Forms.Timer(Me._components)
+        Me.QueueTimer = New System.Windows.Forms.Timer(Me._components)
         Me.ServiceIconList = New System.Windows.Forms.ImageList(Me._components)
-        Me.AnimationTimer = New System.Windows.Forms.Timer(Me._components)
+        Me.ResolveTimer = New System.Windows.Forms.Timer(Me._components)
         Me.SaveDialog = New System.Windows.Forms.SaveFileDialog()
         Me.UrlLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.AutoStartCheck = New System.Windows.Forms.CheckBox()
@@ -63,7 +63,7 @@ Partial Class downloadPanel
         Me.FooterLayout.SuspendLayout()
         CType(Me.PreviewPicture, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.HeaderLayout.SuspendLayout()
-        Me.QualityLayout.SuspendLayout()
+        Me.FormatLayout.SuspendLayout()
         Me.SettingsLayout.SuspendLayout()
         CType(Me.DownloadTree, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ProgressEditor, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -144,7 +144,7 @@ Partial Class downloadPanel
         '
         Me.HeaderLayout.ColumnCount = 1
         Me.HeaderLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.HeaderLayout.Controls.Add(Me.QualityLayout, 0, 0)
+        Me.HeaderLayout.Controls.Add(Me.FormatLayout, 0, 0)
         Me.HeaderLayout.Controls.Add(Me.SettingsLayout, 0, 1)
         Me.HeaderLayout.Dock = System.Windows.Forms.DockStyle.Fill
         Me.HeaderLayout.Location = New System.Drawing.Point(168, 0)
@@ -157,62 +157,62 @@ Partial Class downloadPanel
         Me.HeaderLayout.Size = New System.Drawing.Size(454, 110)
         Me.HeaderLayout.TabIndex = 0
         '
-        'QualityLayout
+        'FormatLayout
         '
-        Me.QualityLayout.ColumnCount = 3
-        Me.QualityLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 109.0!))
-        Me.QualityLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.QualityLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 110.0!))
-        Me.QualityLayout.Controls.Add(Me.QualityLabel, 0, 0)
-        Me.QualityLayout.Controls.Add(Me.QualityCombo, 1, 0)
-        Me.QualityLayout.Controls.Add(Me.ClearButton, 2, 0)
-        Me.QualityLayout.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.QualityLayout.Location = New System.Drawing.Point(0, 10)
-        Me.QualityLayout.Margin = New System.Windows.Forms.Padding(0, 10, 0, 0)
-        Me.QualityLayout.Name = "TableLayoutPanel5"
-        Me.QualityLayout.RowCount = 1
-        Me.QualityLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.QualityLayout.Size = New System.Drawing.Size(454, 50)
-        Me.QualityLayout.TabIndex = 25
+        Me.FormatLayout.ColumnCount = 3
+        Me.FormatLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 109.0!))
+        Me.FormatLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.FormatLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 110.0!))
+        Me.FormatLayout.Controls.Add(Me.FormatLabel, 0, 0)
+        Me.FormatLayout.Controls.Add(Me.FormatCombo, 1, 0)
+        Me.FormatLayout.Controls.Add(Me.FormatOptionsButton, 2, 0)
+        Me.FormatLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FormatLayout.Location = New System.Drawing.Point(0, 10)
+        Me.FormatLayout.Margin = New System.Windows.Forms.Padding(0, 10, 0, 0)
+        Me.FormatLayout.Name = "TableLayoutPanel5"
+        Me.FormatLayout.RowCount = 1
+        Me.FormatLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.FormatLayout.Size = New System.Drawing.Size(454, 50)
+        Me.FormatLayout.TabIndex = 25
         '
-        'QualityLabel
+        'FormatLabel
         '
-        Me.QualityLabel.AutoSize = True
-        Me.QualityLabel.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.QualityLabel.Location = New System.Drawing.Point(10, 3)
-        Me.QualityLabel.Margin = New System.Windows.Forms.Padding(10, 3, 3, 0)
-        Me.QualityLabel.Name = "Label2"
-        Me.QualityLabel.Size = New System.Drawing.Size(96, 47)
-        Me.QualityLabel.TabIndex = 6
-        Me.QualityLabel.Text = "Quality"
+        Me.FormatLabel.AutoSize = True
+        Me.FormatLabel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FormatLabel.Location = New System.Drawing.Point(10, 3)
+        Me.FormatLabel.Margin = New System.Windows.Forms.Padding(10, 3, 3, 0)
+        Me.FormatLabel.Name = "Label2"
+        Me.FormatLabel.Size = New System.Drawing.Size(96, 47)
+        Me.FormatLabel.TabIndex = 6
+        Me.FormatLabel.Text = "Quality"
         '
-        'QualityCombo
+        'FormatCombo
         '
-        Me.QualityCombo.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.QualityCombo.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.QualityCombo.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawVariable
-        Me.QualityCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple
-        Me.QualityCombo.IntegralHeight = False
-        Me.QualityCombo.Location = New System.Drawing.Point(109, 3)
-        Me.QualityCombo.Margin = New System.Windows.Forms.Padding(0, 3, 3, 3)
-        Me.QualityCombo.MaxDropDownItems = 100
-        Me.QualityCombo.Name = StringTable.wl(2053697324)
-        Me.QualityCombo.Size = New System.Drawing.Size(232, 44)
-        Me.QualityCombo.TabIndex = 5
+        Me.FormatCombo.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.FormatCombo.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FormatCombo.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawVariable
+        Me.FormatCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple
+        Me.FormatCombo.IntegralHeight = False
+        Me.FormatCombo.Location = New System.Drawing.Point(109, 3)
+        Me.FormatCombo.Margin = New System.Windows.Forms.Padding(0, 3, 3, 3)
+        Me.FormatCombo.MaxDropDownItems = 100
+        Me.FormatCombo.Name = StringTable.wl(2053697324)
+        Me.FormatCombo.Size = New System.Drawing.Size(232, 44)
+        Me.FormatCombo.TabIndex = 5
         '
-        'ClearButton
+        'FormatOptionsButton
         '
-        Me.ClearButton.Appearance.Options.UseTextOptions = True
-        Me.ClearButton.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        Me.ClearButton.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
-        Me.ClearButton.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.NoWrap
-        Me.ClearButton.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.ClearButton.Image = CType(resources.GetObject(StringTable.wl(2053697330)), System.Drawing.Image)
-        Me.ClearButton.Location = New System.Drawing.Point(347, 3)
-        Me.ClearButton.Name = StringTable.wl(2053697018)
-        Me.ClearButton.Size = New System.Drawing.Size(104, 44)
-        Me.ClearButton.TabIndex = 7
-        Me.ClearButton.Text = StringTable.wl(2053697286)
+        Me.FormatOptionsButton.Appearance.Options.UseTextOptions = True
+        Me.FormatOptionsButton.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
+        Me.FormatOptionsButton.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
+        Me.FormatOptionsButton.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.NoWrap
+        Me.FormatOptionsButton.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FormatOptionsButton.Image = CType(resources.GetObject(StringTable.wl(2053697330)), System.Drawing.Image)
+        Me.FormatOptionsButton.Location = New System.Drawing.Point(347, 3)
+        Me.FormatOptionsButton.Name = StringTable.wl(2053697018)
+        Me.FormatOptionsButton.Size = New System.Drawing.Size(104, 44)
+        Me.FormatOptionsButton.TabIndex = 7
+        Me.FormatOptionsButton.Text = StringTable.wl(2053697286)
         '
         'SettingsLayout
         '
@@ -221,11 +221,11 @@ Partial Class downloadPanel
         Me.SettingsLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.SettingsLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 29.0!))
         Me.SettingsLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 81.0!))
-        Me.SettingsLayout.Controls.Add(Me.UrlLabel, 0, 0)
+        Me.SettingsLayout.Controls.Add(Me.FolderLabel, 0, 0)
         Me.SettingsLayout.Controls.Add(Me.LocationTextBox, 1, 0)
-        Me.SettingsLayout.Controls.Add(Me.SubtitleCheck, 1, 1)
+        Me.SettingsLayout.Controls.Add(Me.DeleteRawCheck, 1, 1)
         Me.SettingsLayout.Controls.Add(Me.SelectFolderButton, 2, 0)
-        Me.SettingsLayout.Controls.Add(Me.BrowseButton, 3, 0)
+        Me.SettingsLayout.Controls.Add(Me.OpenFolderButton, 3, 0)
         Me.SettingsLayout.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SettingsLayout.Location = New System.Drawing.Point(0, 62)
         Me.SettingsLayout.Margin = New System.Windows.Forms.Padding(0, 2, 0, 0)
@@ -236,16 +236,16 @@ Partial Class downloadPanel
         Me.SettingsLayout.Size = New System.Drawing.Size(454, 48)
         Me.SettingsLayout.TabIndex = 24
         '
-        'UrlLabel
+        'FolderLabel
         '
-        Me.UrlLabel.AutoSize = True
-        Me.UrlLabel.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.UrlLabel.Location = New System.Drawing.Point(10, 7)
-        Me.UrlLabel.Margin = New System.Windows.Forms.Padding(10, 7, 3, 0)
-        Me.UrlLabel.Name = "Label10"
-        Me.UrlLabel.Size = New System.Drawing.Size(96, 20)
-        Me.UrlLabel.TabIndex = 8
-        Me.UrlLabel.Text = "Save to"
+        Me.FolderLabel.AutoSize = True
+        Me.FolderLabel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FolderLabel.Location = New System.Drawing.Point(10, 7)
+        Me.FolderLabel.Margin = New System.Windows.Forms.Padding(10, 7, 3, 0)
+        Me.FolderLabel.Name = "Label10"
+        Me.FolderLabel.Size = New System.Drawing.Size(96, 20)
+        Me.FolderLabel.TabIndex = 8
+        Me.FolderLabel.Text = "Save to"
         '
         'LocationTextBox
         '
@@ -257,18 +257,18 @@ Partial Class downloadPanel
         Me.LocationTextBox.Size = New System.Drawing.Size(235, 20)
         Me.LocationTextBox.TabIndex = 9
         '
-        'SubtitleCheck
+        'DeleteRawCheck
         '
-        Me.SubtitleCheck.AutoSize = True
-        Me.SubtitleCheck.Checked = True
-        Me.SubtitleCheck.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.SubtitleCheck.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SubtitleCheck.Location = New System.Drawing.Point(112, 30)
-        Me.SubtitleCheck.Name = "chbxOpenFolderAfterComplete"
-        Me.SubtitleCheck.Size = New System.Drawing.Size(229, 15)
-        Me.SubtitleCheck.TabIndex = 19
-        Me.SubtitleCheck.Text = "Open folder after download complete"
-        Me.SubtitleCheck.UseVisualStyleBackColor = True
+        Me.DeleteRawCheck.AutoSize = True
+        Me.DeleteRawCheck.Checked = True
+        Me.DeleteRawCheck.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.DeleteRawCheck.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DeleteRawCheck.Location = New System.Drawing.Point(112, 30)
+        Me.DeleteRawCheck.Name = "chbxOpenFolderAfterComplete"
+        Me.DeleteRawCheck.Size = New System.Drawing.Size(229, 15)
+        Me.DeleteRawCheck.TabIndex = 19
+        Me.DeleteRawCheck.Text = "Open folder after download complete"
+        Me.DeleteRawCheck.UseVisualStyleBackColor = True
         '
         'SelectFolderButton
         '
@@ -279,13 +279,13 @@ Partial Class downloadPanel
         Me.SelectFolderButton.TabIndex = 20
         Me.SelectFolderButton.Text = "..."
         '
-        'BrowseButton
+        'OpenFolderButton
         '
-        Me.BrowseButton.Image = CType(resources.GetObject(StringTable.wl(2053697428)), System.Drawing.Image)
-        Me.BrowseButton.Location = New System.Drawing.Point(376, 3)
-        Me.BrowseButton.Name = "Button1"
-        Me.BrowseButton.Size = New System.Drawing.Size(25, 21)
-        Me.BrowseButton.TabIndex = 21
+        Me.OpenFolderButton.Image = CType(resources.GetObject(StringTable.wl(2053697428)), System.Drawing.Image)
+        Me.OpenFolderButton.Location = New System.Drawing.Point(376, 3)
+        Me.OpenFolderButton.Name = "Button1"
+        Me.OpenFolderButton.Size = New System.Drawing.Size(25, 21)
+        Me.OpenFolderButton.TabIndex = 21
         '
         'DownloadTree
         '
@@ -541,10 +541,10 @@ Partial Class downloadPanel
         Me.PropertiesMenuItem.Size = New System.Drawing.Size(235, 22)
         Me.PropertiesMenuItem.Text = StringTable.wl(2053696234)
         '
-        'RefreshTimer
+        'ClipboardTimer
         '
-        Me.RefreshTimer.Enabled = True
-        Me.RefreshTimer.Interval = 500
+        Me.ClipboardTimer.Enabled = True
+        Me.ClipboardTimer.Interval = 500
         '
         'HintToolTip
         '
@@ -552,10 +552,10 @@ Partial Class downloadPanel
         Me.HintToolTip.ToolTipIcon = System.Windows.Forms.ToolTipIcon.Info
         Me.HintToolTip.ToolTipTitle = "Title"
         '
-        'ToolTipTimer
+        'QueueTimer
         '
-        Me.ToolTipTimer.Enabled = True
-        Me.ToolTipTimer.Interval = 500
+        Me.QueueTimer.Enabled = True
+        Me.QueueTimer.Interval = 500
         '
         'ServiceIconList
         '
@@ -583,10 +583,10 @@ Partial Class downloadPanel
         Me.ServiceIconList.Images.SetKeyName(19, StringTable.wl(2053698591))
         Me.ServiceIconList.Images.SetKeyName(20, StringTable.wl(2053698668))
         '
-        'AnimationTimer
+        'ResolveTimer
         '
-        Me.AnimationTimer.Enabled = True
-        Me.AnimationTimer.Interval = 500
+        Me.ResolveTimer.Enabled = True
+        Me.ResolveTimer.Interval = 500
         '
         'UrlLayout
         '
@@ -684,8 +684,8 @@ Partial Class downloadPanel
         Me.FooterLayout.ResumeLayout(False)
         CType(Me.PreviewPicture, System.ComponentModel.ISupportInitialize).EndInit()
         Me.HeaderLayout.ResumeLayout(False)
-        Me.QualityLayout.ResumeLayout(False)
-        Me.QualityLayout.PerformLayout()
+        Me.FormatLayout.ResumeLayout(False)
+        Me.FormatLayout.PerformLayout()
         Me.SettingsLayout.ResumeLayout(False)
         Me.SettingsLayout.PerformLayout()
         CType(Me.DownloadTree, System.ComponentModel.ISupportInitialize).EndInit()
@@ -706,15 +706,15 @@ Partial Class downloadPanel
     Friend WithEvents FooterLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents PreviewPicture As System.Windows.Forms.PictureBox
     Friend WithEvents HeaderLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents QualityLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents QualityLabel As System.Windows.Forms.Label
-    Friend WithEvents QualityCombo As System.Windows.Forms.ComboBox
-    Friend WithEvents ClearButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents FormatLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents FormatLabel As System.Windows.Forms.Label
+    Friend WithEvents FormatCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents FormatOptionsButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents SettingsLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents UrlLabel As System.Windows.Forms.Label
+    Friend WithEvents FolderLabel As System.Windows.Forms.Label
     Friend WithEvents LocationTextBox As System.Windows.Forms.TextBox
     Friend WithEvents SelectFolderButton As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents BrowseButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents OpenFolderButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents DownloadTree As DevExpress.XtraTreeList.TreeList
     Friend WithEvents NameColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
     Friend WithEvents InfoColumn As DevExpress.XtraTreeList.Columns.TreeListColumn
@@ -737,11 +737,11 @@ Partial Class downloadPanel
     Friend WithEvents ThirdSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents PropertiesMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents ClipboardTimer As System.Windows.Forms.Timer
     Friend WithEvents HintToolTip As System.Windows.Forms.ToolTip
-    Friend WithEvents ToolTipTimer As System.Windows.Forms.Timer
+    Friend WithEvents QueueTimer As System.Windows.Forms.Timer
     Friend WithEvents ServiceIconList As System.Windows.Forms.ImageList
-    Friend WithEvents AnimationTimer As System.Windows.Forms.Timer
+    Friend WithEvents ResolveTimer As System.Windows.Forms.Timer
     Friend WithEvents SaveDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents UrlLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents AutoStartCheck As System.Windows.Forms.CheckBox
@@ -749,7 +749,7 @@ Partial Class downloadPanel
     Friend WithEvents PreviewLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents SubscribeCheck As System.Windows.Forms.CheckBox
     Friend WithEvents SizeLabel As System.Windows.Forms.Label
-    ' The format list's icons, filled by InitializeLanguageList.
-    Friend EventIcons As New System.Windows.Forms.ImageList
+    ' The format list's icons, filled by InitializeFormatList.
+    Friend FormatIcons As New System.Windows.Forms.ImageList
 
 End Class

@@ -8,8 +8,8 @@ Public Class ConversionTests
 
     Friend Shared Sub ChooseFormat(ByVal format As Integer)
         Ui(Sub()
-               Dim index As Integer = Panel.QualityCombo.Items.IndexOf(StringTable.GetString(format))
-               If index >= 0 Then Panel.QualityCombo.SelectedIndex = index Else Panel.QualityCombo.Text = StringTable.GetString(format)
+               Dim index As Integer = Panel.FormatCombo.Items.IndexOf(StringTable.GetString(format))
+               If index >= 0 Then Panel.FormatCombo.SelectedIndex = index Else Panel.FormatCombo.Text = StringTable.GetString(format)
            End Sub)
         Assert.Equal(StringTable.GetString(format), AppGlobals.ChosenFormat)
     End Sub
@@ -79,12 +79,12 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub TheFormatListDescribesEachFormat()
-        Ui(Sub() GetType(downloadPanel).GetMethod("InitializeLanguageList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, Nothing))
-        Assert.Equal(19, Ui(Function() Panel.QualityCombo.Items.Count))
+        Ui(Sub() GetType(downloadPanel).GetMethod("InitializeFormatList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, Nothing))
+        Assert.Equal(19, Ui(Function() Panel.FormatCombo.Items.Count))
         Using canvas As New Bitmap(300, 40), g As Graphics = Graphics.FromImage(canvas)
             For Each item In {New With {.Index = 14, .Text = "AVI: mpeg4"}, New With {.Index = 16, .Text = "MP3: libmp3lame 192k"}}
                 Dim index As Integer = item.Index
-                Ui(Sub() GetType(downloadPanel).GetMethod("DrawLanguageItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {Panel.QualityCombo, New DrawItemEventArgs(g, Panel.QualityCombo.Font, New Rectangle(0, 0, 300, 40), index, DrawItemState.None)}))
+                Ui(Sub() GetType(downloadPanel).GetMethod("DrawFormatItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {Panel.FormatCombo, New DrawItemEventArgs(g, Panel.FormatCombo.Font, New Rectangle(0, 0, 300, 40), index, DrawItemState.None)}))
                 Assert.StartsWith(item.Text, If(index = 16, AppGlobals.getCleanEncoderLog(), AppGlobals.getCleanLog()))
             Next
         End Using
@@ -96,7 +96,7 @@ Public Class ConversionTests
         Harness.DialogAction = Nothing
         Ui(Sub()
                Harness.Main().changeGroup(MainForm.DownloadGroup)
-               Panel.ClearButton.PerformClick()
+               Panel.FormatOptionsButton.PerformClick()
            End Sub)
         Dim options As FormatOptionsForm = Ui(Function() MainApp.aus().GetFormatOptionsForm())
         Assert.True(Ui(Function() options.Visible))

@@ -25,7 +25,7 @@ Public Class DownloadTests
     ''' Cancels everything, as the main window's cancel-all button does, and waits for the rows to go.
     ''' </summary>
     Friend Shared Sub ClearRows()
-        Ui(Sub() Panel.cancelEvrything())
+        Ui(Sub() Panel.CancelEverything())
         Assert.True(WaitUntil(Function() Panel.DownloadTree.Nodes.Count = 0), String.Join(";", NativeNetwork.DownloadItems.Where(Function(d) d IsNot Nothing).Select(Function(d) d.Title & "," & d.State & "," & d.RemoveRequested & "," & d.IsRemoved & "," & d.IsRowPending)) & " loading:" & AppGlobals.IsLoading & " rows:" & String.Join(";", Ui(Function() Enumerable.Range(0, Panel.DownloadTree.Nodes.Count).Select(Function(i) CStr(Panel.DownloadTree.Nodes(i)(0))).ToArray())))
         WaitUntil(Function() NativeNetwork.DownloadItems.Length = 1)
         ConversionTests.ChooseFormat(2053699138)

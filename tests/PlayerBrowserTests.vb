@@ -56,8 +56,8 @@ Public Class PlayerBrowserTests
         Dim panel As downloadPanel = Harness.Main().DownloadView
         Ui(Sub()
                AppGlobals.CurrentVideo = New VideoShowerLib.videoClass()
-               panel.SubtitleCheck.Checked = True
-               panel.SubtitleCheck.Checked = False
+               panel.DeleteRawCheck.Checked = True
+               panel.DeleteRawCheck.Checked = False
            End Sub)
         Assert.True(AppGlobals.CurrentVideo.IsBlank)
         AppGlobals.CurrentVideo = Nothing

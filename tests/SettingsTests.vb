@@ -31,7 +31,7 @@ Public Class SettingsTests
     Public Sub TheShippedLanguageChangesThePanelTextsAndIsKept()
         Try
             Ui(Sub() Panel.LanguageMenuItems().Single(Function(item) item.Text = "Deutsch").PerformClick())
-            Assert.Equal({"Restzeit", "Speichern unter", "Titel"}, Ui(Function() New String() {Panel.DownloadTree.Columns(3).Caption, Panel.UrlLabel.Text, Panel.DownloadTree.Columns(0).Caption}))
+            Assert.Equal({"Restzeit", "Speichern unter", "Titel"}, Ui(Function() New String() {Panel.DownloadTree.Columns(3).Caption, Panel.FolderLabel.Text, Panel.DownloadTree.Columns(0).Caption}))
             Dim kept As String = AppDataPaths.ReadIniString(StringTable.GetString(2053693680), StringTable.GetString(2053693635), String.Empty)
             Assert.Equal("Deutsch", kept)
         Finally
@@ -78,7 +78,7 @@ Public Class SettingsTests
             NativeNetwork.ThreadCount = 1
             Ui(Sub()
                    Try
-                       Panel.SubtitleCheck.Checked = True
+                       Panel.DeleteRawCheck.Checked = True
                        Panel.FormClosing()
                    Catch ex As NullReferenceException
                    End Try

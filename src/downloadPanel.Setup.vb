@@ -10,56 +10,6 @@ Partial Public Class downloadPanel
     Implements Interfaces.IHost
 
     Private _components As System.ComponentModel.IContainer
-    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TextURL As System.Windows.Forms.TextBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents FB As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents TimerClipBoard As System.Windows.Forms.Timer
-    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
-    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents TimerAction As System.Windows.Forms.Timer
-    Friend WithEvents ImageList3 As System.Windows.Forms.ImageList
-    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents CancelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CancelToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents RemoveErrorsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ShowFFmpegConversionLogToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents InformationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents viewDownload As DevExpress.XtraTreeList.TreeList
-    Friend WithEvents filename As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents Status As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents Progress As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents Remaining As DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents RepositoryItemProgressBarConvert As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
-    Friend WithEvents RepositoryItemProgressBarDownload As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
-    Friend WithEvents RepositoryItemProgressBarDone As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
-    Friend WithEvents TimerAsyncLink As System.Windows.Forms.Timer
-    Friend WithEvents sfd1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents TableLayoutPanel5 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TableLayoutPanel7 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents ComboFormat As System.Windows.Forms.ComboBox
-    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents textPath As System.Windows.Forms.TextBox
-    Friend WithEvents fondConvertLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents CheckPreview As System.Windows.Forms.CheckBox
-    Friend WithEvents LabelTimeLeft As System.Windows.Forms.Label
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents TableLayoutPanel8 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents chkpreview As System.Windows.Forms.CheckBox
-    Friend WithEvents Button5 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button4 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button6 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Button3 As DevExpress.XtraEditors.SimpleButton
 
     Private _downloadThread As System.Threading.Thread
     Private _asyncRunning As Boolean
@@ -77,7 +27,7 @@ Partial Public Class downloadPanel
     Private _activeCount As Integer = 0
     Private _progressValues() As Integer
     Private _matchedCount As Integer = 0
-    Private _downloadMap As New System.Collections.Hashtable
+    Private _formatMap As New System.Collections.Hashtable
     Private _cookieContainers As New System.Collections.Generic.Dictionary(Of Integer, System.Net.CookieContainer)
 
     ''' <summary>
@@ -133,7 +83,7 @@ Partial Public Class downloadPanel
                 NativeNetwork.IsUpdating = True
             End If
             LoadSettings()
-            InitializeLanguageList()
+            InitializeFormatList()
             ' Processes pending paints before the handle is passed to the video library.
             PreviewPicture.Update()
             AppGlobals.CurrentVideo = New VideoShowerLib.videoClass()

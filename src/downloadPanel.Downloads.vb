@@ -201,7 +201,7 @@ Partial Public Class downloadPanel
 
                 ' The timer starts only for URLs that pass every check above. DisableOnKeyDown
                 ' stops it again.
-                RefreshTimer.Enabled = True
+                ClipboardTimer.Enabled = True
         End Select
     End Sub
 
@@ -316,7 +316,7 @@ Partial Public Class downloadPanel
 
     Private Sub DisableOnKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles InputTextBox.KeyDown
 
-        RefreshTimer.Enabled = False
+        ClipboardTimer.Enabled = False
 
     End Sub
 

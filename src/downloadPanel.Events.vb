@@ -60,7 +60,7 @@ Partial Public Class downloadPanel
     ''' Resolves links for queued items flagged NeedsResolve. Items with a local script are all
     ''' handled in one pass. Otherwise at most one other item is handled per call.
     ''' </summary>
-    Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnimationTimer.Tick
+    Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResolveTimer.Tick
         Dim i As Integer
         Dim cancelledCount As Integer = 0
         Dim scriptPath, linkUrl, title As String
@@ -166,24 +166,24 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityCombo.SelectedIndexChanged, QualityCombo.TextChanged
+    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles FormatCombo.SelectedIndexChanged, FormatCombo.TextChanged
         ' NativeNetwork.IsUpdating stops the window from opening while an update is in progress. This
         ' branch returns before the setting is saved.
-        If Not NativeNetwork.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
-            QualityCombo.Text = StringTable.wl(2053699443)
+        If Not NativeNetwork.IsUpdating And FormatCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
+            FormatCombo.Text = StringTable.wl(2053699443)
             MainApp.aus().avg().Show()
             Return
         End If
-        ' Only an exact match is copied into AppGlobals.ChosenFormat and disables ClearButton. Any other
+        ' Only an exact match is copied into AppGlobals.ChosenFormat and disables FormatOptionsButton. Any other
         ' value fetches the format instead.
-        If QualityCombo.Text = StringTable.wl(2053699138) Then
-            AppGlobals.ChosenFormat = QualityCombo.Text
-            ClearButton.Enabled = False
+        If FormatCombo.Text = StringTable.wl(2053699138) Then
+            AppGlobals.ChosenFormat = FormatCombo.Text
+            FormatOptionsButton.Enabled = False
         Else
-            ClearButton.Enabled = True
+            FormatOptionsButton.Enabled = True
             retrieveFormat()
         End If
-        If QualityCombo.Text = StringTable.wl(2053697903) Then
+        If FormatCombo.Text = StringTable.wl(2053697903) Then
             AppGlobals.KeepIntermediateFiles = True
         Else
             AppGlobals.KeepIntermediateFiles = False
@@ -194,8 +194,8 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SubtitleCheck.CheckedChanged
-        AppGlobals.DeleteRawFile = SubtitleCheck.Checked
+    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteRawCheck.CheckedChanged
+        AppGlobals.DeleteRawFile = DeleteRawCheck.Checked
         ' blankScreen runs only when the box is cleared and a video is current.
         If Not AppGlobals.DeleteRawFile AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
             AppGlobals.CurrentVideo.blankScreen()
@@ -236,15 +236,15 @@ Partial Public Class downloadPanel
 
 
 
-    Private Sub CalculateFolderSize(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs) Handles BrowseButton.Click
+    Private Sub OpenDownloadFolder(ByVal sender As System.Object, _
+                                    ByVal e As System.EventArgs) Handles OpenFolderButton.Click
         Dim i As Long
         ' The returned value is not used.
         i = AppDataPaths.OpenWithShell(NativeNetwork.DownloadFolder, NativeNetwork.DownloadFolder, String.Empty)
     End Sub
 
     Private Sub ShowOptionsPanel(ByVal sender As System.Object, _
-                                 ByVal e As System.EventArgs) Handles ClearButton.Click
+                                 ByVal e As System.EventArgs) Handles FormatOptionsButton.Click
         MainApp.aus().GetFormatOptionsForm().Show()
 
     End Sub

@@ -8,10 +8,6 @@ Partial Public Class downloadPanel
     ''' </summary>
     Friend StatusItem As DevExpress.XtraBars.BarStaticItem
 
-    Private Function updateInfo() As Form
-        Return FindForm()
-    End Function
-
     Public Function GetDownloadList() As DevExpress.XtraTreeList.TreeList
         Return DownloadTree
     End Function
@@ -47,7 +43,7 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub HandleBrowseClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        CalculateFolderSize(sender, e)
+        OpenDownloadFolder(sender, e)
     End Sub
 
 #End Region

@@ -30,7 +30,7 @@ Partial Public Class downloadPanel
         If AppGlobals.ChosenFormat = String.Empty Then
             AppGlobals.ChosenFormat = StringTable.GetString(2053699443)
         End If
-        QualityCombo.Text = AppGlobals.ChosenFormat
+        FormatCombo.Text = AppGlobals.ChosenFormat
         Dim fs As String
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
         Dim maxThreads As Integer
@@ -122,7 +122,7 @@ Partial Public Class downloadPanel
         If NativeNetwork.ParallelConversions > 1 Then
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "no")
         Else
-            If SubtitleCheck.CheckState = CheckState.Checked Then
+            If DeleteRawCheck.CheckState = CheckState.Checked Then
                 AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "yes")
             Else
                 AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "no")
@@ -131,7 +131,7 @@ Partial Public Class downloadPanel
         ' Downloads are cancelled only after the settings are written. The loop below keeps
         ' pumping messages so downloader events can still arrive, and it does not exit while
         ' canEnd stays 0.
-        cancelEvrything()
+        CancelEverything()
         If myDownloader.isDownloading Then
             myDownloader.cancelALL()
             While myDownloader.canEnd = 0
@@ -161,84 +161,84 @@ Partial Public Class downloadPanel
         DownloadTree.Columns(1).Caption = Localization.downloadSource
         DownloadTree.Columns(2).Caption = Localization.fileNameSaveAs
         DownloadTree.Columns(3).Caption = Localization.downloadStatus
-        QualityLabel.Text = Localization.eventExceptions
-        ClearButton.Text = Localization.events
-        UrlLabel.Text = Localization.lblDeleteRawAviFile
-        SubtitleCheck.Text = Localization.btnClearEventGrid
+        FormatLabel.Text = Localization.eventExceptions
+        FormatOptionsButton.Text = Localization.events
+        FolderLabel.Text = Localization.lblDeleteRawAviFile
+        DeleteRawCheck.Text = Localization.btnClearEventGrid
     End Sub
 
-    Private Sub InitializeLanguageList()
-        QualityCombo.DropDownStyle = ComboBoxStyle.DropDownList
-        ' Icon index i and _downloadMap key i must stay paired, because drawing and measuring look
+    Private Sub InitializeFormatList()
+        FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList
+        ' Icon index i and _formatMap key i must stay paired, because drawing and measuring look
         ' up both by e.Index. The map gets keys 0..18 and the list gets one icon more.
-        Dim il As ImageList.ImageCollection = EventIcons.Images
+        Dim il As ImageList.ImageCollection = FormatIcons.Images
         il.Add(SystemIcons.Application) 'some application error!
         ' Hashtable.Add throws on a duplicate key, so running this setup twice on the same map
         ' raises an exception.
-        _downloadMap.Add(0, StringTable.GetString(2053699138))
+        _formatMap.Add(0, StringTable.GetString(2053699138))
         il.Add(SystemIcons.Asterisk) 'standard information
-        _downloadMap.Add(1, StringTable.GetString(2053699443))
+        _formatMap.Add(1, StringTable.GetString(2053699443))
         il.Add(SystemIcons.Asterisk) 'standard information
-        _downloadMap.Add(2, StringTable.GetString(2053699158))
+        _formatMap.Add(2, StringTable.GetString(2053699158))
         il.Add(SystemIcons.Error)
-        _downloadMap.Add(3, StringTable.GetString(2053699244))
+        _formatMap.Add(3, StringTable.GetString(2053699244))
         il.Add(SystemIcons.Exclamation)
-        _downloadMap.Add(4, StringTable.GetString(2053699256))
+        _formatMap.Add(4, StringTable.GetString(2053699256))
         il.Add(SystemIcons.Hand)
-        _downloadMap.Add(5, StringTable.GetString(2053699252))
+        _formatMap.Add(5, StringTable.GetString(2053699252))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(6, StringTable.GetString(2053699202))
+        _formatMap.Add(6, StringTable.GetString(2053699202))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(7, StringTable.GetString(2053699224))
+        _formatMap.Add(7, StringTable.GetString(2053699224))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(8, StringTable.GetString(2053699222))
+        _formatMap.Add(8, StringTable.GetString(2053699222))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(9, StringTable.GetString(2053699299))
+        _formatMap.Add(9, StringTable.GetString(2053699299))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(10, StringTable.GetString(2053699314))
+        _formatMap.Add(10, StringTable.GetString(2053699314))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(11, StringTable.GetString(2053699279))
+        _formatMap.Add(11, StringTable.GetString(2053699279))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(12, StringTable.GetString(2053699290))
+        _formatMap.Add(12, StringTable.GetString(2053699290))
 
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(13, StringTable.GetString(2053699280))
+        _formatMap.Add(13, StringTable.GetString(2053699280))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(14, StringTable.GetString(2053697838))
+        _formatMap.Add(14, StringTable.GetString(2053697838))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(15, StringTable.GetString(2053697854))
+        _formatMap.Add(15, StringTable.GetString(2053697854))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(16, StringTable.GetString(2053697805))
+        _formatMap.Add(16, StringTable.GetString(2053697805))
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(17, StringTable.GetString(2053697822))
+        _formatMap.Add(17, StringTable.GetString(2053697822))
 
         il.Add(SystemIcons.Information) 'standard information
-        _downloadMap.Add(18, StringTable.GetString(2053697903))
+        _formatMap.Add(18, StringTable.GetString(2053697903))
         il.Add(SystemIcons.Information)
         il = Nothing
-        QualityCombo.MaxDropDownItems = 6
-        QualityCombo.Items.Clear()
-        QualityCombo.Text = String.Empty
+        FormatCombo.MaxDropDownItems = 6
+        FormatCombo.Items.Clear()
+        FormatCombo.Text = String.Empty
         Dim j As Integer
         Dim part As String
         ' The upper bound 18 must match the last key added above, or the lookup returns Nothing
         ' for a missing key.
         For j = 0 To 18
             ' Line breaks are removed so each entry shows on one line in the combo text.
-            part = Join(Split(_downloadMap(j), System.Environment.NewLine), String.Empty)
-            QualityCombo.Items.Add(part)
+            part = Join(Split(_formatMap(j), System.Environment.NewLine), String.Empty)
+            FormatCombo.Items.Add(part)
         Next
-        QualityCombo.Text = AppGlobals.ChosenFormat
+        FormatCombo.Text = AppGlobals.ChosenFormat
     End Sub
 
-    Private Sub DrawLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles QualityCombo.DrawItem
+    Private Sub DrawFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles FormatCombo.DrawItem
         Try
             ' An index below zero means there is no item to draw, for example when the list is
             ' empty.
             If e.Index < 0 Then
                 Return
             End If
-            Dim tx As String = _downloadMap(e.Index)
+            Dim tx As String = _formatMap(e.Index)
             Dim g As Graphics = e.Graphics
             Dim brushBackground As SolidBrush = New SolidBrush(Color.WhiteSmoke)
             Dim selectedBackground As SolidBrush = New SolidBrush(Color.Blue)
@@ -247,16 +247,16 @@ Partial Public Class downloadPanel
             Dim miniText As SolidBrush = New SolidBrush(Color.Gray)
             Dim font As New Font("Verdana", 10, FontStyle.Bold)
             Dim fontDescribe As New Font("Verdana", 8)
-            Dim img As Image = EventIcons.Images(e.Index)
+            Dim img As Image = FormatIcons.Images(e.Index)
 
             'Start Drawing
-            If QualityCombo.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed Then
-                Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, QualityCombo.Font).Height) * 1.05
-                QualityCombo.ItemHeight = height
+            If FormatCombo.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed Then
+                Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, FormatCombo.Font).Height) * 1.05
+                FormatCombo.ItemHeight = height
             End If
             Dim cs As Boolean = IsItemHighlighted(e.State)
             g.FillRectangle(If(cs, selectedBackground, brushBackground), e.Bounds)
-            Dim img2 As Image = EventIcons.Images(e.Index)
+            Dim img2 As Image = FormatIcons.Images(e.Index)
             ' The icon is centred vertically at x = 5. The title sits 3 px and the description 17
             ' px below the item top, both right of the icon.
             g.DrawImage(img2, 5, e.Bounds.Top + (e.Bounds.Height - img2.Height) \ 2)
@@ -353,26 +353,26 @@ Partial Public Class downloadPanel
         End Try
     End Sub
 
-    Private Sub MeasureLanguageItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles QualityCombo.MeasureItem
+    Private Sub MeasureFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles FormatCombo.MeasureItem
         Try
             If e.Index < 0 Then
                 Return
             End If
-            Dim tx As String = _downloadMap(e.Index)
+            Dim tx As String = _formatMap(e.Index)
             Dim cleartx As String = Join(Split(tx, System.Environment.NewLine), String.Empty)
-            Dim img As Image = EventIcons.Images(e.Index)
+            Dim img As Image = FormatIcons.Images(e.Index)
             ' The item is 5% taller than the larger of the icon and the text. A 32 px icon over 14
             ' px text gives 33.6, stored as 34.
-            Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, QualityCombo.Font).Height) * 1.05
+            Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, FormatCombo.Font).Height) * 1.05
             e.ItemHeight = height
             ' A drop-down list measures the text with its line breaks. Other styles measure the
             ' joined single-line text instead.
-            If QualityCombo.DropDownStyle = ComboBoxStyle.DropDownList Then
-                QualityCombo.ItemHeight = height 'the col size=this line 
+            If FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList Then
+                FormatCombo.ItemHeight = height 'the col size=this line 
             Else
-                QualityCombo.ItemHeight = e.Graphics.MeasureString(cleartx, QualityCombo.Font).Height * 1.05
+                FormatCombo.ItemHeight = e.Graphics.MeasureString(cleartx, FormatCombo.Font).Height * 1.05
             End If
-            e.ItemWidth = QualityCombo.Width
+            e.ItemWidth = FormatCombo.Width
         Catch ex As Exception
         End Try
     End Sub
@@ -436,7 +436,7 @@ Partial Public Class downloadPanel
             ' Any difference from the running version shows the dialog, whether the remote value
             ' is higher or lower. A network or file failure is swallowed, so no dialog appears.
             If version <> Application.ProductVersion Then
-                infoBox.Owner = updateInfo
+                infoBox.Owner = FindForm()
                 infoBox.txt.Text = toret
                 infoBox.ShowDialog(Me)
             End If

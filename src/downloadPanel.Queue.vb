@@ -12,10 +12,10 @@ Partial Public Class downloadPanel
     Sub retrieveFormat()
         ' One combo value is swapped for another before anything else. The swapped text is then
         ' the one saved and used as the INI section prefix below.
-        If QualityCombo.Text = StringTable.wl(2053695130) Then
-            QualityCombo.Text = StringTable.wl(2053699443)
+        If FormatCombo.Text = StringTable.wl(2053695130) Then
+            FormatCombo.Text = StringTable.wl(2053699443)
         End If
-        AppGlobals.ChosenFormat = QualityCombo.Text
+        AppGlobals.ChosenFormat = FormatCombo.Text
         ' The text is upper-cased before matching, so each table entry must be upper-case to be
         ' chosen. Text that matches no entry applies no preset and leaves the current settings in
         ' place.
@@ -55,15 +55,15 @@ Partial Public Class downloadPanel
             Case StringTable.wl(2053697822)
                 AppGlobals.ApplyFormatPreset4()
         End Select
-        Dim proxy_address As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
-        Dim proxy_auth As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
-        Dim user_agent As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
-        Dim cookie_data As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
-        Dim max_file_size As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
-        Dim proxy_user As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
-        Dim default_referer As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
-        Dim proxy_port As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
-        Dim min_chunk As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
+        Dim proxy_address As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
+        Dim proxy_auth As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
+        Dim user_agent As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
+        Dim cookie_data As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
+        Dim max_file_size As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
+        Dim proxy_user As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
+        Dim default_referer As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
+        Dim proxy_port As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
+        Dim min_chunk As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
         ' An empty INI value means the key is unset. In that case the current global value is kept
         ' rather than cleared.
         If proxy_address <> String.Empty Then
@@ -95,7 +95,7 @@ Partial Public Class downloadPanel
         If min_chunk <> String.Empty Then
             AppGlobals.AudioChannels = CLng(Val(min_chunk))
         End If
-        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), QualityCombo.Text)
+        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), FormatCombo.Text)
     End Sub
 
     Sub launchMultipleDownload()

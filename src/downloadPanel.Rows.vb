@@ -3,7 +3,7 @@ Imports DevExpress.XtraTreeList.Nodes
 Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
     Implements Interfaces.IHost
-    Friend WithEvents SubtitleCheck As CheckBox
+    Friend WithEvents DeleteRawCheck As CheckBox
     Friend WithEvents InputTextBox As TextBox
     Friend WithEvents toolBarMI_cancelEverything As ToolStripMenuItem
     Private _downloadScript As Interfaces.IScript
@@ -130,7 +130,7 @@ Partial Public Class downloadPanel
     End Sub
 #Region "main process"
     Dim _downloadRunning As Boolean
-    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolTipTimer.Tick
+    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QueueTimer.Tick
         Try
             Application.DoEvents()
             If _downloadRunning = True Then
@@ -174,17 +174,17 @@ L0:
                 End If
             Next
             If NativeNetwork.ParallelConversions > 1 Then
-                SubtitleCheck.Enabled = False
+                DeleteRawCheck.Enabled = False
                 AppGlobals.DeleteRawFile = False
-                SubtitleCheck.Checked = AppGlobals.DeleteRawFile
+                DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
             Else
                 If processingCount > 1 Then
-                    SubtitleCheck.Enabled = False
+                    DeleteRawCheck.Enabled = False
                     AppGlobals.DeleteRawFile = False
-                    SubtitleCheck.Checked = AppGlobals.DeleteRawFile
+                    DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
                 Else
-                    SubtitleCheck.Enabled = True
-                    SubtitleCheck.Checked = AppGlobals.DeleteRawFile
+                    DeleteRawCheck.Enabled = True
+                    DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
                 End If
             End If
             If AppGlobals.IsLoading = True Then Exit Sub
@@ -319,7 +319,7 @@ L0:
         mbSize = kSize.ToString + StringTable.GetString(2053698144)
         Return mbSize
     End Function
-    Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+    Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClipboardTimer.Tick
         On Error GoTo L0
         Dim iData As IDataObject
         iData = Clipboard.GetDataObject()
@@ -337,7 +337,7 @@ L0:
     ''' <summary>
     '''  cancel everything
     ''' </summary>
-    Public Sub cancelEvrything()
+    Public Sub CancelEverything()
         Try
 
             While (_downloadRunning = True)
