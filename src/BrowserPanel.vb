@@ -19,13 +19,6 @@ Public Class BrowserPanel
         WebBrowser.Navigate(url)
     End Sub
 
-    ''' <summary>
-    ''' Opens the page of a video found by the search panel, given by its address.
-    ''' </summary>
-    Public Sub SearchVideo(ByVal url As String)
-        Navigate(url)
-    End Sub
-
     Private Sub InitializeBrowser()
         WebBrowser.ScriptErrorsSuppressed = True
     End Sub

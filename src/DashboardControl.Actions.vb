@@ -435,7 +435,7 @@ Partial Public NotInheritable Class DashboardControl
             ' The group is switched before the search so the search runs against the new group.
             AppShell.GetInstance().GetMainForm().changeGroup(StringTable.GetString(2053688705))
 
-            AppGlobals._browserPanel.SearchVideo(node(7).ToString)
+            AppGlobals._browserPanel.Navigate(node(7).ToString)
 
         Catch ex As Exception
 
@@ -447,7 +447,7 @@ Partial Public NotInheritable Class DashboardControl
 
         AppShell.GetInstance().GetMainForm().changeGroup(StringTable.GetString(2053688705))
 
-        AppGlobals._browserPanel.SearchVideo(CStr(PreviewPictureBox().Tag))
+        AppGlobals._browserPanel.Navigate(CStr(PreviewPictureBox().Tag))
 
     End Sub
 
@@ -590,7 +590,7 @@ Partial Public NotInheritable Class DashboardControl
         AppShell.GetInstance().GetMainForm().changestatusNbVideoText(String.Empty)
 
         If _gallery IsNot Nothing Then
-            _gallery.ClearGallery()
+            _gallery.ClearItems()
         End If
 
     End Sub

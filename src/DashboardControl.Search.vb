@@ -403,7 +403,7 @@ Partial Public NotInheritable Class DashboardControl
         End If
     End Sub
 
-    Private Sub OnResultFound(url As String, title As String, description As String, thumbnailUrl As String, author As String, published As String, duration As String, site As String, videoId As String) Handles _searchService.ViewReset
+    Private Sub OnResultFound(url As String, title As String, description As String, thumbnailUrl As String, author As String, published As String, duration As String, site As String, videoId As String) Handles _searchService.ResultFound
         AddResultNode(url, title, description, thumbnailUrl, author, published, duration, site, videoId)
     End Sub
 
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class DashboardControl
         End If
     End Sub
 
-    Private Sub OnPageStatusChanged(text As String) Handles _searchService.ViewRefresh
+    Private Sub OnPageStatusChanged(text As String) Handles _searchService.PageStatusChanged
         SetPageStatus(text)
     End Sub
 

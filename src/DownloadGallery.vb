@@ -47,10 +47,6 @@ Public Class DownloadGallery
         _links.Clear()
     End Sub
 
-    Public Sub ClearGallery()
-        ClearItems()
-    End Sub
-
     Public Sub GetItemLink(ByVal index As Integer, ByRef link As String, ByRef title As String)
         link = _links(index)(0)
         title = _links(index)(1)

@@ -5,13 +5,13 @@ Public Class LinkEditForm
     Inherits Form
 
     Public ReadOnly UrlTextBox As New TextBox With {.Dock = DockStyle.Top}
-    Public ReadOnly NameTextBox As New TextBox With {.Dock = DockStyle.Top}
+    Public ReadOnly LinkTextBox As New TextBox With {.Dock = DockStyle.Top}
 
     Public Sub New()
         Text = "Link"
         ClientSize = New Size(480, 90)
         StartPosition = FormStartPosition.CenterParent
-        Controls.Add(NameTextBox)
+        Controls.Add(LinkTextBox)
         Controls.Add(New Label With {.Text = "Link", .Dock = DockStyle.Top})
         Controls.Add(UrlTextBox)
         Controls.Add(New Label With {.Text = "Page", .Dock = DockStyle.Top})

@@ -119,8 +119,4 @@ Module Localization
         Next
     End Sub
 
-    Public Sub ChangeLanguage(ByVal name As String)
-        LoadLanguage(name)
-    End Sub
-
 End Module

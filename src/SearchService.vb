@@ -5,8 +5,8 @@
 Public Class SearchService
 
     Public Event SearchBegin()
-    Public Event ViewReset(ByVal url As String, ByVal title As String, ByVal description As String, ByVal thumbnailUrl As String, ByVal author As String, ByVal published As String, ByVal duration As String, ByVal site As String, ByVal videoId As String)
-    Public Event ViewRefresh(ByVal text As String)
+    Public Event ResultFound(ByVal url As String, ByVal title As String, ByVal description As String, ByVal thumbnailUrl As String, ByVal author As String, ByVal published As String, ByVal duration As String, ByVal site As String, ByVal videoId As String)
+    Public Event PageStatusChanged(ByVal text As String)
     Public Event SearchEnd()
 
     ''' <summary>
@@ -38,7 +38,7 @@ Public Class SearchService
             Dim server As String = AppDataPaths.ReadIniString("SEARCH", "server", "http://127.0.0.1:8765/")
             For Each site As String In Split(sites, StringTable.GetString(2053697595))
                 If site = String.Empty Then Continue For
-                RaiseEvent ViewRefresh(site)
+                RaiseEvent PageStatusChanged(site)
                 Dim query As String = server.TrimEnd("/"c) & "/search?q=" & Uri.EscapeDataString(keywords) & "&sort=" & sortIndex & "&limit=" & limit & "&site=" & Uri.EscapeDataString(site)
                 Dim answer As String
                 Using client As New Net.WebClient()
@@ -48,11 +48,11 @@ Public Class SearchService
                 For Each line As String In answer.Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     If CancelRequested Then Return
                     Dim fields As String() = line.TrimEnd(ControlChars.Cr).Split(ControlChars.Tab)
-                    If fields.Length >= 9 Then RaiseEvent ViewReset(fields(0), fields(1), fields(2), fields(3), fields(4), fields(5), fields(6), fields(7), fields(8))
+                    If fields.Length >= 9 Then RaiseEvent ResultFound(fields(0), fields(1), fields(2), fields(3), fields(4), fields(5), fields(6), fields(7), fields(8))
                 Next
             Next
         Catch ex As Exception
-            RaiseEvent ViewRefresh(ex.Message)
+            RaiseEvent PageStatusChanged(ex.Message)
         Finally
             _isSearching = False
             RaiseEvent SearchEnd()

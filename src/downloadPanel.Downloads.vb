@@ -639,7 +639,7 @@ Partial Public Class downloadPanel
                 ' dialog's edits are not read back here.
                 If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = DownloadTree.Selection.Item(0).Tag Then
                     AppShell.Forms.LinkEditForm.UrlTextBox.Text = NativeNetwork.DownloadItems(i).PageUrl
-                    AppShell.Forms.LinkEditForm.NameTextBox.Text = NativeNetwork.DownloadItems(i).MediaLink
+                    AppShell.Forms.LinkEditForm.LinkTextBox.Text = NativeNetwork.DownloadItems(i).MediaLink
                     AppShell.Forms.LinkEditForm.ShowDialog()
                 End If
             Next

@@ -148,7 +148,7 @@ Partial Public Class downloadPanel
     Private Sub OnLanguageItemClick(ByVal e As Object, ByVal a As System.EventArgs)
         ' This handler expects sender to be a ToolStripMenuItem; any other sender fails here.
         Dim itm As ToolStripMenuItem = e
-        Localization.ChangeLanguage(itm.Text + StringTable.GetString(2053696574))
+        Localization.LoadLanguage(itm.Text + StringTable.GetString(2053696574))
         ' The chosen language is stored by the menu item text, so renaming items changes what is
         ' saved.
         AppDataPaths.ReadIniObject(StringTable.GetString(2053693680), StringTable.GetString(2053693635), itm.Text)
@@ -437,7 +437,7 @@ Partial Public Class downloadPanel
             ' is higher or lower. A network or file failure is swallowed, so no dialog appears.
             If version <> Application.ProductVersion Then
                 infoBox.Owner = FindForm()
-                infoBox.txt.Text = toret
+                infoBox.NotesTextBox.Text = toret
                 infoBox.ShowDialog(Me)
             End If
         Catch ex As Exception

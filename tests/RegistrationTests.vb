@@ -72,7 +72,7 @@ Public Class RegistrationTests
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & ServeOnce(version & vbLf & "Faster downloads" & vbLf & "New formats"))
         Try
             Harness.DialogAction = Sub(dialog)
-                                       notes = DirectCast(dialog, infoBox).txt.Text
+                                       notes = DirectCast(dialog, infoBox).NotesTextBox.Text
                                        dialog.Close()
                                    End Sub
             Ui(Sub() GetType(downloadPanel).GetMethod("CheckForUpdate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, Nothing))
