@@ -11,7 +11,7 @@ Module AppGlobals
     Public _dashboard As DashboardControl
     Public IsLoading As Boolean
     Public CurrentVideo As video
-    Public DeleteRawFile As Boolean = True
+    Public KeepPreview As Boolean = True
 
     ''' <summary>
     ''' VB Collection indexes start at 1, not 0.

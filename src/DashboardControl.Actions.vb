@@ -268,7 +268,7 @@ Partial Public NotInheritable Class DashboardControl
 
             ' The panel is sized to Panel2 and undocked before the timer starts. Moving Left has
             ' no effect while Dock is Fill.
-            If NativeNetwork.UseProxy = True Then
+            If NativeNetwork.SlideDetails = True Then
 
                 _isSlidingOut = True
 

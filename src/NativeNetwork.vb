@@ -53,7 +53,7 @@ Module NativeNetwork
     Public TotalSpeedLimit As Long = 0
     Public ThreadCount As Integer = 2
     Public ParallelConversions As Integer = 1
-    Public UseProxy As Boolean = True
+    Public SlideDetails As Boolean = True
     Public ProxyHost As String = String.Empty
     Public ProxyUserName As String = String.Empty
     Public ProxyEnabled As Boolean = False

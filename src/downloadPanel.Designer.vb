@@ -20,7 +20,7 @@ Partial Class downloadPanel
         Me.SettingsLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FolderLabel = New System.Windows.Forms.Label()
         Me.LocationTextBox = New System.Windows.Forms.TextBox()
-        Me.DeleteRawCheck = New System.Windows.Forms.CheckBox()
+        Me.KeepPreviewCheck = New System.Windows.Forms.CheckBox()
         Me.SelectFolderButton = New DevExpress.XtraEditors.SimpleButton()
         Me.OpenFolderButton = New DevExpress.XtraEditors.SimpleButton()
         Me.DownloadTree = New DevExpress.XtraTreeList.TreeList()
@@ -223,7 +223,7 @@ Partial Class downloadPanel
         Me.SettingsLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 81.0!))
         Me.SettingsLayout.Controls.Add(Me.FolderLabel, 0, 0)
         Me.SettingsLayout.Controls.Add(Me.LocationTextBox, 1, 0)
-        Me.SettingsLayout.Controls.Add(Me.DeleteRawCheck, 1, 1)
+        Me.SettingsLayout.Controls.Add(Me.KeepPreviewCheck, 1, 1)
         Me.SettingsLayout.Controls.Add(Me.SelectFolderButton, 2, 0)
         Me.SettingsLayout.Controls.Add(Me.OpenFolderButton, 3, 0)
         Me.SettingsLayout.Dock = System.Windows.Forms.DockStyle.Fill
@@ -257,18 +257,18 @@ Partial Class downloadPanel
         Me.LocationTextBox.Size = New System.Drawing.Size(235, 20)
         Me.LocationTextBox.TabIndex = 9
         '
-        'DeleteRawCheck
+        'KeepPreviewCheck
         '
-        Me.DeleteRawCheck.AutoSize = True
-        Me.DeleteRawCheck.Checked = True
-        Me.DeleteRawCheck.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.DeleteRawCheck.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.DeleteRawCheck.Location = New System.Drawing.Point(112, 30)
-        Me.DeleteRawCheck.Name = "chbxOpenFolderAfterComplete"
-        Me.DeleteRawCheck.Size = New System.Drawing.Size(229, 15)
-        Me.DeleteRawCheck.TabIndex = 19
-        Me.DeleteRawCheck.Text = "Open folder after download complete"
-        Me.DeleteRawCheck.UseVisualStyleBackColor = True
+        Me.KeepPreviewCheck.AutoSize = True
+        Me.KeepPreviewCheck.Checked = True
+        Me.KeepPreviewCheck.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.KeepPreviewCheck.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.KeepPreviewCheck.Location = New System.Drawing.Point(112, 30)
+        Me.KeepPreviewCheck.Name = "chbxOpenFolderAfterComplete"
+        Me.KeepPreviewCheck.Size = New System.Drawing.Size(229, 15)
+        Me.KeepPreviewCheck.TabIndex = 19
+        Me.KeepPreviewCheck.Text = "Open folder after download complete"
+        Me.KeepPreviewCheck.UseVisualStyleBackColor = True
         '
         'SelectFolderButton
         '

@@ -194,10 +194,10 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteRawCheck.CheckedChanged
-        AppGlobals.DeleteRawFile = DeleteRawCheck.Checked
+    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepPreviewCheck.CheckedChanged
+        AppGlobals.KeepPreview = KeepPreviewCheck.Checked
         ' blankScreen runs only when the box is cleared and a video is current.
-        If Not AppGlobals.DeleteRawFile AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
+        If Not AppGlobals.KeepPreview AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
             AppGlobals.CurrentVideo.blankScreen()
         End If
     End Sub

@@ -3,7 +3,7 @@ Imports DevExpress.XtraTreeList.Nodes
 Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
     Implements Interfaces.IHost
-    Friend WithEvents DeleteRawCheck As CheckBox
+    Friend WithEvents KeepPreviewCheck As CheckBox
     Friend WithEvents InputTextBox As TextBox
     Friend WithEvents toolBarMI_cancelEverything As ToolStripMenuItem
     Private _downloadScript As Interfaces.IScript
@@ -174,17 +174,17 @@ L0:
                 End If
             Next
             If NativeNetwork.ParallelConversions > 1 Then
-                DeleteRawCheck.Enabled = False
-                AppGlobals.DeleteRawFile = False
-                DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
+                KeepPreviewCheck.Enabled = False
+                AppGlobals.KeepPreview = False
+                KeepPreviewCheck.Checked = AppGlobals.KeepPreview
             Else
                 If processingCount > 1 Then
-                    DeleteRawCheck.Enabled = False
-                    AppGlobals.DeleteRawFile = False
-                    DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
+                    KeepPreviewCheck.Enabled = False
+                    AppGlobals.KeepPreview = False
+                    KeepPreviewCheck.Checked = AppGlobals.KeepPreview
                 Else
-                    DeleteRawCheck.Enabled = True
-                    DeleteRawCheck.Checked = AppGlobals.DeleteRawFile
+                    KeepPreviewCheck.Enabled = True
+                    KeepPreviewCheck.Checked = AppGlobals.KeepPreview
                 End If
             End If
             If AppGlobals.IsLoading = True Then Exit Sub

@@ -49,14 +49,14 @@ Partial Public Class downloadPanel
         If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(fs)
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
-        ' DeleteRawFile is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
+        ' KeepPreview is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
         ' FormClosing writes. Values 0 and 2..20 make it False.
         If Val(fs) < 0 Or Val(fs) > 20 Or fs = String.Empty Then
-            AppGlobals.DeleteRawFile = True
+            AppGlobals.KeepPreview = True
         ElseIf Val(fs) = 1 Or fs = "yes" Then
-            AppGlobals.DeleteRawFile = True
+            AppGlobals.KeepPreview = True
         Else
-            AppGlobals.DeleteRawFile = False
+            AppGlobals.KeepPreview = False
         End If
 
         fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
@@ -118,11 +118,11 @@ Partial Public Class downloadPanel
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "what_proxy", "no")
         End If
 
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", AppGlobals.DeleteRawFile)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", AppGlobals.KeepPreview)
         If NativeNetwork.ParallelConversions > 1 Then
             AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "no")
         Else
-            If DeleteRawCheck.CheckState = CheckState.Checked Then
+            If KeepPreviewCheck.CheckState = CheckState.Checked Then
                 AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "yes")
             Else
                 AppDataPaths.ReadIniObject(StringTable.GetString(2053696777), "aviDumper_deleteRaw", "no")
@@ -164,7 +164,7 @@ Partial Public Class downloadPanel
         FormatLabel.Text = Localization.eventExceptions
         FormatOptionsButton.Text = Localization.events
         FolderLabel.Text = Localization.lblDeleteRawAviFile
-        DeleteRawCheck.Text = Localization.btnClearEventGrid
+        KeepPreviewCheck.Text = Localization.btnClearEventGrid
     End Sub
 
     Private Sub InitializeFormatList()

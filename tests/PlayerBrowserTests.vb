@@ -56,8 +56,8 @@ Public Class PlayerBrowserTests
         Dim panel As downloadPanel = Harness.Main().DownloadView
         Ui(Sub()
                AppGlobals.CurrentVideo = New VideoShowerLib.videoClass()
-               panel.DeleteRawCheck.Checked = True
-               panel.DeleteRawCheck.Checked = False
+               panel.KeepPreviewCheck.Checked = True
+               panel.KeepPreviewCheck.Checked = False
            End Sub)
         Assert.True(AppGlobals.CurrentVideo.IsBlank)
         AppGlobals.CurrentVideo = Nothing

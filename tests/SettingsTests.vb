@@ -78,7 +78,7 @@ Public Class SettingsTests
             NativeNetwork.ThreadCount = 1
             Ui(Sub()
                    Try
-                       Panel.DeleteRawCheck.Checked = True
+                       Panel.KeepPreviewCheck.Checked = True
                        Panel.FormClosing()
                    Catch ex As NullReferenceException
                    End Try
@@ -86,9 +86,9 @@ Public Class SettingsTests
             NativeNetwork.ProxyEnabled = False
             NativeNetwork.ProxyHost = String.Empty
             NativeNetwork.ThreadCount = 2
-            AppGlobals.DeleteRawFile = False
+            AppGlobals.KeepPreview = False
             Ui(Sub() loadSettings.Invoke(Panel, Nothing))
-            Assert.True(AppGlobals.DeleteRawFile)
+            Assert.True(AppGlobals.KeepPreview)
             Assert.True(NativeNetwork.ProxyEnabled)
             Assert.Equal(1, NativeNetwork.ThreadCount)
             For Each link As videoDownloaderLib.DownloadLink In {Panel.myDownloader, Panel.myDownloaderAsync}
