@@ -31,8 +31,8 @@ Partial Public Class downloadPanel
             AppGlobals.ChosenFormat = StringTable.GetString(2053699443)
         End If
         FormatCombo.Text = AppGlobals.ChosenFormat
-        Dim fs As String
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
+        Dim iniValue As String
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
         Dim maxThreads As Integer
         If NativeNetwork.IsUpdating Then
             maxThreads = 20
@@ -42,39 +42,39 @@ Partial Public Class downloadPanel
         ' Val reads only a leading number, so text with no digits gives 0 and passes the range
         ' check. Empty or out-of-range values fall back to 2 threads, and the upper limit is 20
         ' only while IsUpdating is set.
-        If Val(fs) < 0 Or Val(fs) > maxThreads Or fs = String.Empty Then NativeNetwork.ThreadCount = 2 Else NativeNetwork.ThreadCount = Val(fs)
+        If Val(iniValue) < 0 Or Val(iniValue) > maxThreads Or iniValue = String.Empty Then NativeNetwork.ThreadCount = 2 Else NativeNetwork.ThreadCount = Val(iniValue)
 
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_frames", String.Empty)
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_frames", String.Empty)
         ' Values outside 0..5 or a missing entry give a ParallelConversions of 1.
-        If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(fs)
+        If Val(iniValue) < 0 Or Val(iniValue) > 5 Or iniValue = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(iniValue)
 
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
         ' KeepPreview is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
         ' FormClosing writes. Values 0 and 2..20 make it False.
-        If Val(fs) < 0 Or Val(fs) > 20 Or fs = String.Empty Then
+        If Val(iniValue) < 0 Or Val(iniValue) > 20 Or iniValue = String.Empty Then
             AppGlobals.KeepPreview = True
-        ElseIf Val(fs) = 1 Or fs = "yes" Then
+        ElseIf Val(iniValue) = 1 Or iniValue = "yes" Then
             AppGlobals.KeepPreview = True
         Else
             AppGlobals.KeepPreview = False
         End If
 
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
-        If fs = String.Empty Then
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
+        If iniValue = String.Empty Then
             NativeNetwork.ProxyHost = "www.proxy.com:888"
         Else
-            NativeNetwork.ProxyHost = fs
+            NativeNetwork.ProxyHost = iniValue
         End If
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_user", String.Empty)
-        If fs = String.Empty Then
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_user", String.Empty)
+        If iniValue = String.Empty Then
             NativeNetwork.ProxyUserName = "name:password"
         Else
-            NativeNetwork.ProxyUserName = fs
+            NativeNetwork.ProxyUserName = iniValue
         End If
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "what_proxy", String.Empty)
-        If fs = String.Empty Then
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "what_proxy", String.Empty)
+        If iniValue = String.Empty Then
             NativeNetwork.ProxyEnabled = False
-        ElseIf fs = "yes" Then
+        ElseIf iniValue = "yes" Then
             NativeNetwork.ProxyEnabled = True
         Else
             NativeNetwork.ProxyEnabled = False
@@ -93,14 +93,14 @@ Partial Public Class downloadPanel
         myDownloaderAsync.proxyName = NativeNetwork.ProxyHost
         myDownloaderAsync.proxyUser = NativeNetwork.ProxyUserName
 
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "ffmpeg_output_folder", String.Empty)
-        If fs <> String.Empty Then AppGlobals.FFmpegOutputFolder = fs
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "aviDumper_avi2ocx_folder", String.Empty)
-        If fs <> String.Empty Then AppGlobals.Avi2OcxFolder = fs
-        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "what_ffmpeg_intermediate_files", String.Empty)
-        If fs = String.Empty Then
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "ffmpeg_output_folder", String.Empty)
+        If iniValue <> String.Empty Then AppGlobals.FFmpegOutputFolder = iniValue
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "aviDumper_avi2ocx_folder", String.Empty)
+        If iniValue <> String.Empty Then AppGlobals.Avi2OcxFolder = iniValue
+        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "what_ffmpeg_intermediate_files", String.Empty)
+        If iniValue = String.Empty Then
             AppGlobals.KeepIntermediateFiles = False
-        ElseIf fs = "yes" Then
+        ElseIf iniValue = "yes" Then
             AppGlobals.KeepIntermediateFiles = True
         Else
             AppGlobals.KeepIntermediateFiles = False
@@ -145,13 +145,13 @@ Partial Public Class downloadPanel
     Private Sub ResetState()
     End Sub
 
-    Private Sub OnLanguageItemClick(ByVal e As Object, ByVal a As System.EventArgs)
+    Private Sub OnLanguageItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
         ' This handler expects sender to be a ToolStripMenuItem; any other sender fails here.
-        Dim itm As ToolStripMenuItem = e
-        Localization.LoadLanguage(itm.Text + StringTable.GetString(2053696574))
+        Dim menuItem As ToolStripMenuItem = sender
+        Localization.LoadLanguage(menuItem.Text + StringTable.GetString(2053696574))
         ' The chosen language is stored by the menu item text, so renaming items changes what is
         ' saved.
-        AppDataPaths.ReadIniObject(StringTable.GetString(2053693680), StringTable.GetString(2053693635), itm.Text)
+        AppDataPaths.ReadIniObject(StringTable.GetString(2053693680), StringTable.GetString(2053693635), menuItem.Text)
         setMainLanguage()
     End Sub
     Public Sub setMainLanguage() Implements Interfaces.IHost.setMainLanguage
@@ -171,62 +171,62 @@ Partial Public Class downloadPanel
         FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList
         ' Icon index i and _formatMap key i must stay paired, because drawing and measuring look
         ' up both by e.Index. The map gets keys 0..18 and the list gets one icon more.
-        Dim il As ImageList.ImageCollection = FormatIcons.Images
-        il.Add(SystemIcons.Application) 'some application error!
+        Dim icons As ImageList.ImageCollection = FormatIcons.Images
+        icons.Add(SystemIcons.Application) 'some application error!
         ' Hashtable.Add throws on a duplicate key, so running this setup twice on the same map
         ' raises an exception.
         _formatMap.Add(0, StringTable.GetString(2053699138))
-        il.Add(SystemIcons.Asterisk) 'standard information
+        icons.Add(SystemIcons.Asterisk) 'standard information
         _formatMap.Add(1, StringTable.GetString(2053699443))
-        il.Add(SystemIcons.Asterisk) 'standard information
+        icons.Add(SystemIcons.Asterisk) 'standard information
         _formatMap.Add(2, StringTable.GetString(2053699158))
-        il.Add(SystemIcons.Error)
+        icons.Add(SystemIcons.Error)
         _formatMap.Add(3, StringTable.GetString(2053699244))
-        il.Add(SystemIcons.Exclamation)
+        icons.Add(SystemIcons.Exclamation)
         _formatMap.Add(4, StringTable.GetString(2053699256))
-        il.Add(SystemIcons.Hand)
+        icons.Add(SystemIcons.Hand)
         _formatMap.Add(5, StringTable.GetString(2053699252))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(6, StringTable.GetString(2053699202))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(7, StringTable.GetString(2053699224))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(8, StringTable.GetString(2053699222))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(9, StringTable.GetString(2053699299))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(10, StringTable.GetString(2053699314))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(11, StringTable.GetString(2053699279))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(12, StringTable.GetString(2053699290))
 
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(13, StringTable.GetString(2053699280))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(14, StringTable.GetString(2053697838))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(15, StringTable.GetString(2053697854))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(16, StringTable.GetString(2053697805))
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(17, StringTable.GetString(2053697822))
 
-        il.Add(SystemIcons.Information) 'standard information
+        icons.Add(SystemIcons.Information) 'standard information
         _formatMap.Add(18, StringTable.GetString(2053697903))
-        il.Add(SystemIcons.Information)
-        il = Nothing
+        icons.Add(SystemIcons.Information)
+        icons = Nothing
         FormatCombo.MaxDropDownItems = 6
         FormatCombo.Items.Clear()
         FormatCombo.Text = String.Empty
         Dim j As Integer
-        Dim part As String
+        Dim entry As String
         ' The upper bound 18 must match the last key added above, or the lookup returns Nothing
         ' for a missing key.
         For j = 0 To 18
             ' Line breaks are removed so each entry shows on one line in the combo text.
-            part = Join(Split(_formatMap(j), System.Environment.NewLine), String.Empty)
-            FormatCombo.Items.Add(part)
+            entry = Join(Split(_formatMap(j), System.Environment.NewLine), String.Empty)
+            FormatCombo.Items.Add(entry)
         Next
         FormatCombo.Text = AppGlobals.ChosenFormat
     End Sub
@@ -238,109 +238,109 @@ Partial Public Class downloadPanel
             If e.Index < 0 Then
                 Return
             End If
-            Dim tx As String = _formatMap(e.Index)
+            Dim itemText As String = _formatMap(e.Index)
             Dim g As Graphics = e.Graphics
             Dim brushBackground As SolidBrush = New SolidBrush(Color.WhiteSmoke)
             Dim selectedBackground As SolidBrush = New SolidBrush(Color.Blue)
             Dim selectedText As SolidBrush = New SolidBrush(Color.White)
             Dim foreGround As SolidBrush = New SolidBrush(Color.Black)
             Dim miniText As SolidBrush = New SolidBrush(Color.Gray)
-            Dim font As New Font("Verdana", 10, FontStyle.Bold)
-            Dim fontDescribe As New Font("Verdana", 8)
+            Dim titleFont As New Font("Verdana", 10, FontStyle.Bold)
+            Dim descriptionFont As New Font("Verdana", 8)
             Dim img As Image = FormatIcons.Images(e.Index)
 
             'Start Drawing
             If FormatCombo.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed Then
-                Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, FormatCombo.Font).Height) * 1.05
-                FormatCombo.ItemHeight = height
+                Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, FormatCombo.Font).Height) * 1.05
+                FormatCombo.ItemHeight = itemHeight
             End If
-            Dim cs As Boolean = IsItemHighlighted(e.State)
-            g.FillRectangle(If(cs, selectedBackground, brushBackground), e.Bounds)
+            Dim highlighted As Boolean = IsItemHighlighted(e.State)
+            g.FillRectangle(If(highlighted, selectedBackground, brushBackground), e.Bounds)
             Dim img2 As Image = FormatIcons.Images(e.Index)
             ' The icon is centred vertically at x = 5. The title sits 3 px and the description 17
             ' px below the item top, both right of the icon.
             g.DrawImage(img2, 5, e.Bounds.Top + (e.Bounds.Height - img2.Height) \ 2)
-            g.DrawString(tx, font, If(cs, selectedText, foreGround), e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 3)
-            Dim tt As String
+            g.DrawString(itemText, titleFont, If(highlighted, selectedText, foreGround), e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 3)
+            Dim description As String
             Select Case e.Index
                 Case 0
-                    tt = Localization.comboTooltip_InternalError
+                    description = Localization.comboTooltip_InternalError
                 Case 1
                     AppGlobals.ApplyFormatPreset5()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699443))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 2
                     AppGlobals.ApplyFormatPreset6()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699158))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 3
                     AppGlobals.ApplyFormatPreset8()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699244))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 4
                     AppGlobals.ApplyFormatPreset7()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699256))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 5
                     AppGlobals.ApplyFormatPreset9()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699252))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 6
                     AppGlobals.ApplyFormatPreset16()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699202))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 7
                     AppGlobals.ApplyFormatPreset17()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699224))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 8
                     AppGlobals.ApplyFormatPreset10()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699222))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 9
                     AppGlobals.ApplyFormatPreset12()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699299))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 10
                     AppGlobals.ApplyFormatPreset13()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699314))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 11
                     AppGlobals.ApplyFormatPreset11()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699279))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 12
                     AppGlobals.ApplyFormatPreset14()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699290))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 13
                     AppGlobals.ApplyFormatPreset15()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053699280))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 14
                     AppGlobals.ApplyFormatPreset1()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697838))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 15
                     AppGlobals.ApplyFormatPreset2()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697854))
-                    tt = AppGlobals.getCleanLog()
+                    description = AppGlobals.getCleanLog()
                 Case 16
                     AppGlobals.ApplyFormatPreset3()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697805))
-                    tt = AppGlobals.getCleanEncoderLog()
+                    description = AppGlobals.getCleanEncoderLog()
                 Case 17
                     AppGlobals.ApplyFormatPreset4()
                     AppGlobals.writeCleanLog(StringTable.GetString(2053697822))
-                    tt = AppGlobals.getCleanEncoderLog()
+                    description = AppGlobals.getCleanEncoderLog()
                 Case 18
-                    tt = Localization.comboTooltip_download_notEnoughSpace
+                    description = Localization.comboTooltip_download_notEnoughSpace
             End Select
             retrieveFormat()
-            g.DrawString(tt, fontDescribe, miniText, e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 17)
+            g.DrawString(description, descriptionFont, miniText, e.Bounds.Left + img2.Width + 5, e.Bounds.Top + 17)
             brushBackground.Dispose()
-            font.Dispose()
-            fontDescribe.Dispose()
+            titleFont.Dispose()
+            descriptionFont.Dispose()
             selectedBackground.Dispose()
             selectedText.Dispose()
             foreGround.Dispose()
@@ -358,19 +358,19 @@ Partial Public Class downloadPanel
             If e.Index < 0 Then
                 Return
             End If
-            Dim tx As String = _formatMap(e.Index)
-            Dim cleartx As String = Join(Split(tx, System.Environment.NewLine), String.Empty)
+            Dim itemText As String = _formatMap(e.Index)
+            Dim singleLineText As String = Join(Split(itemText, System.Environment.NewLine), String.Empty)
             Dim img As Image = FormatIcons.Images(e.Index)
             ' The item is 5% taller than the larger of the icon and the text. A 32 px icon over 14
             ' px text gives 33.6, stored as 34.
-            Dim height As Single = Math.Max(img.Height, e.Graphics.MeasureString(tx, FormatCombo.Font).Height) * 1.05
-            e.ItemHeight = height
+            Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, FormatCombo.Font).Height) * 1.05
+            e.ItemHeight = itemHeight
             ' A drop-down list measures the text with its line breaks. Other styles measure the
             ' joined single-line text instead.
             If FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList Then
-                FormatCombo.ItemHeight = height 'the col size=this line 
+                FormatCombo.ItemHeight = itemHeight 'the col size=this line 
             Else
-                FormatCombo.ItemHeight = e.Graphics.MeasureString(cleartx, FormatCombo.Font).Height * 1.05
+                FormatCombo.ItemHeight = e.Graphics.MeasureString(singleLineText, FormatCombo.Font).Height * 1.05
             End If
             e.ItemWidth = FormatCombo.Width
         Catch ex As Exception
@@ -381,163 +381,161 @@ Partial Public Class downloadPanel
     ''' The state is compared as a whole value, not tested flag by flag, so any extra flag gives
     ''' False. Windows versions other than 5.1, 6.0 and 6.1 always give False.
     ''' </summary>
-    Private Function IsItemHighlighted(ByVal e As DrawItemState) As Boolean
+    Private Function IsItemHighlighted(ByVal itemState As DrawItemState) As Boolean
         Dim osVersion As String = System.Environment.OSVersion.Version.Major.ToString & "." & System.Environment.OSVersion.Version.Minor.ToString
         If osVersion = "5.1" Then 'win XP
-            If e = (DrawItemState.Focus Or DrawItemState.NoAccelerator Or DrawItemState.NoFocusRect Or DrawItemState.Selected) Then Return True
+            If itemState = (DrawItemState.Focus Or DrawItemState.NoAccelerator Or DrawItemState.NoFocusRect Or DrawItemState.Selected) Then Return True
         ElseIf (osVersion = "6.0" Or osVersion = "6.1") Then 'vista, win7
-            If e = (DrawItemState.Focus Or DrawItemState.Selected) Or e = DrawItemState.Selected Or e = DrawItemState.Focus Then
+            If itemState = (DrawItemState.Focus Or DrawItemState.Selected) Or itemState = DrawItemState.Selected Or itemState = DrawItemState.Focus Then
                 Return True
             End If
         End If
     End Function
 
-    Private Function GetDirectoryPart(ByVal toAddr As String) As String
-        Dim tv As String = New String(String.Empty)
+    Private Function GetPathBeforeExtension(ByVal fileName As String) As String
+        Dim result As String = New String(String.Empty)
         Dim j As Integer
         ' Mid is 1-based, so j runs from the last character back to the first. For "a.b.flv" the
         ' result is "a.b.", and the result is empty when there is no dot.
-        For j = toAddr.Length To 1 Step -1
-            If Mid(toAddr, j, 1) = "." Then
-                tv = Mid(toAddr, 1, j)
+        For j = fileName.Length To 1 Step -1
+            If Mid(fileName, j, 1) = "." Then
+                result = Mid(fileName, 1, j)
                 Exit For
             End If
         Next
-        Return tv
+        Return result
     End Function
 
     Private Sub CheckForUpdate()
-        Dim toAddr As String = "http://updates.example/apps/vds/updater.ico"
+        Dim updateUrl As String = "http://updates.example/apps/vds/updater.ico"
         Try
             ' My.Computer.Network.DownloadFile throws if the target file exists, so a leftover
             ' file from an earlier run is removed first.
             If File.Exists(AppDataPaths.AppFolder & "updater.2") Then
                 File.Delete(AppDataPaths.AppFolder & "updater.2")
             End If
-            My.Computer.Network.DownloadFile(toAddr, AppDataPaths.AppFolder & "updater.2")
-            Dim sr As StreamReader = File.OpenText(AppDataPaths.AppFolder & "updater.2")
-            Dim toret As String = String.Empty
-            Dim j As Integer = 0
-            Dim buffer As String = String.Empty
+            My.Computer.Network.DownloadFile(updateUrl, AppDataPaths.AppFolder & "updater.2")
+            Dim reader As StreamReader = File.OpenText(AppDataPaths.AppFolder & "updater.2")
+            Dim notes As String = String.Empty
+            Dim lineIndex As Integer = 0
+            Dim line As String = String.Empty
             Dim version As String = String.Empty
             ' The first line of the file is the version and every later line is the note text
             ' shown to the user.
-            Do Until sr.EndOfStream
-                buffer = sr.ReadLine
-                If (j = 0) Then
-                    version = buffer
+            Do Until reader.EndOfStream
+                line = reader.ReadLine
+                If (lineIndex = 0) Then
+                    version = line
                 Else
-                    toret += buffer & vbNewLine
+                    notes += line & vbNewLine
                 End If
-                j += 1
+                lineIndex += 1
             Loop
-            sr.Close()
+            reader.Close()
             File.Delete(AppDataPaths.AppFolder & "updater.2")
             ' Any difference from the running version shows the dialog, whether the remote value
             ' is higher or lower. A network or file failure is swallowed, so no dialog appears.
             If version <> Application.ProductVersion Then
                 infoBox.Owner = FindForm()
-                infoBox.NotesTextBox.Text = toret
+                infoBox.NotesTextBox.Text = notes
                 infoBox.ShowDialog(Me)
             End If
         Catch ex As Exception
         End Try
     End Sub
 
-    Public Sub addYoutubeVideo(ByVal file As String, ByVal title As String, ByVal originalURL As String)
+    Public Sub addYoutubeVideo(ByVal link As String, ByVal title As String, ByVal pageUrl As String)
         ' The length is taken before PrepareItems runs.
-        Dim old As Long = NativeNetwork.DownloadItems.Length
+        Dim newIndex As Long = NativeNetwork.DownloadItems.Length
         NativeNetwork.PrepareItems()
         ' ReDim Preserve to the old Length adds exactly one slot. With 3 items, indices become
-        ' 0..3 and the new item goes at index 3, which is old.
+        ' 0..3 and the new item goes at index 3, which is newIndex.
         ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
         ' The target is DownloadFolder, then the title, then ".flv", before constrVideoLocation adjusts
         ' it.
-        Dim targetAddress As String = NativeNetwork.DownloadFolder + title + ".flv"
-        targetAddress = NativeNetwork.constrVideoLocation(targetAddress)
-        Dim withEx As New DownloadItem
-        withEx.Initialize(file, title, targetAddress, originalURL, False)
-        NativeNetwork.DownloadItems(old) = withEx
+        Dim destination As String = NativeNetwork.DownloadFolder + title + ".flv"
+        destination = NativeNetwork.constrVideoLocation(destination)
+        Dim item As New DownloadItem
+        item.Initialize(link, title, destination, pageUrl, False)
+        NativeNetwork.DownloadItems(newIndex) = item
     End Sub
 
-    Public Function sendHttprequestYoutube(ByRef psUrl As Object, ByRef returnLink As String) As Boolean
+    Public Function sendHttprequestYoutube(ByRef url As Object, ByRef responseText As String) As Boolean
         On Error Resume Next
-        Dim httpReq As Net.HttpWebRequest = Net.WebRequest.Create(psUrl)
+        Dim request As Net.HttpWebRequest = Net.WebRequest.Create(url)
         ' The request timeout is 5000 ms. On Error Resume Next lets any failure fall through to
         ' the next line, and the result is False when any line failed.
-        httpReq.Timeout = 5000
-        Dim httpResp As Net.HttpWebResponse = httpReq.GetResponse()
-        Dim httpRespStrm As Stream = httpResp.GetResponseStream
-        Dim toret As Boolean
+        request.Timeout = 5000
+        Dim response As Net.HttpWebResponse = request.GetResponse()
+        Dim responseStream As Stream = response.GetResponseStream
         ' The array has 100001 bytes because a VB bound is the upper index. Reading stops when it
         ' is full or the stream ends, so a longer response is cut off.
-        Dim buffer(CInt(100000)) As Byte
-        Dim byteRead As Integer = buffer.Length
+        Dim buffer(100000) As Byte
+        Dim bytesLeft As Integer = buffer.Length
         Dim offSet As Integer = 0
-        Do While (byteRead > 0)
-            Dim byteReadNow As Integer = httpRespStrm.Read(buffer, offSet, byteRead)
-            If (byteReadNow = 0) Then Exit Do
-            offSet += byteReadNow
-            byteRead -= byteReadNow
+        Do While (bytesLeft > 0)
+            Dim bytesRead As Integer = responseStream.Read(buffer, offSet, bytesLeft)
+            If (bytesRead = 0) Then Exit Do
+            offSet += bytesRead
+            bytesLeft -= bytesRead
         Loop
-        httpResp.Close()
-        returnLink = System.Text.Encoding.UTF8.GetString(buffer, 0, offSet)
-        toret = (Err.Number = 0)
-        Return toret
+        response.Close()
+        responseText = System.Text.Encoding.UTF8.GetString(buffer, 0, offSet)
+        Return (Err.Number = 0)
     End Function
 
-    Public Function retrieveYoutubeLink(ByRef psUrl As Object, ByRef returnLink As String, ByRef intitle As String) As Boolean
-        Dim toAdd As String = CStr(psUrl)
-        toAdd = StringHelpers.ReplaceAllOccurrences(toAdd, StringTable.GetString(2053697986), StringTable.GetString(2053698002))
-        Dim videoId As String = StringHelpers.ExtractBetween(toAdd, StringTable.GetString(2053698002), StringTable.GetString(2053697571), 1, True)
+    Public Function retrieveYoutubeLink(ByRef pageUrl As Object, ByRef link As String, ByRef title As String) As Boolean
+        Dim requestUrl As String = CStr(pageUrl)
+        requestUrl = StringHelpers.ReplaceAllOccurrences(requestUrl, StringTable.GetString(2053697986), StringTable.GetString(2053698002))
+        Dim videoId As String = StringHelpers.ExtractBetween(requestUrl, StringTable.GetString(2053698002), StringTable.GetString(2053697571), 1, True)
         ' When no terminator follows the id, a "&" is appended so that an id at the very end of
         ' the address can still be cut out.
         If videoId = String.Empty Then
-            toAdd += "&"
-            videoId = StringHelpers.ExtractBetween(toAdd, StringTable.GetString(2053698002), "&", 1, True)
+            requestUrl += "&"
+            videoId = StringHelpers.ExtractBetween(requestUrl, StringTable.GetString(2053698002), "&", 1, True)
         End If
-        Dim getid As String = StringTable.GetString(2053697587) + videoId
-        Dim toret As String
-        Dim toret2 As Boolean
-        toret2 = sendHttprequestYoutube(getid, toret)
-        Dim pos As Integer = InStr(toret, "fmt_stream_map=")
-        ' When the first response holds this marker, the page at psUrl is fetched again and both
+        Dim infoUrl As String = StringTable.GetString(2053697587) + videoId
+        Dim response As String
+        Dim succeeded As Boolean
+        succeeded = sendHttprequestYoutube(infoUrl, response)
+        Dim pos As Integer = InStr(response, "fmt_stream_map=")
+        ' When the first response holds this marker, the page at pageUrl is fetched again and both
         ' the link and the title come from that second response.
         If pos > 0 Then
-            toret2 = sendHttprequestYoutube(psUrl, toret)
-            returnLink = ExtractSourceUrl(toret)
-            intitle = StringHelpers.ExtractBetween(toret, "<title>", "</title>", 1, True)
-            intitle = StringHelpers.ReplaceAllOccurrences(intitle, " - YouTube", String.Empty)
-            intitle = StringHelpers.ReplaceAllOccurrences(intitle, "  ", String.Empty)
-            intitle = Trim(intitle)
+            succeeded = sendHttprequestYoutube(pageUrl, response)
+            link = ExtractSourceUrl(response)
+            title = StringHelpers.ExtractBetween(response, "<title>", "</title>", 1, True)
+            title = StringHelpers.ReplaceAllOccurrences(title, " - YouTube", String.Empty)
+            title = StringHelpers.ReplaceAllOccurrences(title, "  ", String.Empty)
+            title = Trim(title)
         Else
-            returnLink = ExtractSourceUrl(toret)
-            Dim title As String = NativeNetwork.GetWebData(CStr(psUrl))
-            intitle = StringHelpers.ExtractBetween(title, "<title>", "</title>", 1, True)
-            intitle = StringHelpers.ReplaceAllOccurrences(intitle, " - YouTube", String.Empty)
-            intitle = StringHelpers.ReplaceAllOccurrences(intitle, "  ", String.Empty)
-            intitle = StringHelpers.ReplaceAllOccurrences(intitle, StringTable.GetString(2053697713), StringTable.GetString(2053693600))
-            intitle = StringHelpers.ApplyReplacementTable(intitle)
-            intitle = Trim(intitle)
+            link = ExtractSourceUrl(response)
+            Dim pageHtml As String = NativeNetwork.GetWebData(CStr(pageUrl))
+            title = StringHelpers.ExtractBetween(pageHtml, "<title>", "</title>", 1, True)
+            title = StringHelpers.ReplaceAllOccurrences(title, " - YouTube", String.Empty)
+            title = StringHelpers.ReplaceAllOccurrences(title, "  ", String.Empty)
+            title = StringHelpers.ReplaceAllOccurrences(title, StringTable.GetString(2053697713), StringTable.GetString(2053693600))
+            title = StringHelpers.ApplyReplacementTable(title)
+            title = Trim(title)
         End If
         ' These replacements swap characters that Windows does not allow in file names, plus the
         ' apostrophe, for "_". This lets the title be used as a file name.
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, ChrW(13) & ChrW(10), " ")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "  ", " ")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "/", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "\", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, ":", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "'", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "*", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "?", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, "<", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, ">", "_")
-        intitle = StringHelpers.ReplaceAllOccurrences(intitle, vbNewLine, String.Empty)
-        intitle = NativeNetwork.processUTF8_slashes(intitle)
-        intitle = NativeNetwork.processUTF8_others(intitle)
+        title = StringHelpers.ReplaceAllOccurrences(title, ChrW(13) & ChrW(10), " ")
+        title = StringHelpers.ReplaceAllOccurrences(title, "  ", " ")
+        title = StringHelpers.ReplaceAllOccurrences(title, "/", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, "\", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, ":", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, "'", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, "*", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, "?", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, "<", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, ">", "_")
+        title = StringHelpers.ReplaceAllOccurrences(title, vbNewLine, String.Empty)
+        title = NativeNetwork.processUTF8_slashes(title)
+        title = NativeNetwork.processUTF8_others(title)
         ' An empty title gets a fixed name so the target path never ends in just the extension.
-        If intitle = String.Empty Then intitle = "Error_unknown_FileName"
+        If title = String.Empty Then title = "Error_unknown_FileName"
         ' The result comes from the last request made, not the first.
-        Return toret2
+        Return succeeded
     End Function
 End Class
