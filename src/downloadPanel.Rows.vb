@@ -5,11 +5,9 @@ Partial Public Class downloadPanel
     Implements Interfaces.IHost
     Friend WithEvents KeepPreviewCheck As CheckBox
     Friend WithEvents InputTextBox As TextBox
-    Friend WithEvents toolBarMI_cancelEverything As ToolStripMenuItem
     Private _downloadScript As Interfaces.IScript
     Private Function ExtractSourceUrl(ByRef source As String) As String
         Dim fileName As String
-        Dim result As String
         Dim parts() As String
         Dim part As String
         Dim extracted As String
@@ -34,23 +32,22 @@ Partial Public Class downloadPanel
             extracted = StringHelpers.ReplaceAllOccurrences(extracted, StringTable.GetString(2053698493), StringTable.GetString(2053697595))
             part = StringTable.GetString(2053697595) + extracted + StringTable.GetString(2053697595)
         End If
-        result = StringHelpers.ExtractBetween(part, StringTable.GetString(2053697595) + fileName + StringTable.GetString(2053697595), StringTable.GetString(2053697595), 1, True)
-        Return result
+        Return StringHelpers.ExtractBetween(part, StringTable.GetString(2053697595) + fileName + StringTable.GetString(2053697595), StringTable.GetString(2053697595), 1, True)
     End Function
     ''' <summary>
     ''' add tree list item
     ''' </summary>
-    Private Sub AddListItem(ByVal uid As String, ByVal text2 As String, ByVal text3 As String, ByRef av As DownloadItem)
+    Private Sub AddListItem(ByVal pageUrl As String, ByVal title As String, ByVal link As String, ByRef item As DownloadItem)
         Try
             If Me.InvokeRequired Then
                 Dim d As LinkResolvedHandler = New LinkResolvedHandler(AddressOf AddListItem)
-                Me.Invoke(d, New Object() {uid, text2, text3, av})
+                Me.Invoke(d, New Object() {pageUrl, title, link, item})
             Else
                 DownloadTree.BeginUnboundLoad()
-                Dim t1 As TreeListNode = Nothing
+                Dim parentNode As TreeListNode = Nothing
                 Try
-                    Dim node As TreeListNode = DownloadTree.AppendNode(New Object() {av.Title, String.Empty, 0, String.Empty}, t1)
-                    node.Tag = av.RowId
+                    Dim node As TreeListNode = DownloadTree.AppendNode(New Object() {item.Title, String.Empty, 0, String.Empty}, parentNode)
+                    node.Tag = item.RowId
                     node.ImageIndex = 3
                     node.SelectImageIndex = 3
                 Catch
@@ -59,7 +56,7 @@ Partial Public Class downloadPanel
 
                 DownloadTree.EndUnboundLoad()
             End If
-        Catch myerror As Exception
+        Catch ex As Exception
 
         Finally
             AppGlobals.IsLoading = False
@@ -70,31 +67,31 @@ Partial Public Class downloadPanel
             NativeNetwork.GetWebData(StringTable.GetString(2053698448) + path + StringTable.GetString(2053698500) + url)
         End If
     End Sub
-    Private Function IsUrlQueued(ByVal uniqu As String) As Boolean
+    Private Function IsUrlQueued(ByVal pageUrl As String) As Boolean
         On Error Resume Next
-        Dim _rval As Boolean = False
+        Dim queued As Boolean = False
         For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                If NativeNetwork.DownloadItems(i).PageUrl = uniqu And NativeNetwork.DownloadItems(i).RemoveRequested = False Then
-                    _rval = True
+                If NativeNetwork.DownloadItems(i).PageUrl = pageUrl And NativeNetwork.DownloadItems(i).RemoveRequested = False Then
+                    queued = True
                     Exit For
                 End If
             End If
         Next
-        Return _rval
+        Return queued
     End Function
-    Public Sub modifyListItem(ByVal uid As String, ByVal imageIndex As Integer, ByVal text2 As String, ByVal text3 As String, ByVal valProgress As Long, ByVal colorPb As Color, ByVal remaing As String, Optional ByVal title As String = "")
+    Public Sub modifyListItem(ByVal uid As String, ByVal imageIndex As Integer, ByVal info As String, ByVal percentText As String, ByVal progress As Long, ByVal barColor As Color, ByVal remaining As String, Optional ByVal title As String = "")
         If Me.InvokeRequired Then
             Dim d As ModifyItemHandler = New ModifyItemHandler(AddressOf ModifyListItemSimple)
-            Me.Invoke(d, New Object() {uid, imageIndex, text2, text3, valProgress, colorPb, remaing})
+            Me.Invoke(d, New Object() {uid, imageIndex, info, percentText, progress, barColor, remaining})
         Else
             For i As Integer = 0 To DownloadTree.Nodes.Count - 1
                 If DownloadTree.Nodes(i).Tag = uid Then
                     DownloadTree.Nodes(i).ImageIndex = imageIndex
                     DownloadTree.Nodes(i).SelectImageIndex = imageIndex
-                    DownloadTree.Nodes(i).Item(1) = text2
-                    DownloadTree.Nodes(i).Item(2) = valProgress
-                    DownloadTree.Nodes(i).Item(3) = remaing
+                    DownloadTree.Nodes(i).Item(1) = info
+                    DownloadTree.Nodes(i).Item(2) = progress
+                    DownloadTree.Nodes(i).Item(3) = remaining
                     If title.Length > 0 Then
                         DownloadTree.Nodes(i).Item(0) = title
                     End If
@@ -114,14 +111,14 @@ Partial Public Class downloadPanel
         Next
         Return False
     End Function
-    Public Sub modifyListItemTitle(ByVal uid As String, ByVal inTitle As String)
+    Public Sub modifyListItemTitle(ByVal uid As String, ByVal title As String)
         If Me.InvokeRequired Then
             Dim d As MessageHandler = New MessageHandler(AddressOf modifyListItemTitle)
-            Me.Invoke(d, New Object() {uid, inTitle})
+            Me.Invoke(d, New Object() {uid, title})
         Else
             For i As Integer = 0 To DownloadTree.Nodes.Count - 1
                 If DownloadTree.Nodes(i).Tag = uid Then
-                    DownloadTree.Nodes(i).Item(0) = inTitle
+                    DownloadTree.Nodes(i).Item(0) = title
                     Exit For
                 End If
             Next
@@ -129,15 +126,15 @@ Partial Public Class downloadPanel
 
     End Sub
 #Region "main process"
-    Dim _downloadRunning As Boolean
-    Private Sub RefreshTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QueueTimer.Tick
+    Dim _queueTickRunning As Boolean
+    Private Sub OnQueueTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QueueTimer.Tick
         Try
             Application.DoEvents()
-            If _downloadRunning = True Then
+            If _queueTickRunning = True Then
                 Exit Sub
             End If
             If AppGlobals.IsLoading = True Then Exit Sub
-            _downloadRunning = True
+            _queueTickRunning = True
             'delete old 
             If DownloadTree.Nodes.Count = 0 And NativeNetwork.DownloadItems.Length > 1 Then
                 ReDim NativeNetwork.DownloadItems(0)
@@ -161,13 +158,13 @@ L0:
                 End If
             Next
             If AppGlobals.IsLoading = True Then Exit Sub
-            Dim processingCount As Integer = 0
+            Dim convertingCount As Integer = 0
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
                     If NativeNetwork.DownloadItems(i).IsRemoved = False Then
                         If NativeNetwork.DownloadItems(i).ConversionState = 1 Then
-                            processingCount += 1
+                            convertingCount += 1
                         End If
 
                     End If
@@ -178,7 +175,7 @@ L0:
                 AppGlobals.KeepPreview = False
                 KeepPreviewCheck.Checked = AppGlobals.KeepPreview
             Else
-                If processingCount > 1 Then
+                If convertingCount > 1 Then
                     KeepPreviewCheck.Enabled = False
                     AppGlobals.KeepPreview = False
                     KeepPreviewCheck.Checked = AppGlobals.KeepPreview
@@ -188,20 +185,20 @@ L0:
                 End If
             End If
             If AppGlobals.IsLoading = True Then Exit Sub
-            Dim reCount As Integer = 0
-            Dim workingCount As Integer = 0
+            Dim downloadingCount As Integer = 0
+            Dim itemCount As Integer = 0
             For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
                 If Not NativeNetwork.DownloadItems(i) Is Nothing Then
                     If NativeNetwork.DownloadItems(i).State = 1 And NativeNetwork.DownloadItems(i).IsStopped = False Then
-                        reCount += 1
+                        downloadingCount += 1
                     End If
-                    If NativeNetwork.DownloadItems(i).IsRemoved = False Then workingCount += 1
+                    If NativeNetwork.DownloadItems(i).IsRemoved = False Then itemCount += 1
                 End If
             Next
             If AppGlobals.IsLoading = True Then Exit Sub
-            AppShell.MainWindow.DownloadView.StatusItem.Caption = StringTable.GetString(2053698512) + workingCount.ToString + StringTable.GetString(2053693600) + Localization.ItemsText + StringTable.GetString(2053698088) + reCount.ToString + StringTable.GetString(2053693600) + Localization.DownloadingText + StringTable.GetString(2053698088) + processingCount.ToString + StringTable.GetString(2053693600) + Localization.ConvertingText + StringTable.GetString(2053698086)
-            If reCount < NativeNetwork.ThreadCount Then  'start more items 
+            AppShell.MainWindow.DownloadView.StatusItem.Caption = StringTable.GetString(2053698512) + itemCount.ToString + StringTable.GetString(2053693600) + Localization.ItemsText + StringTable.GetString(2053698088) + downloadingCount.ToString + StringTable.GetString(2053693600) + Localization.DownloadingText + StringTable.GetString(2053698088) + convertingCount.ToString + StringTable.GetString(2053693600) + Localization.ConvertingText + StringTable.GetString(2053698086)
+            If downloadingCount < NativeNetwork.ThreadCount Then  'start more items 
                 For i As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                     If AppGlobals.IsLoading = True Then Exit Sub
                     If Not NativeNetwork.DownloadItems(i) Is Nothing Then
@@ -216,67 +213,67 @@ L0:
                 Next
             End If
             If AppGlobals.IsLoading = True Then Exit Sub
-            For local1 As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
+            For itemIndex As Integer = 0 To NativeNetwork.DownloadItems.Length - 1
                 If AppGlobals.IsLoading = True Then Exit Sub
-                If Not NativeNetwork.DownloadItems(local1) Is Nothing Then
-                    If NativeNetwork.DownloadItems(local1).IsRowPending = True Then
+                If Not NativeNetwork.DownloadItems(itemIndex) Is Nothing Then
+                    If NativeNetwork.DownloadItems(itemIndex).IsRowPending = True Then
                         Continue For
 
                     End If
-                    If NativeNetwork.DownloadItems(local1).IsRemoved = False Then
-                        For listCounter As Integer = 0 To DownloadTree.Nodes.Count - 1
+                    If NativeNetwork.DownloadItems(itemIndex).IsRemoved = False Then
+                        For nodeIndex As Integer = 0 To DownloadTree.Nodes.Count - 1
                             If AppGlobals.IsLoading = True Then Exit Sub
-                            If NativeNetwork.DownloadItems(local1).RowId = DownloadTree.Nodes(listCounter).Tag Then
-                                If NativeNetwork.DownloadItems(local1).State = 2 Then
+                            If NativeNetwork.DownloadItems(itemIndex).RowId = DownloadTree.Nodes(nodeIndex).Tag Then
+                                If NativeNetwork.DownloadItems(itemIndex).State = 2 Then
                                     'converting file
-                                    If NativeNetwork.DownloadItems(local1).ConversionState = 2 Then
-                                        If NativeNetwork.DownloadItems(local1).HasConversion Then
-                                            NativeNetwork.DownloadItems(local1).TransferPath = NativeNetwork.DownloadItems(local1).Converter.OutputPath
+                                    If NativeNetwork.DownloadItems(itemIndex).ConversionState = 2 Then
+                                        If NativeNetwork.DownloadItems(itemIndex).HasConversion Then
+                                            NativeNetwork.DownloadItems(itemIndex).TransferPath = NativeNetwork.DownloadItems(itemIndex).Converter.OutputPath
                                         End If
-                                        Dim fiile As Int64 = 0 'get information of file 
-                                        If System.IO.File.Exists(NativeNetwork.DownloadItems(local1).TransferPath) Then
-                                            Dim myFile As New System.IO.FileInfo(NativeNetwork.DownloadItems(local1).TransferPath)
-                                            fiile = myFile.Length
+                                        Dim outputSize As Int64 = 0 'get information of file 
+                                        If System.IO.File.Exists(NativeNetwork.DownloadItems(itemIndex).TransferPath) Then
+                                            Dim outputInfo As New System.IO.FileInfo(NativeNetwork.DownloadItems(itemIndex).TransferPath)
+                                            outputSize = outputInfo.Length
                                         Else
-                                            fiile = 0
+                                            outputSize = 0
                                         End If
-                                        If fiile < 1024 Then 'no file or something wrong with converting 
-                                            NativeNetwork.DownloadItems(local1).State = 6
-                                            System.IO.File.Delete(NativeNetwork.DownloadItems(local1).TransferPath) 'delete  file 
-                                            Dim localString As String
-                                            If NativeNetwork.DownloadItems(local1).HasConversion Then
-                                                localString = Localization.OutputMissingText
+                                        If outputSize < 1024 Then 'no file or something wrong with converting 
+                                            NativeNetwork.DownloadItems(itemIndex).State = 6
+                                            System.IO.File.Delete(NativeNetwork.DownloadItems(itemIndex).TransferPath) 'delete  file 
+                                            Dim failText As String
+                                            If NativeNetwork.DownloadItems(itemIndex).HasConversion Then
+                                                failText = Localization.OutputMissingText
                                             Else
-                                                localString = Localization.ConvertFailedText
+                                                failText = Localization.ConvertFailedText
                                             End If
-                                            modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 4, localString, StringTable.GetString(2053698110), 0, _accentColor, String.Empty, NativeNetwork.DownloadItems(local1).Title)
-                                            NativeNetwork.DownloadItems(local1).State = 11 'state of convert failed 
+                                            modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 4, failText, StringTable.GetString(2053698110), 0, _accentColor, String.Empty, NativeNetwork.DownloadItems(itemIndex).Title)
+                                            NativeNetwork.DownloadItems(itemIndex).State = 11 'state of convert failed 
                                         Else  'all is good 
-                                            modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 2, Localization.ConvertDoneText, StringTable.GetString(2053698110), 100, _doneColor, String.Empty, NativeNetwork.DownloadItems(local1).Title)
-                                            NativeNetwork.DownloadItems(local1).State = 10
+                                            modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 2, Localization.ConvertDoneText, StringTable.GetString(2053698110), 100, _doneColor, String.Empty, NativeNetwork.DownloadItems(itemIndex).Title)
+                                            NativeNetwork.DownloadItems(itemIndex).State = 10
                                         End If
-                                    ElseIf NativeNetwork.DownloadItems(local1).ConversionState = 1 Then
-                                        modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 1, Localization.ConvertProgressText & StringTable.GetString(2053693600) & NativeNetwork.DownloadItems(local1).ConvertedSeconds & StringTable.GetString(2053698058), NativeNetwork.DownloadItems(local1).ConversionPercent.ToString() + StringTable.GetString(2053698055), NativeNetwork.DownloadItems(local1).ConversionPercent.ToString(), _doneColor, NativeNetwork.FormatRemaining(NativeNetwork.DownloadItems(local1).ConversionSecondsLeft), NativeNetwork.DownloadItems(local1).Title)
+                                    ElseIf NativeNetwork.DownloadItems(itemIndex).ConversionState = 1 Then
+                                        modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 1, Localization.ConvertProgressText & StringTable.GetString(2053693600) & NativeNetwork.DownloadItems(itemIndex).ConvertedSeconds & StringTable.GetString(2053698058), NativeNetwork.DownloadItems(itemIndex).ConversionPercent.ToString() + StringTable.GetString(2053698055), NativeNetwork.DownloadItems(itemIndex).ConversionPercent.ToString(), _doneColor, NativeNetwork.FormatRemaining(NativeNetwork.DownloadItems(itemIndex).ConversionSecondsLeft), NativeNetwork.DownloadItems(itemIndex).Title)
                                     Else
-                                        modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
+                                        modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
                                     End If
-                                    If processingCount < NativeNetwork.ParallelConversions AndAlso (NativeNetwork.DownloadItems(local1).ConversionState = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
-                                        NativeNetwork.DownloadItems(local1).ConversionState = 1
-                                        NativeNetwork.DownloadItems(local1).StartConversion()
+                                    If convertingCount < NativeNetwork.ParallelConversions AndAlso (NativeNetwork.DownloadItems(itemIndex).ConversionState = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
+                                        NativeNetwork.DownloadItems(itemIndex).ConversionState = 1
+                                        NativeNetwork.DownloadItems(itemIndex).StartConversion()
                                         Exit Sub
                                     Else
-                                        If NativeNetwork.DownloadItems(local1).IsMovePending Then
-                                            System.IO.File.Move(NativeNetwork.DownloadItems(local1).TransferPath, NativeNetwork.DownloadItems(local1).MovedPath)
-                                            NativeNetwork.DownloadItems(local1).TransferPath = NativeNetwork.DownloadItems(local1).MovedPath
-                                            NativeNetwork.DownloadItems(local1).IsMovePending = False
+                                        If NativeNetwork.DownloadItems(itemIndex).IsMovePending Then
+                                            System.IO.File.Move(NativeNetwork.DownloadItems(itemIndex).TransferPath, NativeNetwork.DownloadItems(itemIndex).MovedPath)
+                                            NativeNetwork.DownloadItems(itemIndex).TransferPath = NativeNetwork.DownloadItems(itemIndex).MovedPath
+                                            NativeNetwork.DownloadItems(itemIndex).IsMovePending = False
                                         End If
                                     End If
-                                ElseIf NativeNetwork.DownloadItems(local1).State = 6 Then
+                                ElseIf NativeNetwork.DownloadItems(itemIndex).State = 6 Then
                                     'cancel 
-                                    NativeNetwork.DownloadItems(local1).StatusText = Localization.CancelledText
-                                    NativeNetwork.DownloadItems(local1).IsStopped = True
-                                    NativeNetwork.DownloadItems(local1).State = 6
-                                    modifyListItem(NativeNetwork.DownloadItems(local1).RowId, 4, NativeNetwork.DownloadItems(local1).StatusText, 0, 0, _accentColor, String.Empty, String.Empty)
+                                    NativeNetwork.DownloadItems(itemIndex).StatusText = Localization.CancelledText
+                                    NativeNetwork.DownloadItems(itemIndex).IsStopped = True
+                                    NativeNetwork.DownloadItems(itemIndex).State = 6
+                                    modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 4, NativeNetwork.DownloadItems(itemIndex).StatusText, 0, 0, _accentColor, String.Empty, String.Empty)
                                 End If
                             End If
                         Next
@@ -286,49 +283,47 @@ L0:
         Catch myError As Exception
 
         Finally
-            _downloadRunning = False
+            _queueTickRunning = False
         End Try
     End Sub
 #End Region
-    Private Function FormatPercent(ByVal num1 As Int64, ByVal num As Int64) As String
-        If num1 <= 0 Or num <= 0 Then Return StringTable.GetString(2053698078)
-        Dim result As Double = num
-        result = result / num1
+    Private Function FormatPercent(ByVal total As Int64, ByVal done As Int64) As String
+        If total <= 0 Or done <= 0 Then Return StringTable.GetString(2053698078)
+        Dim result As Double = done
+        result = result / total
         result = result * 100
         result = Math.Round(result, 2)
         Return result.ToString + StringTable.GetString(2053698055)
     End Function
-    Private Function CalculatePercent(ByVal num As Int64, ByVal num1 As Int64) As Int64
-        If num <= 0 Or num1 <= 0 Then Return 0
-        Dim result As Double = num1
-        result = result / num
+    Private Function CalculatePercent(ByVal total As Int64, ByVal done As Int64) As Int64
+        If total <= 0 Or done <= 0 Then Return 0
+        Dim result As Double = done
+        result = result / total
         result = result * 100
         result = Math.Round(result, 0)
         Return result.ToString
     End Function
-    Private Function FormatBytes(ByVal size As Int64) As String
+    Private Function FormatBytes(ByVal amount As Int64) As String
 
-        Return size.ToString + StringTable.GetString(2053698068)
+        Return amount.ToString + StringTable.GetString(2053698068)
 
     End Function
-    Private Function FormatMegabytes(ByVal size As Int64) As String
-        Dim mbSize As String
-        Dim kSize As Double = size
-        kSize = kSize / 1024 / 1024
-        kSize = Math.Round(kSize, 1)
-        mbSize = kSize.ToString + StringTable.GetString(2053698144)
-        Return mbSize
+    Private Function FormatMegabytes(ByVal byteCount As Int64) As String
+        Dim megabytes As Double = byteCount
+        megabytes = megabytes / 1024 / 1024
+        megabytes = Math.Round(megabytes, 1)
+        Return megabytes.ToString + StringTable.GetString(2053698144)
     End Function
     Private Sub OnPasteFromClipboard(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClipboardTimer.Tick
         On Error GoTo L0
-        Dim iData As IDataObject
-        iData = Clipboard.GetDataObject()
-        Dim data As String
-        With iData
+        Dim clipboardData As IDataObject
+        clipboardData = Clipboard.GetDataObject()
+        Dim clipText As String
+        With clipboardData
             If .GetDataPresent(DataFormats.Text) Then
-                data = .GetData(DataFormats.Text)
-                If LCase(Mid(data, 1, 4)) = StringTable.GetString(2053698174) Or LCase(Mid(data, 1, 3)) = StringTable.GetString(2053698123) Then
-                    InputTextBox.Text = data
+                clipText = .GetData(DataFormats.Text)
+                If LCase(Mid(clipText, 1, 4)) = StringTable.GetString(2053698174) Or LCase(Mid(clipText, 1, 3)) = StringTable.GetString(2053698123) Then
+                    InputTextBox.Text = clipText
                 End If
             End If
         End With
@@ -340,7 +335,7 @@ L0:
     Public Sub CancelEverything()
         Try
 
-            While (_downloadRunning = True)
+            While (_queueTickRunning = True)
                 Application.DoEvents()
             End While
             RemoveMenuItem.Enabled = False
@@ -455,9 +450,8 @@ L0:
     Private Function CompileScript(ByVal scriptPath As String) As Boolean
         Try
             Dim fileStream As New System.IO.FileStream(scriptPath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
-            Dim stream As System.IO.Stream = fileStream
-            Dim buffer(Convert.ToInt32(stream.Length) - 1) As Byte
-            stream.Read(buffer, 0, Convert.ToInt32(stream.Length))
+            Dim buffer(Convert.ToInt32(fileStream.Length) - 1) As Byte
+            fileStream.Read(buffer, 0, Convert.ToInt32(fileStream.Length))
             _linkText = System.Text.Encoding.ASCII.GetString(buffer)
             fileStream.Close()
             Dim referencePath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
