@@ -6,7 +6,7 @@ Imports DevExpress.XtraTreeList.Nodes
 Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
     Implements Interfaces.IHost
-    Private _asyncThread As Threading.Thread
+    Private _queueThread As Threading.Thread
     Private _cancelRequested As Boolean
 
     Sub retrieveFormat()
@@ -55,57 +55,57 @@ Partial Public Class downloadPanel
             Case StringTable.wl(2053697822)
                 AppGlobals.ApplyFormatPreset4()
         End Select
-        Dim proxy_address As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
-        Dim proxy_auth As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
-        Dim user_agent As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
-        Dim cookie_data As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
-        Dim max_file_size As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
-        Dim proxy_user As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
-        Dim default_referer As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
-        Dim proxy_port As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
-        Dim min_chunk As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
+        Dim formatExtension As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
+        Dim audioCodec As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
+        Dim videoBitRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
+        Dim audioBitRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
+        Dim sampleRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
+        Dim videoCodec As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
+        Dim extraOptions As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
+        Dim frameSize As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
+        Dim audioChannels As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
         ' An empty INI value means the key is unset. In that case the current global value is kept
         ' rather than cleared.
-        If proxy_address <> String.Empty Then
-            AppGlobals.FormatExtension = proxy_address
+        If formatExtension <> String.Empty Then
+            AppGlobals.FormatExtension = formatExtension
         End If
-        If proxy_user <> String.Empty Then
-            AppGlobals.VideoCodec = proxy_user
+        If videoCodec <> String.Empty Then
+            AppGlobals.VideoCodec = videoCodec
         End If
-        If proxy_auth <> String.Empty Then
-            AppGlobals.AudioCodec = proxy_auth
+        If audioCodec <> String.Empty Then
+            AppGlobals.AudioCodec = audioCodec
         End If
-        If user_agent <> String.Empty Then
-            AppGlobals.VideoBitRate = user_agent
+        If videoBitRate <> String.Empty Then
+            AppGlobals.VideoBitRate = videoBitRate
         End If
-        If cookie_data <> String.Empty Then
-            AppGlobals.AudioBitRate = cookie_data
+        If audioBitRate <> String.Empty Then
+            AppGlobals.AudioBitRate = audioBitRate
         End If
-        If default_referer <> String.Empty Then
-            AppGlobals.ExtraOptions = default_referer
+        If extraOptions <> String.Empty Then
+            AppGlobals.ExtraOptions = extraOptions
         End If
-        If proxy_port <> String.Empty Then
-            AppGlobals.FrameSize = proxy_port
+        If frameSize <> String.Empty Then
+            AppGlobals.FrameSize = frameSize
         End If
-        If max_file_size <> String.Empty Then
+        If sampleRate <> String.Empty Then
             ' Val reads only the leading number, so "12abc" gives 12 and text with no leading
             ' digits gives 0.
-            AppGlobals.SampleRate = CLng(Val(max_file_size))
+            AppGlobals.SampleRate = CLng(Val(sampleRate))
         End If
-        If min_chunk <> String.Empty Then
-            AppGlobals.AudioChannels = CLng(Val(min_chunk))
+        If audioChannels <> String.Empty Then
+            AppGlobals.AudioChannels = CLng(Val(audioChannels))
         End If
         AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), FormatCombo.Text)
     End Sub
 
     Sub launchMultipleDownload()
         ' Cleared on each launch. While it is True, QueueDownload shows a message for every
-        ' rejected path.
+        ' rejected page URL.
         _cancelRequested = False
-        Dim fromMultiFrm As Form = CType(AppShell.Forms.MultiLinkForm, Form)
+        Dim linkDialog As Form = AppShell.Forms.MultiLinkForm
         ' ShowDialog blocks until the dialog closes. MultiLinkUrls is read only after that, so it must
         ' be filled by the time the dialog returns.
-        fromMultiFrm.ShowDialog()
+        linkDialog.ShowDialog()
         If NativeNetwork.MultiLinkUrls Is Nothing Then
             Exit Sub
         End If
@@ -113,7 +113,7 @@ Partial Public Class downloadPanel
             ' Keyword filtering is skipped while an update runs, but the download thread is still
             ' started.
             If Not NativeNetwork.IsUpdating Then
-                NativeNetwork.MultiLinkUrls = FilterNewUrls(NativeNetwork.MultiLinkUrls)
+                NativeNetwork.MultiLinkUrls = RemoveExcludedUrls(NativeNetwork.MultiLinkUrls)
                 If _activeCount > 0 Then
                     MsgBox(_activeCount.ToString & StringTable.wl(2053693600) & Localization.ExcludedLinksText, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, StringTable.wl(2053695034))
                     _activeCount = 0
@@ -121,62 +121,62 @@ Partial Public Class downloadPanel
             End If
             ' Queuing runs on its own named thread so the dialog's UI thread is not held during
             ' the downloads.
-            _asyncThread = New Threading.Thread(AddressOf StartQueuedDownloads)
-            _asyncThread.Name = StringTable.wl(2053701533)
-            _asyncThread.Start()
+            _queueThread = New Threading.Thread(AddressOf StartQueuedDownloads)
+            _queueThread.Name = StringTable.wl(2053701533)
+            _queueThread.Start()
         End If
     End Sub
-    Private Sub QueueDownload(ByVal e As Integer, ByVal path As String, ByVal title As String, ByVal url As String) Handles downloaderLink.linkResolved
+    Private Sub QueueDownload(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal link As String) Handles downloaderLink.linkResolved
         ' Polls every 50 ms until no other caller holds IsLoading, then claims it on the queue
         ' path. The wait and the set are two separate steps, so they do not block as one atomic
         ' lock.
         While AppGlobals.IsLoading = True
             Thread.Sleep(50)
         End While
-        If e = 1 Then
+        If status = 1 Then
             AppGlobals.IsLoading = True
 
-            Dim arrayCout As Long
-            arrayCout = NativeNetwork.DownloadItems.Length - 1
+            Dim itemIndex As Long
+            itemIndex = NativeNetwork.DownloadItems.Length - 1
             NativeNetwork.PrepareItems()
-            Dim dqiv As New DownloadItem()
-            Dim ext As String = StringTable.wl(2053701601)
-            title = NativeNetwork.SanitizeFileName(title, ext)
+            Dim item As New DownloadItem()
+            Dim extension As String = StringTable.wl(2053701601)
+            title = NativeNetwork.SanitizeFileName(title, extension)
             ' The name is cut to 255 characters before Trim, so it may end up shorter. A name that
             ' is empty after trimming falls back to the default name.
             If title.Length > 255 Then title = title.Substring(0, 255)
             title = title.Trim
             If title.Length = 0 Then title = StringTable.wl(2053701170)
-            dqiv.Initialize(url, title, NativeNetwork.DownloadFolder & title & StringTable.wl(2053698042), path, False)
+            item.Initialize(link, title, NativeNetwork.DownloadFolder & title & StringTable.wl(2053698042), pageUrl, False)
             ' The index was taken from the length before PrepareItems and this ReDim, so
             ' the item goes into the slot at the old length minus one. The slot added here is left
             ' as Nothing, and every lookup loop skips Nothing entries.
             ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
-            NativeNetwork.DownloadItems(CInt(arrayCout)) = dqiv
-            NativeNetwork.DownloadItems(CInt(arrayCout)).IsRowPending = False
-            AddListItem(path, title, url, NativeNetwork.DownloadItems(CInt(arrayCout)))
+            NativeNetwork.DownloadItems(CInt(itemIndex)) = item
+            NativeNetwork.DownloadItems(CInt(itemIndex)).IsRowPending = False
+            AddListItem(pageUrl, title, link, NativeNetwork.DownloadItems(CInt(itemIndex)))
         Else
             Dim lastPos As Long
             ' This is a true append: the new last index equals the old length.
             lastPos = NativeNetwork.FailedLinks.Length
             ReDim Preserve NativeNetwork.FailedLinks(CInt(lastPos))
-            NativeNetwork.FailedLinks(CInt(lastPos)) = path
+            NativeNetwork.FailedLinks(CInt(lastPos)) = pageUrl
             If _cancelRequested Then
-                MsgBox(Localization.LinkErrorText & StringTable.wl(2053693600) & path)
+                MsgBox(Localization.LinkErrorText & StringTable.wl(2053693600) & pageUrl)
             End If
         End If
     End Sub
-    Private Sub UpdateItemStatus(ByVal u As String, ByVal f As String, ByVal p As Integer)
+    Private Sub UpdateItemStatus(ByVal uid As String, ByVal url As String, ByVal status As Integer)
         Dim i As Integer
         While AppGlobals.IsLoading = True
             Thread.Sleep(50)
         End While
-        If p = 0 Then
+        If status = 0 Then
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(i) IsNot Nothing Then
                     ' Items are matched by their RowId value against the id the downloader
                     ' reports. Only the first match is updated.
-                    If NativeNetwork.DownloadItems(i).RowId = u Then
+                    If NativeNetwork.DownloadItems(i).RowId = uid Then
                         ' Status 0 stores 2. Any other status stores 6 and deletes the file at the
                         ' item's TransferPath path if it exists.
                         NativeNetwork.DownloadItems(i).State = 2
@@ -188,10 +188,10 @@ Partial Public Class downloadPanel
             Try
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1
                     If NativeNetwork.DownloadItems(i) IsNot Nothing Then
-                        If NativeNetwork.DownloadItems(i).RowId = u Then
+                        If NativeNetwork.DownloadItems(i).RowId = uid Then
                             NativeNetwork.DownloadItems(i).State = 6
-                            Dim fi As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
-                            If fi.Exists Then
+                            Dim transferFile As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
+                            If transferFile.Exists Then
                                 IO.File.Delete(NativeNetwork.DownloadItems(i).TransferPath)
                             End If
                             Exit For
@@ -201,41 +201,41 @@ Partial Public Class downloadPanel
             Catch ex As Exception
                 ' When the loop throws, i still holds the index it had reached. A leftover file
                 ' under 1024 bytes is deleted, and a larger one is kept.
-                Dim fi2 As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
-                If fi2.Length < 1024 Then
+                Dim leftoverFile As New IO.FileInfo(NativeNetwork.DownloadItems(i).TransferPath)
+                If leftoverFile.Length < 1024 Then
                     IO.File.Delete(NativeNetwork.DownloadItems(i).TransferPath)
                 End If
             End Try
-            ' After Exit For, i is the index of the item whose RowId matched u. Its Percent is
+            ' After Exit For, i is the index of the item whose RowId matched uid. Its Percent is
             ' shown next to the error text.
-            modifyListItem(u, 4, NativeNetwork.GetErrorMessage(p), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).Percent, _accentColor, String.Empty, String.Empty)
+            modifyListItem(uid, 4, NativeNetwork.GetErrorMessage(status), StringTable.wl(2053698078), NativeNetwork.DownloadItems(i).Percent, _accentColor, String.Empty, String.Empty)
         End If
     End Sub
-    Private Sub UpdateProgress(ByVal uid As String, ByVal u As String, ByVal f As String, _
-                   ByVal p1 As Double, ByVal p2 As Double, ByVal pe As Integer, _
-                   ByVal kbps As Double, ByVal et As Integer, ByVal rt As Integer)
+    Private Sub UpdateProgress(ByVal uid As String, ByVal urlSource As String, ByVal res As String, _
+                   ByVal total As Double, ByVal done As Double, ByVal percent As Integer, _
+                   ByVal kbps As Double, ByVal elapsedTime As Integer, ByVal remainingTime As Integer)
 
         Dim i As Integer
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If NativeNetwork.DownloadItems(i) IsNot Nothing Then
                 If NativeNetwork.DownloadItems(i).RowId = uid Then
-                    ' p1 is stored in Size and p2 in BytesDone. The text shows p2 first, then p1,
+                    ' total is stored in Size and done in BytesDone. The text shows done first, then total,
                     ' then the speed.
-                    NativeNetwork.DownloadItems(i).Size = CLng(p1)
-                    NativeNetwork.DownloadItems(i).BytesDone = CLng(p2)
-                    NativeNetwork.DownloadItems(i).Percent = pe
+                    NativeNetwork.DownloadItems(i).Size = CLng(total)
+                    NativeNetwork.DownloadItems(i).BytesDone = CLng(done)
+                    NativeNetwork.DownloadItems(i).Percent = percent
                     Exit For
                 End If
             End If
         Next
 
 
-        ' The list row is only redrawn once p1 is above 150. The item fields above are updated on
+        ' The list row is only redrawn once total is above 150. The item fields above are updated on
         ' every call.
-        If p1 > 150 Then
-            modifyListItem(uid, 0, FormatMegabytes(CLng(p2)) & StringTable.wl(2053701134) & FormatMegabytes(CLng(p1)) & StringTable.wl(2053701124) & FormatBytes(CLng(kbps)) & StringTable.wl(2053698086), _
-                   FormatPercent(CLng(p1), CLng(p2)), CalculatePercent(CLng(p1), CLng(p2)), _accentColor, _
-                   NativeNetwork.FormatDuration(rt), String.Empty)
+        If total > 150 Then
+            modifyListItem(uid, 0, FormatMegabytes(CLng(done)) & StringTable.wl(2053701134) & FormatMegabytes(CLng(total)) & StringTable.wl(2053701124) & FormatBytes(CLng(kbps)) & StringTable.wl(2053698086), _
+                   FormatPercent(CLng(total), CLng(done)), CalculatePercent(CLng(total), CLng(done)), _accentColor, _
+                   NativeNetwork.FormatDuration(remainingTime), String.Empty)
         End If
     End Sub
 
@@ -301,11 +301,11 @@ Partial Public Class downloadPanel
             Dim k As Integer
             For k = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(k) IsNot Nothing Then
-                    Dim itm As TreeListNode
-                    itm = DownloadTree.Selection(i)
+                    Dim node As TreeListNode
+                    node = DownloadTree.Selection(i)
                     ' A tree node's Tag is compared with the item's RowId. Each selected node
                     ' cancels at most one item.
-                    If NativeNetwork.DownloadItems(k).RowId = itm.Tag Then
+                    If NativeNetwork.DownloadItems(k).RowId = node.Tag Then
                         ' The transfer is cancelled and stopped before RemoveRequested is set, so the
                         ' item is already halted once it is marked.
                         NativeNetwork.DownloadItems(k).CancelTransfer()
@@ -491,24 +491,24 @@ Partial Public Class downloadPanel
         _excludedKeywords.Add(StringTable.wl(2053685702))
         _excludedKeywords.Add(StringTable.wl(2053685288))
     End Sub
-    Private Function IsExcluded(ByVal u As String) As Boolean
+    Private Function IsExcluded(ByVal url As String) As Boolean
         ' Any runtime error here skips to the next statement instead of throwing to the caller.
         On Error Resume Next
-        Dim fs As String
-        Dim ret As Boolean
-        ret = False
+        Dim keyword As String
+        Dim excluded As Boolean
+        excluded = False
         ' A Nothing URL is never excluded.
-        If u Is Nothing = False Then
-            For Each fs In _excludedKeywords
+        If url Is Nothing = False Then
+            For Each keyword In _excludedKeywords
                 ' Only the URL is lower-cased, so a keyword with any upper-case letter can never
                 ' match. The match is a plain substring test, and the first hit ends the loop.
-                If u.ToLower.Contains(fs) Then
-                    ret = True
+                If url.ToLower.Contains(keyword) Then
+                    excluded = True
                     Exit For
                 End If
             Next
         End If
-        IsExcluded = ret
+        IsExcluded = excluded
     End Function
     Private Function VerifyRemoteStatus() As Boolean
         Dim s As Boolean
@@ -539,87 +539,79 @@ Partial Public Class downloadPanel
         End If
         VerifyRemoteStatus = s
     End Function
-    Private Function FilterNewUrls(ByVal u() As String)
-        Dim ic As Integer
+    Private Function RemoveExcludedUrls(ByVal urls() As String)
         Dim i As Integer
-        Dim bv() As String
-        ic = 0
-        For i = 0 To u.Length - 1
-            Dim s As String
-            s = u(i)
-            If IsExcluded(s) Then
+        Dim kept() As String
+        For i = 0 To urls.Length - 1
+            Dim url As String
+            url = urls(i)
+            If IsExcluded(url) Then
                 ' Excluded links are only counted here. The caller reads the total and sets it
                 ' back to zero after it shows the message. For example, 5 links with 2 matches
                 ' return 3 links and add 2 to the count.
                 Me._activeCount = Me._activeCount + 1
             Else
-                ' bv starts as Nothing and grows by one per kept URL. If the input is empty or
+                ' kept starts as Nothing and grows by one per kept URL. If the input is empty or
                 ' every URL is excluded, the function returns Nothing, not an empty array.
-                If bv Is Nothing Then ReDim bv(0) Else ReDim Preserve bv(bv.Length)
-                bv(bv.Length - 1) = s
+                If kept Is Nothing Then ReDim kept(0) Else ReDim Preserve kept(kept.Length)
+                kept(kept.Length - 1) = url
             End If
-            ic = ic + 1
         Next
-        FilterNewUrls = bv
+        RemoveExcludedUrls = kept
     End Function
 
-    Private Function ExcludeMatchedUrls(ByVal u() As String)
-        Dim ic As Integer
+    Private Function ExcludeMatchedUrls(ByVal urls() As String)
         Dim i As Integer
-        Dim kk As Boolean
-        Dim s As String
-        Dim ss As String
-        Dim s2 As String
-        Dim bv() As String
-        ic = 0
-        For i = 0 To u.Length - 1
-            kk = False
-            s = u(i)
-            If u(i) IsNot Nothing Then
+        Dim matched As Boolean
+        Dim url As String
+        Dim pageTitle As String
+        Dim page As String
+        Dim kept() As String
+        For i = 0 To urls.Length - 1
+            matched = False
+            url = urls(i)
+            If urls(i) IsNot Nothing Then
                 ' Both sides are lower-cased, so the fragment matches in any case. Only URLs that
                 ' contain it cost a page download.
-                If InStr(LCase(u(i).ToLower), LCase(StringTable.wl(2053685380))) > 0 Then
-                    s2 = NativeNetwork.GetWebData(u(i))
-                    ss = NormalizeTitle(s2)
+                If InStr(LCase(urls(i).ToLower), LCase(StringTable.wl(2053685380))) > 0 Then
+                    page = NativeNetwork.GetWebData(urls(i))
+                    pageTitle = NormalizeTitle(page)
                     ' A page whose title holds the marker is left out and counted in
                     ' _matchedCount. A Nothing entry is never fetched and is kept in the result.
-                    If ss.Contains(StringTable.wl(2053685397)) Then
+                    If pageTitle.Contains(StringTable.wl(2053685397)) Then
                         Me._matchedCount = Me._matchedCount + 1
-                        kk = True
+                        matched = True
                     End If
                 End If
             End If
-            If Not kk Then
+            If Not matched Then
                 ' Returns Nothing if every URL is dropped or the input is empty.
-                If bv Is Nothing Then ReDim bv(0) Else ReDim Preserve bv(bv.Length)
-                bv(bv.Length - 1) = s
+                If kept Is Nothing Then ReDim kept(0) Else ReDim Preserve kept(kept.Length)
+                kept(kept.Length - 1) = url
             End If
-            ic = ic + 1
         Next
-        ExcludeMatchedUrls = bv
+        ExcludeMatchedUrls = kept
     End Function
 
-    Private Function NormalizeTitle(ByVal x As String)
-        Dim res As String
-        Dim y As Integer
-        Dim ex1 As String
+    Private Function NormalizeTitle(ByVal page As String)
+        Dim title As String
+        Dim code As Integer
         ' Only the text between the first pair of markers is kept. Everything outside them is
         ' dropped before the replacements run.
-        ex1 = StringHelpers.ExtractBetween(x, StringTable.wl(2053685475), StringTable.wl(2053685493), 1, True)
-        res = ex1
-        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053698019), String.Empty)
-        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053697697), String.Empty)
-        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053697721), String.Empty)
-        res = Trim(res)
-        res = NativeNetwork.CleanText(res)
-        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053686058), String.Empty)
-        res = StringHelpers.ReplaceAllOccurrences(res, StringTable.wl(2053686048), String.Empty)
+        title = StringHelpers.ExtractBetween(page, StringTable.wl(2053685475), StringTable.wl(2053685493), 1, True)
+        title = StringHelpers.ReplaceAllOccurrences(title, StringTable.wl(2053698019), String.Empty)
+        title = StringHelpers.ReplaceAllOccurrences(title, StringTable.wl(2053697697), String.Empty)
+        title = StringHelpers.ReplaceAllOccurrences(title, StringTable.wl(2053697721), String.Empty)
+        title = Trim(title)
+        title = NativeNetwork.CleanText(title)
+        title = StringHelpers.ReplaceAllOccurrences(title, StringTable.wl(2053686058), String.Empty)
+        title = StringHelpers.ReplaceAllOccurrences(title, StringTable.wl(2053686048), String.Empty)
         ' Strips control characters 1 to 31, so "a" & vbTab & "b" becomes "ab". Chr(0) is not in
         ' the range and stays.
-        For y = 1 To 31
-            res = StringHelpers.ReplaceAllOccurrences(res, Chr(y), String.Empty)
+        For code = 1 To 31
+            title = StringHelpers.ReplaceAllOccurrences(title, Chr(code), String.Empty)
         Next
-        NormalizeTitle = res
+        NormalizeTitle = title
     End Function
 
 End Class
