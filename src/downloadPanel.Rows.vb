@@ -401,7 +401,6 @@ L0:
         End Try
 
     End Sub
-    ' colors
 #Region "IHost interface"
 
     Public Sub hostShowMessage(ByVal Message As String) Implements Interfaces.IHost.ShowMessage
