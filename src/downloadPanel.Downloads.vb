@@ -13,18 +13,18 @@ Partial Public Class downloadPanel
     ''' <summary>
     ''' Download a URL
     ''' </summary>
-    ''' <param name="inURL">The URL to be downloaded</param>
+    ''' <param name="pageUrl">The URL to be downloaded</param>
     ''' <remarks></remarks>
-    Public Sub downloadURL(ByVal inURL As String)
+    Public Sub downloadURL(ByVal pageUrl As String)
         ' The flag is set on every call, including an empty URL and every early exit below.
         Me._cancelRequested = True
-        Select Case inURL
+        Select Case pageUrl
             Case String.Empty
                 ' An empty string is the only input rejected here, with a prompt to paste a link.
                 ' Nothing else is validated before the checks below.
                 MsgBox(Localization.PasteUrlInfo, MsgBoxStyle.Information, Application.ProductName)
             Case Else
-                If NativeNetwork.IsUpdating = False AndAlso IsExcluded(inURL) Then
+                If NativeNetwork.IsUpdating = False AndAlso IsExcluded(pageUrl) Then
                     ' IsExcluded is consulted only while NativeNetwork.IsUpdating is False.
                     ' AndAlso skips it entirely otherwise.
                     AppShell.Forms.RegisterForm.Show()
@@ -41,7 +41,7 @@ Partial Public Class downloadPanel
                 End If
 
                 ' Verify if already processed
-                If Me.IsUrlQueued(inURL) Then
+                If Me.IsUrlQueued(pageUrl) Then
                     ' Duplicates are rejected before any login prompt or network work, so a
                     ' repeated paste costs nothing.
                     MsgBox(Localization.UrlAlreadyProcessedInfo, MsgBoxStyle.Information, StringTable.GetString(2053694904))
@@ -49,14 +49,14 @@ Partial Public Class downloadPanel
                 End If
 
                 ' check if login information has to be asked and asks if necessary 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686077))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053686077))) > 0 Then
                     ' Both values come from the same INI section. If either is empty, the login
                     ' dialog is shown modally. Processing continues after it closes whatever the
                     ' user entered.
                     Dim userID As String = AppDataPaths.ReadIniString("ACCOUNTS", "LOGIN", String.Empty)
-                    Dim Password As String = AppDataPaths.ReadIniString("ACCOUNTS", "PASSWORD", String.Empty)
-                    If userID = String.Empty Or Password = String.Empty Then
-                        myDownloader.setAccountSettings(StringTable.GetString(2053686019), userID, Password)
+                    Dim password As String = AppDataPaths.ReadIniString("ACCOUNTS", "PASSWORD", String.Empty)
+                    If userID = String.Empty Or password = String.Empty Then
+                        myDownloader.setAccountSettings(StringTable.GetString(2053686019), userID, password)
                         AppShell.Forms.LoginSettingsForm.ShowDialog()
                     End If
 
@@ -65,48 +65,48 @@ Partial Public Class downloadPanel
                 ' InStr returns 0 when the text is absent. Both sides are lower-cased, so the
                 ' match ignores case. These checks are independent, so one URL can trigger several
                 ' SetSkipCaptcha calls in this order.
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698113))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698113))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698130))
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698178))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698178))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698193))
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698246))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698246))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700907))
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700894))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053700894))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700969))
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701034))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053701034))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053701028))
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701102))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053701102))) > 0 Then
                     ' The URL is prefixed and the whole of it, path and query included, becomes
                     ' lower case. Every later check, the stored item and the list entry all use
                     ' the rewritten value.
-                    inURL = StringTable.GetString(2053701107) & inURL.ToLower
+                    pageUrl = StringTable.GetString(2053701107) & pageUrl.ToLower
                 End If
 
-                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700643))) > 0 Then
+                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053700643))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700657))
                 End If
 
-                Dim streamingLink As String = String.Empty
+                Dim scriptPath As String = String.Empty
                 ' Only this branch and the getWebLinkVimeo branch add an item synchronously. Other
                 ' URLs are resolved by myDownloader and added elsewhere.
-                If TryFindLocalCopy(inURL, streamingLink) Then
-                    If CompileScript(streamingLink) Then
+                If TryFindLocalCopy(pageUrl, scriptPath) Then
+                    If CompileScript(scriptPath) Then
                         Dim videoTitle As String = String.Empty
-                        Dim icon As String = String.Empty
+                        Dim mediaLink As String = String.Empty
                         If Not _downloadScript Is Nothing Then
-                            ' icon and videoTitle are filled by the script. If the script leaves
+                            ' mediaLink and videoTitle are filled by the script. If the script leaves
                             ' videoTitle empty, the fallback below applies.
-                            _downloadScript.getDownloadLink(inURL, icon, videoTitle)
+                            _downloadScript.getDownloadLink(pageUrl, mediaLink, videoTitle)
                             ' add link to the download list
                             AppGlobals.IsLoading = True
                             Dim index As Long
@@ -117,7 +117,7 @@ Partial Public Class downloadPanel
                             index = NativeNetwork.DownloadItems.Length - 1
 
                             NativeNetwork.PrepareItems()
-                            Dim video As New DownloadItem
+                            Dim newItem As New DownloadItem
 
                             videoTitle = NativeNetwork.FormatTitle(videoTitle, StringTable.GetString(2053686045))
 
@@ -141,26 +141,26 @@ Partial Public Class downloadPanel
 
                             ' The destination is DownloadFolder, then the title, then a fixed suffix. A
                             ' change to the title rules above changes the file path.
-                            video.Initialize(icon, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
+                            newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), pageUrl, False)
 
                             ' ReDim Preserve with upper bound Length grows the array by exactly
                             ' one element.
                             ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
-                            NativeNetwork.DownloadItems(index) = video
+                            NativeNetwork.DownloadItems(index) = newItem
                             NativeNetwork.DownloadItems(index).IsRowPending = False
-                            AddListItem(inURL, videoTitle, icon, NativeNetwork.DownloadItems(index))
+                            AddListItem(pageUrl, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
                             AppGlobals.IsLoading = False
 
 
                         End If
                     End If
-                ElseIf InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686189))) > 0 Then
+                ElseIf InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053686189))) > 0 Then
                     Dim videoTitle As String = String.Empty
-                    Dim videoLink As String = String.Empty
+                    Dim mediaLink As String = String.Empty
                     ' The result can be Nothing when either response fails the status checks. The
-                    ' item is still added in that case. videoLink takes the argument position that
-                    ' holds icon in the script branch.
-                    videoLink = getWebLinkVimeo(inURL, videoTitle)
+                    ' item is still added in that case. mediaLink takes the same argument position
+                    ' as in the script branch.
+                    mediaLink = getWebLinkVimeo(pageUrl, videoTitle)
 
                     ' add link to the download list
                     AppGlobals.IsLoading = True
@@ -168,7 +168,7 @@ Partial Public Class downloadPanel
                     index = NativeNetwork.DownloadItems.Length - 1
 
                     NativeNetwork.PrepareItems()
-                    Dim video As New DownloadItem
+                    Dim newItem As New DownloadItem
 
                     videoTitle = NativeNetwork.FormatTitle(videoTitle, StringTable.GetString(2053686045))
 
@@ -186,17 +186,17 @@ Partial Public Class downloadPanel
                         videoTitle = StringTable.GetString(2053701170)
                     End If
 
-                    video.Initialize(videoLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
+                    newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), pageUrl, False)
 
                     ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
-                    NativeNetwork.DownloadItems(index) = video
+                    NativeNetwork.DownloadItems(index) = newItem
                     NativeNetwork.DownloadItems(index).IsRowPending = False
-                    AddListItem(inURL, videoTitle, videoLink, NativeNetwork.DownloadItems(index))
+                    AddListItem(pageUrl, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
                     AppGlobals.IsLoading = False
 
                 Else
                     ' No item is added here. Completion is reported through myDownloader's events.
-                    myDownloader.getVideoLinkAsync(inURL)
+                    myDownloader.getVideoLinkAsync(pageUrl)
                 End If
 
                 ' The timer starts only for URLs that pass every check above. DisableOnKeyDown
@@ -229,10 +229,10 @@ Partial Public Class downloadPanel
         Return request
     End Function
 
-    Public Function GetResponse(ByVal req As HttpWebRequest) As HttpWebResponse
+    Public Function GetResponse(ByVal request As HttpWebRequest) As HttpWebResponse
         ' HttpWebRequest.GetResponse throws WebException for error statuses. That exception
         ' propagates to the caller unhandled.
-        Dim response As HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
+        Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
         ' Response cookies go into the calling thread's container, so later requests on the same
         ' thread send them back.
         GetThreadCookies().Add(response.Cookies)
@@ -243,8 +243,8 @@ Partial Public Class downloadPanel
     ''' The title is set through the ByRef parameter before the second request. A caller receiving
     ''' Nothing may therefore still get a title.
     ''' </summary>
-    Public Function getWebLinkVimeo(ByVal inURL As String, ByRef title As String) As String
-        Dim request As HttpWebRequest = CreateRequest(inURL)
+    Public Function getWebLinkVimeo(ByVal pageUrl As String, ByRef title As String) As String
+        Dim request As HttpWebRequest = CreateRequest(pageUrl)
         ' Automatic redirects are off so that the second response's 302 Location header can be
         ' read instead of followed.
         request.AllowAutoRedirect = False
@@ -396,67 +396,67 @@ Partial Public Class downloadPanel
 
         If e.Button = MouseButtons.Right Then
             Dim menu As DevExpress.XtraTreeList.Menu.TreeListMenu
-            Dim menuItem1 As DevExpress.Utils.Menu.DXMenuItem
-            Dim menuItem2 As DevExpress.Utils.Menu.DXMenuItem
-            Dim menuItem3 As DevExpress.Utils.Menu.DXMenuItem
-            Dim menuItem4 As DevExpress.Utils.Menu.DXMenuItem
-            Dim menuItem5 As DevExpress.Utils.Menu.DXMenuItem
+            Dim removeEntry As DevExpress.Utils.Menu.DXMenuItem
+            Dim cancelEntry As DevExpress.Utils.Menu.DXMenuItem
+            Dim removeFailedEntry As DevExpress.Utils.Menu.DXMenuItem
+            Dim logEntry As DevExpress.Utils.Menu.DXMenuItem
+            Dim blankScreenEntry As DevExpress.Utils.Menu.DXMenuItem
 
-            Dim focusedNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing
+            Dim selectedNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing
             ' All menu entries carry this first selected node, so with several nodes selected
             ' every action applies to that node only.
-            focusedNode = Me.DownloadTree.Selection.Item(0)
+            selectedNode = Me.DownloadTree.Selection.Item(0)
 
-            If focusedNode Is Nothing Then
+            If selectedNode Is Nothing Then
                 Exit Sub
             End If
 
             menu = New DevExpress.XtraTreeList.Menu.TreeListMenu(TryCast(sender, DevExpress.XtraTreeList.TreeList))
-            menuItem1 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuRemove, New System.EventHandler(AddressOf Me.HandleRemoveClick))
-            menuItem1.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menuItem1.Image = ImageResources.GetBitmap55()
-            menu.Items.Add(menuItem1)
+            removeEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuRemove, New System.EventHandler(AddressOf Me.HandleRemoveClick))
+            removeEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            removeEntry.Image = ImageResources.GetBitmap55()
+            menu.Items.Add(removeEntry)
 
-            menuItem2 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuCancel, New System.EventHandler(AddressOf Me.HandleCancelClick))
-            menuItem2.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menu.Items.Add(menuItem2)
+            cancelEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuCancel, New System.EventHandler(AddressOf Me.HandleCancelClick))
+            cancelEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menu.Items.Add(cancelEntry)
 
-            menuItem3 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleResolveClick))
-            menuItem3.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menuItem3.Image = ImageResources.GetBitmap20()
-            menu.Items.Add(menuItem3)
+            removeFailedEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleResolveClick))
+            removeFailedEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            removeFailedEntry.Image = ImageResources.GetBitmap20()
+            menu.Items.Add(removeFailedEntry)
 
-            menuItem4 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleFormatClick))
-            menuItem4.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menu.Items.Add(menuItem4)
+            logEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleFormatClick))
+            logEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            menu.Items.Add(logEntry)
 
-            menuItem5 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBlankScreen, New System.EventHandler(AddressOf Me.HandleBlankScreenClick))
-            menuItem5.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menuItem5.BeginGroup = True
-            menuItem5.Image = ImageResources.GetBitmap56()
-            menu.Items.Add(menuItem5)
+            blankScreenEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBlankScreen, New System.EventHandler(AddressOf Me.HandleBlankScreenClick))
+            blankScreenEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            blankScreenEntry.BeginGroup = True
+            blankScreenEntry.Image = ImageResources.GetBitmap56()
+            menu.Items.Add(blankScreenEntry)
 
             ' Download and Browse are offered only for a single selection.
             If DownloadTree.Selection.Count = 1 Then
-                Dim menuItem6 As DevExpress.Utils.Menu.DXMenuItem
-                menuItem6 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleDownloadClick))
-                menuItem6.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-                menuItem6.BeginGroup = True
-                menuItem6.Image = ImageResources.GetBitmap41()
-                menu.Items.Add(menuItem6)
+                Dim linkDetailsEntry As DevExpress.Utils.Menu.DXMenuItem
+                linkDetailsEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleDownloadClick))
+                linkDetailsEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                linkDetailsEntry.BeginGroup = True
+                linkDetailsEntry.Image = ImageResources.GetBitmap41()
+                menu.Items.Add(linkDetailsEntry)
 
-                Dim menuItem10 As DevExpress.Utils.Menu.DXMenuItem
-                menuItem10 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.HandleBrowseClick))
-                menuItem10.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-                menuItem10.Image = ImageResources.GetBitmap40()
-                menu.Items.Add(menuItem10)
+                Dim openFolderEntry As DevExpress.Utils.Menu.DXMenuItem
+                openFolderEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.HandleBrowseClick))
+                openFolderEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                openFolderEntry.Image = ImageResources.GetBitmap40()
+                menu.Items.Add(openFolderEntry)
             End If
 
-            Dim menuItem11 As DevExpress.Utils.Menu.DXMenuItem
-            menuItem11 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemGroup))
-            menuItem11.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menuItem11.Image = ImageResources.GetBitmap67()
-            menu.Items.Add(menuItem11)
+            Dim openPageEntry As DevExpress.Utils.Menu.DXMenuItem
+            openPageEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemGroup))
+            openPageEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            openPageEntry.Image = ImageResources.GetBitmap67()
+            menu.Items.Add(openPageEntry)
 
 
             If DownloadTree.Selection.Count = 1 Then
@@ -464,26 +464,26 @@ Partial Public Class downloadPanel
                 ' The loop does not stop at the first match, so each matching item with State
                 ' above 2 and ConversionState not 1 adds its own Start entry.
                 For i = 0 To NativeNetwork.DownloadItems.Length - 1
-                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = focusedNode.Tag Then
+                    If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = selectedNode.Tag Then
                         If NativeNetwork.DownloadItems(i).State > 2 And Not NativeNetwork.DownloadItems(i).ConversionState = 1 Then
-                            Dim menuItem9_resume As DevExpress.Utils.Menu.DXMenuItem
-                            menuItem9_resume = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuStart, New System.EventHandler(AddressOf Me.StartItem))
-                            menuItem9_resume.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-                            menuItem9_resume.Image = ImageResources.GetBitmap57()
-                            menuItem9_resume.BeginGroup = True
-                            menu.Items.Add(menuItem9_resume)
+                            Dim startEntry As DevExpress.Utils.Menu.DXMenuItem
+                            startEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuStart, New System.EventHandler(AddressOf Me.StartItem))
+                            startEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                            startEntry.Image = ImageResources.GetBitmap57()
+                            startEntry.BeginGroup = True
+                            menu.Items.Add(startEntry)
                         End If
                     End If
                 Next
             End If
 
 
-            Dim menuItem9 As DevExpress.Utils.Menu.DXMenuItem
-            menuItem9 = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuExport, New System.EventHandler(AddressOf Me.ExportLinks))
-            menuItem9.Tag = TryCast(focusedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            menuItem9.Image = ImageResources.GetBitmap28()
-            menuItem9.BeginGroup = True
-            menu.Items.Add(menuItem9)
+            Dim exportEntry As DevExpress.Utils.Menu.DXMenuItem
+            exportEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuExport, New System.EventHandler(AddressOf Me.ExportLinks))
+            exportEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            exportEntry.Image = ImageResources.GetBitmap28()
+            exportEntry.BeginGroup = True
+            menu.Items.Add(exportEntry)
 
             ' e.Location is relative to the tree, where the click happened.
             menu.Show(e.Location)
@@ -494,15 +494,15 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub OpenItemGroup(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim menu As DevExpress.Utils.Menu.DXMenuItem
+        Dim entry As DevExpress.Utils.Menu.DXMenuItem
         Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
         Dim i As Integer = 0
         Try
-            menu = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
-            If menu Is Nothing Then
+            entry = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
+            If entry Is Nothing Then
                 Exit Sub
             End If
-            node = TryCast(menu.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            node = TryCast(entry.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
             If node Is Nothing Then
                 Exit Sub
             End If
@@ -520,15 +520,15 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub StartItem(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim menu As DevExpress.Utils.Menu.DXMenuItem
+        Dim entry As DevExpress.Utils.Menu.DXMenuItem
         Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
         Dim i As Integer = 0
         Try
-            menu = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
-            If menu Is Nothing Then
+            entry = TryCast(sender, DevExpress.Utils.Menu.DXMenuItem)
+            If entry Is Nothing Then
                 Exit Sub
             End If
-            node = TryCast(menu.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            node = TryCast(entry.Tag, DevExpress.XtraTreeList.Nodes.TreeListNode)
             If node Is Nothing Then
                 Exit Sub
             End If
@@ -675,7 +675,7 @@ Partial Public Class downloadPanel
 
 #End Region
 
-    Public Sub downloadURLAsync(ByVal title As String, ByVal inURL As String, Optional ByVal formatTitle As Boolean = True)
+    Public Sub downloadURLAsync(ByVal title As String, ByVal pageUrl As String, Optional ByVal formatTitle As Boolean = True)
 
         ' check if link already exists. If it exists, download is not viable
         Dim i As Integer = 0
@@ -683,7 +683,7 @@ Partial Public Class downloadPanel
         ' is no five-item limit, no IsExcluded check and no timer start.
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing Then
-                If NativeNetwork.DownloadItems(i).PageUrl = inURL Then
+                If NativeNetwork.DownloadItems(i).PageUrl = pageUrl Then
                     Exit Sub
                 End If
             End If
@@ -695,7 +695,7 @@ Partial Public Class downloadPanel
         index = NativeNetwork.DownloadItems.Length - 1
 
         NativeNetwork.PrepareItems()
-        Dim video As New DownloadItem
+        Dim newItem As New DownloadItem
 
         ' With formatTitle False the title is kept verbatim. It is then neither capped at 255
         ' characters nor replaced when empty.
@@ -718,22 +718,22 @@ Partial Public Class downloadPanel
 
         ' The first argument is empty and the last is True, where both downloadURL branches pass
         ' False.
-        video.Initialize(String.Empty, title, NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042), inURL, True)
+        newItem.Initialize(String.Empty, title, NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042), pageUrl, True)
 
         ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
-        NativeNetwork.DownloadItems(index) = video
+        NativeNetwork.DownloadItems(index) = newItem
         NativeNetwork.DownloadItems(index).IsRowPending = False
-        AddListItem(inURL, title, String.Empty, NativeNetwork.DownloadItems(index))
+        AddListItem(pageUrl, title, String.Empty, NativeNetwork.DownloadItems(index))
 
     End Sub
 
     ''' <summary>
     ''' Only the first item whose PageUrl matches is changed.
     ''' </summary>
-    Private Sub RenameItem(ByVal itemId As Integer, ByVal url As String, ByVal title As String, ByVal newName As String) Handles asyncDownloaderLink.linkResolved
+    Private Sub RenameItem(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String) Handles asyncDownloaderLink.linkResolved
         Dim i As Integer = 0
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
-            If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).PageUrl = url Then
+            If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).PageUrl = pageUrl Then
                 title = NativeNetwork.FormatTitle(title, StringTable.GetString(2053701601))
                 If title.Length() > 255 Then
                     title = title.Substring(0, 255)
@@ -742,9 +742,9 @@ Partial Public Class downloadPanel
                 If title.Length() = 0 Then
                     title = StringTable.GetString(2053701170)
                 End If
-                ' An empty newName marks the item unavailable. The formatted title is discarded
+                ' An empty mediaLink marks the item unavailable. The formatted title is discarded
                 ' for the fixed unavailable title.
-                If newName.Length = 0 Then
+                If mediaLink.Length = 0 Then
                     title = Localization.UnavailableTitle
                     NativeNetwork.DownloadItems(i).Title = title
                     NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042))
@@ -760,12 +760,12 @@ Partial Public Class downloadPanel
                     NativeNetwork.DownloadItems(i).State = 11
                     Exit For
                 End If
-                ' For a normal rename, the destination follows the formatted title, while Name
-                ' takes newName, so the two can differ.
+                ' For a normal rename, the destination follows the formatted title, while MediaLink
+                ' takes mediaLink, so the two can differ.
                 NativeNetwork.DownloadItems(i).Title = title
                 NativeNetwork.DownloadItems(i).SetDestination(NativeNetwork.DownloadFolder & title & StringTable.GetString(2053698042))
                 modifyListItemTitle(NativeNetwork.DownloadItems(i).RowId, title)
-                NativeNetwork.DownloadItems(i).MediaLink = newName
+                NativeNetwork.DownloadItems(i).MediaLink = mediaLink
                 NativeNetwork.DownloadItems(i).IsResolving = False
                 NativeNetwork.DownloadItems(i).NeedsResolve = False
                 Exit For

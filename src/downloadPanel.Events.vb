@@ -17,13 +17,13 @@ Partial Public Class downloadPanel
 
 #Region "THREADING"
 
-    Private Delegate Sub LinkResolvedHandler(ByVal p0 As String, ByVal p1 As String, ByVal p2 As String, ByRef p3 As DownloadItem)
+    Private Delegate Sub LinkResolvedHandler(ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String, ByRef item As DownloadItem)
 
-    Private Delegate Sub FlagChangedHandler(ByVal p0 As Boolean)
+    Private Delegate Sub FlagChangedHandler(ByVal value As Boolean)
 
-    Private Delegate Sub ChangeUidCallback(ByVal p0 As String, ByVal p1 As String)
+    Private Delegate Sub ChangeUidCallback(ByVal oldRowId As String, ByVal newRowId As String)
 
-    Private Delegate Sub MessageHandler(ByVal p0 As String, ByVal p1 As String)
+    Private Delegate Sub MessageHandler(ByVal rowId As String, ByVal title As String)
 
 
 #End Region
@@ -31,7 +31,7 @@ Partial Public Class downloadPanel
 #Region "DELEGATE ADD TO LIST"
 
 
-    Private Delegate Sub ModifyItemHandler(ByVal p0 As String, ByVal p1 As Integer, ByVal p2 As String, ByVal p3 As String, ByVal p4 As Long, ByVal p5 As Color, ByVal p6 As String)
+    Private Delegate Sub ModifyItemHandler(ByVal rowId As String, ByVal imageIndex As Integer, ByVal statusText As String, ByVal percentText As String, ByVal progress As Long, ByVal barColor As Color, ByVal remainingText As String)
 
 #End Region
 
@@ -62,7 +62,7 @@ Partial Public Class downloadPanel
     ''' </summary>
     Private Sub ResolveAllLinks(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResolveTimer.Tick
         Dim i As Integer
-        Dim cancelledCount As Integer = 0
+        Dim resolvingCount As Integer = 0
         Dim scriptPath, linkUrl, title As String
         Dim newItem As DownloadItem
         Dim lastIndex As Long
@@ -74,13 +74,13 @@ Partial Public Class downloadPanel
         ' Null slots in NativeNetwork.DownloadItems are skipped here and in the loop below.
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso NativeNetwork.DownloadItems(i).IsResolving Then
-                cancelledCount = cancelledCount + 1
+                resolvingCount = resolvingCount + 1
             End If
         Next
 
-        ' Nothing is resolved while two or more items are cancelled. That count includes items
+        ' Nothing is resolved while two or more items are resolving. That count includes items
         ' waiting on the async lookup started below.
-        If cancelledCount < 2 Then
+        If resolvingCount < 2 Then
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 If NativeNetwork.DownloadItems(i) IsNot Nothing AndAlso (NativeNetwork.DownloadItems(i).NeedsResolve And Not NativeNetwork.DownloadItems(i).IsResolving) Then
                     scriptPath = String.Empty
@@ -153,7 +153,7 @@ Partial Public Class downloadPanel
                             AppGlobals.IsLoading = False
                             Exit For
                         End If
-                        ' The item is flagged cancelled before the async call, so later passes
+                        ' The item is flagged resolving before the async call, so later passes
                         ' skip it and it counts toward the limit above. The loop then stops, so
                         ' only one lookup starts per call.
                         NativeNetwork.DownloadItems(i).IsResolving = True

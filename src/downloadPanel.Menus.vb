@@ -12,8 +12,8 @@ Partial Public Class downloadPanel
         Return DownloadTree
     End Function
 
-    Private Sub ModifyListItemSimple(ByVal uid As String, ByVal imageIndex As Integer, ByVal text2 As String, ByVal text3 As String, ByVal valProgress As Long, ByVal colorPb As Color, ByVal remaing As String)
-        modifyListItem(uid, imageIndex, text2, text3, valProgress, colorPb, remaing)
+    Private Sub ModifyListItemSimple(ByVal rowId As String, ByVal imageIndex As Integer, ByVal statusText As String, ByVal percentText As String, ByVal progress As Long, ByVal barColor As Color, ByVal remainingText As String)
+        modifyListItem(rowId, imageIndex, statusText, percentText, progress, barColor, remainingText)
     End Sub
 
 #Region "Item menu"
@@ -59,9 +59,9 @@ Partial Public Class downloadPanel
     Friend Function LanguageMenuItems() As ToolStripItem()
         Dim items As New List(Of ToolStripItem)
         If IO.Directory.Exists(Localization.LanguageFolder) Then
-            For Each file As String In IO.Directory.GetFiles(Localization.LanguageFolder, "*" & StringTable.GetString(2053696574))
-                Dim name As String = IO.Path.GetFileName(file)
-                items.Add(New ToolStripMenuItem(name.Substring(0, name.Length - StringTable.GetString(2053696574).Length), Nothing, AddressOf OnLanguageItemClick))
+            For Each languageFile As String In IO.Directory.GetFiles(Localization.LanguageFolder, "*" & StringTable.GetString(2053696574))
+                Dim fileName As String = IO.Path.GetFileName(languageFile)
+                items.Add(New ToolStripMenuItem(fileName.Substring(0, fileName.Length - StringTable.GetString(2053696574).Length), Nothing, AddressOf OnLanguageItemClick))
             Next
         End If
         Return items.ToArray()

@@ -12,10 +12,10 @@ Partial Public Class downloadPanel
     Private WithEvents downloaderLink As videoDownloaderLib.DownloadLink
     Private WithEvents asyncDownloaderLink As videoDownloaderLib.DownloadLink
 #End Region
-    Protected Function ExtractDomainFromURL(ByVal sURL As String) As String
-        Dim oRegEx As New Regex("^[A-Za-z]+://(?<domain>[\w. ]+)")
-        If (oRegEx.IsMatch(sURL)) Then
-            Return oRegEx.Match(sURL).Result("${domain}")
+    Protected Function ExtractDomainFromURL(ByVal url As String) As String
+        Dim domainPattern As New Regex("^[A-Za-z]+://(?<domain>[\w. ]+)")
+        If (domainPattern.IsMatch(url)) Then
+            Return domainPattern.Match(url).Result("${domain}")
         Else
             ' Text without a letters-only scheme and "://" at the very start yields an empty
             ' string, not Nothing.
@@ -34,8 +34,8 @@ Partial Public Class downloadPanel
             If Me.InvokeRequired Then
                 ' FlagChangedHandler must take a single Boolean, or this delegate cannot wrap the
                 ' method.
-                Dim d As New FlagChangedHandler(AddressOf changeStateMultiple)
-                Me.Invoke(d, New Object() {value})
+                Dim callback As New FlagChangedHandler(AddressOf changeStateMultiple)
+                Me.Invoke(callback, New Object() {value})
             Else
                 If value Then
                 End If
