@@ -305,7 +305,7 @@ Partial Public Class downloadPanel
 
 #Region "Treeview list"
 
-    Private Sub ResetPanel(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ClearAndDisableInput(ByVal sender As Object, ByVal e As System.EventArgs)
 
         InputTextBox.Enabled = False
         InputTextBox.Text = String.Empty
@@ -317,12 +317,6 @@ Partial Public Class downloadPanel
     Private Sub DisableOnKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles InputTextBox.KeyDown
 
         ClipboardTimer.Enabled = False
-
-    End Sub
-
-    Private Sub RunStartAction(ByVal sender As Object, ByVal e As System.EventArgs)
-
-        RemoveSelectedItems()
 
     End Sub
 
@@ -346,7 +340,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub RefreshSelectedItems()
+    Private Sub CancelSelectedItems()
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -369,7 +363,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub RefreshAllItems()
+    Private Sub CancelAllItems()
         ' A non-empty selection is required, even though all nodes are processed, not just the
         ' selected ones.
         If DownloadTree.Selection Is Nothing Then
@@ -421,7 +415,7 @@ Partial Public Class downloadPanel
             cancelEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
             menu.Items.Add(cancelEntry)
 
-            removeFailedEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleResolveClick))
+            removeFailedEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleRemoveFailedClick))
             removeFailedEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
             removeFailedEntry.Image = ImageResources.GetBitmap20()
             menu.Items.Add(removeFailedEntry)
@@ -439,14 +433,14 @@ Partial Public Class downloadPanel
             ' Download and Browse are offered only for a single selection.
             If DownloadTree.Selection.Count = 1 Then
                 Dim linkDetailsEntry As DevExpress.Utils.Menu.DXMenuItem
-                linkDetailsEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleDownloadClick))
+                linkDetailsEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleLinkDetailsClick))
                 linkDetailsEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
                 linkDetailsEntry.BeginGroup = True
                 linkDetailsEntry.Image = ImageResources.GetBitmap41()
                 menu.Items.Add(linkDetailsEntry)
 
                 Dim openFolderEntry As DevExpress.Utils.Menu.DXMenuItem
-                openFolderEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.HandleBrowseClick))
+                openFolderEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.OpenDownloadFolder))
                 openFolderEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
                 openFolderEntry.Image = ImageResources.GetBitmap40()
                 menu.Items.Add(openFolderEntry)
@@ -586,9 +580,9 @@ Partial Public Class downloadPanel
         End Try
     End Sub
 
-    Private Sub MarkRetryItems()
+    Private Sub RemoveFailedItems()
         ' A selection is required, but the nodes chosen do not matter. Every item in state 6 or 11
-        ' that has a node in the tree is marked completed.
+        ' that has a node in the tree is marked for removal.
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -609,7 +603,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub ShowItemText()
+    Private Sub ShowItemSummary()
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -627,7 +621,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub ShowItemDetails()
+    Private Sub ShowLinkDetails()
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -646,7 +640,7 @@ Partial Public Class downloadPanel
         End If
     End Sub
 
-    Private Sub OpenItemUrl(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DownloadTree.MouseDoubleClick
+    Private Sub OpenItemFile(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DownloadTree.MouseDoubleClick
         If DownloadTree.Selection Is Nothing Then
             Exit Sub
         ElseIf DownloadTree.Selection.Count = 0 Then
@@ -730,7 +724,7 @@ Partial Public Class downloadPanel
     ''' <summary>
     ''' Only the first item whose PageUrl matches is changed.
     ''' </summary>
-    Private Sub RenameItem(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String) Handles asyncDownloaderLink.linkResolved
+    Private Sub OnAsyncLinkResolved(ByVal status As Integer, ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String) Handles asyncDownloaderLink.linkResolved
         Dim i As Integer = 0
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
             If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).PageUrl = pageUrl Then
@@ -752,7 +746,7 @@ Partial Public Class downloadPanel
                     NativeNetwork.DownloadItems(i).StatusText = Localization.UnavailableExtension
                     NativeNetwork.DownloadItems(i).IsStopped = True
                     ' State is 6 while modifyListItem runs and 11 afterwards. That is the
-                    ' value MarkRetryItems and SetCellEditor later see.
+                    ' value RemoveFailedItems and SetCellEditor later see.
                     NativeNetwork.DownloadItems(i).State = 6
                     NativeNetwork.DownloadItems(i).IsResolving = False
                     NativeNetwork.DownloadItems(i).NeedsResolve = False

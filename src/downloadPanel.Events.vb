@@ -194,7 +194,7 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub OnBlankScreenChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepPreviewCheck.CheckedChanged
+    Private Sub OnKeepPreviewChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepPreviewCheck.CheckedChanged
         AppGlobals.KeepPreview = KeepPreviewCheck.Checked
         ' blankScreen runs only when the box is cleared and a video is current.
         If Not AppGlobals.KeepPreview AndAlso AppGlobals.CurrentVideo IsNot Nothing Then
@@ -243,7 +243,7 @@ Partial Public Class downloadPanel
         i = AppDataPaths.OpenWithShell(NativeNetwork.DownloadFolder, NativeNetwork.DownloadFolder, String.Empty)
     End Sub
 
-    Private Sub ShowOptionsPanel(ByVal sender As System.Object, _
+    Private Sub ShowFormatOptions(ByVal sender As System.Object, _
                                  ByVal e As System.EventArgs) Handles FormatOptionsButton.Click
         MainApp.aus().GetFormatOptionsForm().Show()
 

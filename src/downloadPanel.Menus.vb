@@ -23,27 +23,23 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub HandleCancelClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        RefreshSelectedItems()
+        CancelSelectedItems()
     End Sub
 
-    Private Sub HandleResolveClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        MarkRetryItems()
+    Private Sub HandleRemoveFailedClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveFailedItems()
     End Sub
 
     Private Sub HandleFormatClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        ShowItemText()
+        ShowItemSummary()
     End Sub
 
     Private Sub HandleBlankScreenClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If AppGlobals.CurrentVideo IsNot Nothing Then AppGlobals.CurrentVideo.blankScreen()
     End Sub
 
-    Private Sub HandleDownloadClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        ShowItemDetails()
-    End Sub
-
-    Private Sub HandleBrowseClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        OpenDownloadFolder(sender, e)
+    Private Sub HandleLinkDetailsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowLinkDetails()
     End Sub
 
 #End Region
