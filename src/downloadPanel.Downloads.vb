@@ -125,9 +125,7 @@ Partial Public Class downloadPanel
                             ' title keeps its first 255, and Trim may shorten it further.
                             If videoTitle.Length() > 255 Then
 
-                                Dim trimmmedName As String
-                                trimmmedName = videoTitle.Substring(0, 255)
-                                videoTitle = trimmmedName
+                                videoTitle = videoTitle.Substring(0, 255)
 
                             End If
 
@@ -174,9 +172,7 @@ Partial Public Class downloadPanel
 
                     If videoTitle.Length() > 255 Then
 
-                        Dim trimmmedName As String
-                        trimmmedName = videoTitle.Substring(0, 255)
-                        videoTitle = trimmmedName
+                        videoTitle = videoTitle.Substring(0, 255)
 
                     End If
 
@@ -407,25 +403,25 @@ Partial Public Class downloadPanel
 
             menu = New DevExpress.XtraTreeList.Menu.TreeListMenu(TryCast(sender, DevExpress.XtraTreeList.TreeList))
             removeEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuRemove, New System.EventHandler(AddressOf Me.HandleRemoveClick))
-            removeEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            removeEntry.Tag = selectedNode
             removeEntry.Image = ImageResources.GetBitmap55()
             menu.Items.Add(removeEntry)
 
             cancelEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuCancel, New System.EventHandler(AddressOf Me.HandleCancelClick))
-            cancelEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            cancelEntry.Tag = selectedNode
             menu.Items.Add(cancelEntry)
 
             removeFailedEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuResolve, New System.EventHandler(AddressOf Me.HandleRemoveFailedClick))
-            removeFailedEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            removeFailedEntry.Tag = selectedNode
             removeFailedEntry.Image = ImageResources.GetBitmap20()
             menu.Items.Add(removeFailedEntry)
 
             logEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleFormatClick))
-            logEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            logEntry.Tag = selectedNode
             menu.Items.Add(logEntry)
 
             blankScreenEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBlankScreen, New System.EventHandler(AddressOf Me.HandleBlankScreenClick))
-            blankScreenEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            blankScreenEntry.Tag = selectedNode
             blankScreenEntry.BeginGroup = True
             blankScreenEntry.Image = ImageResources.GetBitmap56()
             menu.Items.Add(blankScreenEntry)
@@ -434,21 +430,21 @@ Partial Public Class downloadPanel
             If DownloadTree.Selection.Count = 1 Then
                 Dim linkDetailsEntry As DevExpress.Utils.Menu.DXMenuItem
                 linkDetailsEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuDownload, New System.EventHandler(AddressOf Me.HandleLinkDetailsClick))
-                linkDetailsEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                linkDetailsEntry.Tag = selectedNode
                 linkDetailsEntry.BeginGroup = True
                 linkDetailsEntry.Image = ImageResources.GetBitmap41()
                 menu.Items.Add(linkDetailsEntry)
 
                 Dim openFolderEntry As DevExpress.Utils.Menu.DXMenuItem
                 openFolderEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuBrowse, New System.EventHandler(AddressOf Me.OpenDownloadFolder))
-                openFolderEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                openFolderEntry.Tag = selectedNode
                 openFolderEntry.Image = ImageResources.GetBitmap40()
                 menu.Items.Add(openFolderEntry)
             End If
 
             Dim openPageEntry As DevExpress.Utils.Menu.DXMenuItem
             openPageEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemGroup))
-            openPageEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            openPageEntry.Tag = selectedNode
             openPageEntry.Image = ImageResources.GetBitmap67()
             menu.Items.Add(openPageEntry)
 
@@ -462,7 +458,7 @@ Partial Public Class downloadPanel
                         If NativeNetwork.DownloadItems(i).State > 2 And Not NativeNetwork.DownloadItems(i).ConversionState = 1 Then
                             Dim startEntry As DevExpress.Utils.Menu.DXMenuItem
                             startEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuStart, New System.EventHandler(AddressOf Me.StartItem))
-                            startEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+                            startEntry.Tag = selectedNode
                             startEntry.Image = ImageResources.GetBitmap57()
                             startEntry.BeginGroup = True
                             menu.Items.Add(startEntry)
@@ -474,7 +470,7 @@ Partial Public Class downloadPanel
 
             Dim exportEntry As DevExpress.Utils.Menu.DXMenuItem
             exportEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuExport, New System.EventHandler(AddressOf Me.ExportLinks))
-            exportEntry.Tag = TryCast(selectedNode, DevExpress.XtraTreeList.Nodes.TreeListNode)
+            exportEntry.Tag = selectedNode
             exportEntry.Image = ImageResources.GetBitmap28()
             exportEntry.BeginGroup = True
             menu.Items.Add(exportEntry)
@@ -552,7 +548,7 @@ Partial Public Class downloadPanel
             SaveDialog.Title = Localization.ExportDialogTitle
             SaveDialog.Filter = StringTable.GetString(2053688725)
             SaveDialog.ShowDialog()
-            fileName = SaveDialog.FileNames(0).ToString()
+            fileName = SaveDialog.FileNames(0)
             Try
                 ' Append mode is used, so exporting again adds lines to an existing file instead
                 ' of replacing it.
@@ -698,9 +694,7 @@ Partial Public Class downloadPanel
 
             If title.Length() > 255 Then
 
-                Dim trimmmedName As String
-                trimmmedName = title.Substring(0, 255)
-                title = trimmmedName
+                title = title.Substring(0, 255)
 
             End If
 

@@ -64,12 +64,7 @@ Partial Public Class downloadPanel
         Dim i As Integer
         Dim resolvingCount As Integer = 0
         Dim scriptPath, linkUrl, title As String
-        Dim newItem As DownloadItem
-        Dim lastIndex As Long
         Dim vimeoLink, vimeoTitle As String
-        Dim vimeoItem As DownloadItem
-        Dim vimeoLastIndex As Long
-        Dim replacement As String
 
         ' Null slots in NativeNetwork.DownloadItems are skipped here and in the loop below.
         For i = 0 To NativeNetwork.DownloadItems.Length - 1
@@ -95,11 +90,8 @@ Partial Public Class downloadPanel
                             If _downloadScript IsNot Nothing Then
                                 _downloadScript.getDownloadLink(NativeNetwork.DownloadItems(i).PageUrl, linkUrl, title)
                                 AppGlobals.IsLoading = True
-                                lastIndex = NativeNetwork.DownloadItems.Length - 1
                                 NativeNetwork.PrepareItems()
-                                newItem = New DownloadItem()
-                                replacement = StringTable.wl(2053686045)
-                                title = NativeNetwork.FormatTitle(title, replacement)
+                                title = NativeNetwork.FormatTitle(title, StringTable.wl(2053686045))
                                 ' The title is cut to 255 characters before trimming. A
                                 ' 300-character title keeps its first 255 and may end shorter
                                 ' after Trim.
@@ -132,11 +124,8 @@ Partial Public Class downloadPanel
                             vimeoLink = String.Empty
                             vimeoLink = getWebLinkVimeo(NativeNetwork.DownloadItems(i).PageUrl, vimeoTitle)
                             AppGlobals.IsLoading = True
-                            vimeoLastIndex = NativeNetwork.DownloadItems.Length - 1
                             NativeNetwork.PrepareItems()
-                            vimeoItem = New DownloadItem()
-                            replacement = StringTable.wl(2053686045)
-                            vimeoTitle = NativeNetwork.FormatTitle(vimeoTitle, replacement)
+                            vimeoTitle = NativeNetwork.FormatTitle(vimeoTitle, StringTable.wl(2053686045))
                             If vimeoTitle.Length > 255 Then
                                 vimeoTitle = vimeoTitle.Substring(0, 255)
                             End If
@@ -238,9 +227,7 @@ Partial Public Class downloadPanel
 
     Private Sub OpenDownloadFolder(ByVal sender As System.Object, _
                                     ByVal e As System.EventArgs) Handles OpenFolderButton.Click
-        Dim i As Long
-        ' The returned value is not used.
-        i = AppDataPaths.OpenWithShell(NativeNetwork.DownloadFolder, NativeNetwork.DownloadFolder, String.Empty)
+        AppDataPaths.OpenWithShell(NativeNetwork.DownloadFolder, NativeNetwork.DownloadFolder, String.Empty)
     End Sub
 
     Private Sub ShowFormatOptions(ByVal sender As System.Object, _

@@ -71,7 +71,7 @@ Partial Public Class downloadPanel
             ' they match, later starts skip it.
             If storedVersion <> StringTable.GetString(2053696617) Then
                 AppDataPaths.ReadIniObject(StringTable.GetString(2053696538), StringTable.GetString(2053693635), StringTable.GetString(2053696617))
-                Dim result As Long = AppDataPaths.OpenWithShell(StringTable.GetString(2053696614), String.Empty, String.Empty)
+                AppDataPaths.OpenWithShell(StringTable.GetString(2053696614), String.Empty, String.Empty)
             End If
             CheckForUpdate()
             ' Excluded keywords load only when VerifyRemoteStatus returns False. Otherwise the
@@ -91,7 +91,7 @@ Partial Public Class downloadPanel
             AppGlobals.CurrentVideo.initSDL(CInt(PreviewPicture.Handle))
             AppGlobals.CurrentVideo.blankScreen()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString(), MsgBoxStyle.OkOnly, Nothing)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Nothing)
         End Try
     End Sub
 
