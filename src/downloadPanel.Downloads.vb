@@ -8,7 +8,7 @@ Imports System.IO
 Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
 
-#Region " Public methods pending move"
+#Region " Public methods"
 
     ''' <summary>
     ''' Download a URL
