@@ -13,18 +13,18 @@ Partial Public Class downloadPanel
     ''' <summary>
     ''' Download a URL
     ''' </summary>
-    ''' <param name="pageUrl">The URL to be downloaded</param>
+    ''' <param name="inURL">The URL to be downloaded</param>
     ''' <remarks></remarks>
-    Public Sub downloadURL(ByVal pageUrl As String)
+    Public Sub downloadURL(ByVal inURL As String)
         ' The flag is set on every call, including an empty URL and every early exit below.
         Me._cancelRequested = True
-        Select Case pageUrl
+        Select Case inURL
             Case String.Empty
                 ' An empty string is the only input rejected here, with a prompt to paste a link.
                 ' Nothing else is validated before the checks below.
                 MsgBox(Localization.PasteUrlInfo, MsgBoxStyle.Information, Application.ProductName)
             Case Else
-                If NativeNetwork.IsUpdating = False AndAlso IsExcluded(pageUrl) Then
+                If NativeNetwork.IsUpdating = False AndAlso IsExcluded(inURL) Then
                     ' IsExcluded is consulted only while NativeNetwork.IsUpdating is False.
                     ' AndAlso skips it entirely otherwise.
                     AppShell.Forms.RegisterForm.Show()
@@ -41,7 +41,7 @@ Partial Public Class downloadPanel
                 End If
 
                 ' Verify if already processed
-                If Me.IsUrlQueued(pageUrl) Then
+                If Me.IsUrlQueued(inURL) Then
                     ' Duplicates are rejected before any login prompt or network work, so a
                     ' repeated paste costs nothing.
                     MsgBox(Localization.UrlAlreadyProcessedInfo, MsgBoxStyle.Information, StringTable.GetString(2053694904))
@@ -49,7 +49,7 @@ Partial Public Class downloadPanel
                 End If
 
                 ' check if login information has to be asked and asks if necessary 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053686077))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686077))) > 0 Then
                     ' Both values come from the same INI section. If either is empty, the login
                     ' dialog is shown modally. Processing continues after it closes whatever the
                     ' user entered.
@@ -65,48 +65,48 @@ Partial Public Class downloadPanel
                 ' InStr returns 0 when the text is absent. Both sides are lower-cased, so the
                 ' match ignores case. These checks are independent, so one URL can trigger several
                 ' SetSkipCaptcha calls in this order.
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698113))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698113))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698130))
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698178))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698178))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053698193))
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053698246))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053698246))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700907))
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053700894))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700894))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700969))
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053701034))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701034))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053701028))
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053701102))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053701102))) > 0 Then
                     ' The URL is prefixed and the whole of it, path and query included, becomes
                     ' lower case. Every later check, the stored item and the list entry all use
                     ' the rewritten value.
-                    pageUrl = StringTable.GetString(2053701107) & pageUrl.ToLower
+                    inURL = StringTable.GetString(2053701107) & inURL.ToLower
                 End If
 
-                If InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053700643))) > 0 Then
+                If InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053700643))) > 0 Then
                     NativeNetwork.SetSkipCaptcha(StringTable.GetString(2053700657))
                 End If
 
                 Dim scriptPath As String = String.Empty
                 ' Only this branch and the getWebLinkVimeo branch add an item synchronously. Other
                 ' URLs are resolved by myDownloader and added elsewhere.
-                If TryFindLocalCopy(pageUrl, scriptPath) Then
+                If TryFindLocalCopy(inURL, scriptPath) Then
                     If CompileScript(scriptPath) Then
                         Dim videoTitle As String = String.Empty
                         Dim mediaLink As String = String.Empty
                         If Not _downloadScript Is Nothing Then
                             ' mediaLink and videoTitle are filled by the script. If the script leaves
                             ' videoTitle empty, the fallback below applies.
-                            _downloadScript.getDownloadLink(pageUrl, mediaLink, videoTitle)
+                            _downloadScript.getDownloadLink(inURL, mediaLink, videoTitle)
                             ' add link to the download list
                             AppGlobals.IsLoading = True
                             Dim index As Long
@@ -139,26 +139,26 @@ Partial Public Class downloadPanel
 
                             ' The destination is DownloadFolder, then the title, then a fixed suffix. A
                             ' change to the title rules above changes the file path.
-                            newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), pageUrl, False)
+                            newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
 
                             ' ReDim Preserve with upper bound Length grows the array by exactly
                             ' one element.
                             ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
                             NativeNetwork.DownloadItems(index) = newItem
                             NativeNetwork.DownloadItems(index).IsRowPending = False
-                            AddListItem(pageUrl, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
+                            AddListItem(inURL, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
                             AppGlobals.IsLoading = False
 
 
                         End If
                     End If
-                ElseIf InStr(LCase(pageUrl.ToLower), LCase(StringTable.GetString(2053686189))) > 0 Then
+                ElseIf InStr(LCase(inURL.ToLower), LCase(StringTable.GetString(2053686189))) > 0 Then
                     Dim videoTitle As String = String.Empty
                     Dim mediaLink As String = String.Empty
                     ' The result can be Nothing when either response fails the status checks. The
                     ' item is still added in that case. mediaLink takes the same argument position
                     ' as in the script branch.
-                    mediaLink = getWebLinkVimeo(pageUrl, videoTitle)
+                    mediaLink = getWebLinkVimeo(inURL, videoTitle)
 
                     ' add link to the download list
                     AppGlobals.IsLoading = True
@@ -182,17 +182,17 @@ Partial Public Class downloadPanel
                         videoTitle = StringTable.GetString(2053701170)
                     End If
 
-                    newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), pageUrl, False)
+                    newItem.Initialize(mediaLink, videoTitle, NativeNetwork.DownloadFolder & videoTitle & StringTable.GetString(2053698042), inURL, False)
 
                     ReDim Preserve NativeNetwork.DownloadItems(NativeNetwork.DownloadItems.Length)
                     NativeNetwork.DownloadItems(index) = newItem
                     NativeNetwork.DownloadItems(index).IsRowPending = False
-                    AddListItem(pageUrl, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
+                    AddListItem(inURL, videoTitle, mediaLink, NativeNetwork.DownloadItems(index))
                     AppGlobals.IsLoading = False
 
                 Else
                     ' No item is added here. Completion is reported through myDownloader's events.
-                    myDownloader.getVideoLinkAsync(pageUrl)
+                    myDownloader.getVideoLinkAsync(inURL)
                 End If
 
                 ' The timer starts only for URLs that pass every check above. DisableOnKeyDown
