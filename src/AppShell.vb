@@ -74,13 +74,13 @@ Friend NotInheritable Class AppForms
         End Get
     End Property
 
-    Public ReadOnly Property LoginSettingsForm As accounts
+    Public ReadOnly Property Accounts As accounts
         Get
             Return My.Forms.accounts
         End Get
     End Property
 
-    Public ReadOnly Property TextViewForm As FFmpegLog
+    Public ReadOnly Property FFmpegLog As FFmpegLog
         Get
             Return My.Forms.FFmpegLog
         End Get

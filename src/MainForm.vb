@@ -48,7 +48,7 @@ Public Class MainForm
         Dim page As New RibbonPage("Home")
         page.Groups.Add(NewGroup("View", Command(SearchGroup, Sub() changeGroup(SearchGroup)), Command(DownloadGroup, Sub() changeGroup(DownloadGroup)), Command("Browser", Sub() changeGroup(StringTable.GetString(2053688705)))))
         page.Groups.Add(NewGroup("Download", Command("Several links", Sub() DownloadView.launchMultipleDownload()), Command("Selected results", Sub() Dashboard.DownloadSelected()), Command("Cancel all", Sub() DownloadView.CancelEverything())))
-        page.Groups.Add(NewGroup("Tools", Command("Accounts", Sub() AppShell.Forms.LoginSettingsForm.ShowDialog(Me)), Command("Language", AddressOf ShowLanguages)))
+        page.Groups.Add(NewGroup("Tools", Command("Accounts", Sub() AppShell.Forms.Accounts.ShowDialog(Me)), Command("Language", AddressOf ShowLanguages)))
         TweaksGroup.ItemLinks.Add(Command("Register", Sub() AppShell.Forms.RegisterForm.Show()))
         page.Groups.Add(TweaksGroup)
         MainRibbon.Pages.Add(page)
@@ -80,12 +80,6 @@ Public Class MainForm
         AddHandler item.ItemClick, Sub() action()
         Return item
     End Function
-
-    Public ReadOnly Property ConvertWindow As FFmpegLog
-        Get
-            Return AppShell.Forms.TextViewForm
-        End Get
-    End Property
 
     ''' <summary>
     ''' Shows the panel of the named group and hides the others.

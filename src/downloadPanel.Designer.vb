@@ -15,7 +15,7 @@ Partial Class downloadPanel
         Me.HeaderLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FormatLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FormatLabel = New System.Windows.Forms.Label()
-        Me.FormatCombo = New System.Windows.Forms.ComboBox()
+        Me.QualityCombo = New System.Windows.Forms.ComboBox()
         Me.FormatOptionsButton = New DevExpress.XtraEditors.SimpleButton()
         Me.SettingsLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FolderLabel = New System.Windows.Forms.Label()
@@ -164,7 +164,7 @@ Partial Class downloadPanel
         Me.FormatLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.FormatLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 110.0!))
         Me.FormatLayout.Controls.Add(Me.FormatLabel, 0, 0)
-        Me.FormatLayout.Controls.Add(Me.FormatCombo, 1, 0)
+        Me.FormatLayout.Controls.Add(Me.QualityCombo, 1, 0)
         Me.FormatLayout.Controls.Add(Me.FormatOptionsButton, 2, 0)
         Me.FormatLayout.Dock = System.Windows.Forms.DockStyle.Fill
         Me.FormatLayout.Location = New System.Drawing.Point(0, 10)
@@ -186,19 +186,19 @@ Partial Class downloadPanel
         Me.FormatLabel.TabIndex = 6
         Me.FormatLabel.Text = "Quality"
         '
-        'FormatCombo
+        'QualityCombo
         '
-        Me.FormatCombo.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.FormatCombo.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.FormatCombo.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawVariable
-        Me.FormatCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple
-        Me.FormatCombo.IntegralHeight = False
-        Me.FormatCombo.Location = New System.Drawing.Point(109, 3)
-        Me.FormatCombo.Margin = New System.Windows.Forms.Padding(0, 3, 3, 3)
-        Me.FormatCombo.MaxDropDownItems = 100
-        Me.FormatCombo.Name = StringTable.wl(2053697324)
-        Me.FormatCombo.Size = New System.Drawing.Size(232, 44)
-        Me.FormatCombo.TabIndex = 5
+        Me.QualityCombo.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.QualityCombo.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.QualityCombo.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawVariable
+        Me.QualityCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple
+        Me.QualityCombo.IntegralHeight = False
+        Me.QualityCombo.Location = New System.Drawing.Point(109, 3)
+        Me.QualityCombo.Margin = New System.Windows.Forms.Padding(0, 3, 3, 3)
+        Me.QualityCombo.MaxDropDownItems = 100
+        Me.QualityCombo.Name = StringTable.wl(2053697324)
+        Me.QualityCombo.Size = New System.Drawing.Size(232, 44)
+        Me.QualityCombo.TabIndex = 5
         '
         'FormatOptionsButton
         '
@@ -708,7 +708,7 @@ Partial Class downloadPanel
     Friend WithEvents HeaderLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents FormatLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents FormatLabel As System.Windows.Forms.Label
-    Friend WithEvents FormatCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents QualityCombo As System.Windows.Forms.ComboBox
     Friend WithEvents FormatOptionsButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents SettingsLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents FolderLabel As System.Windows.Forms.Label

@@ -17,7 +17,7 @@ Partial Public Class downloadPanel
     ''' <remarks></remarks>
     Public Sub downloadURL(ByVal inURL As String)
         ' The flag is set on every call, including an empty URL and every early exit below.
-        Me._cancelRequested = True
+        Me._showLinkErrors = True
         Select Case inURL
             Case String.Empty
                 ' An empty string is the only input rejected here, with a prompt to paste a link.
@@ -57,7 +57,7 @@ Partial Public Class downloadPanel
                     Dim password As String = AppDataPaths.ReadIniString("ACCOUNTS", "PASSWORD", String.Empty)
                     If userID = String.Empty Or password = String.Empty Then
                         myDownloader.setAccountSettings(StringTable.GetString(2053686019), userID, password)
-                        AppShell.Forms.LoginSettingsForm.ShowDialog()
+                        AppShell.Forms.Accounts.ShowDialog()
                     End If
 
                 End If
@@ -416,7 +416,7 @@ Partial Public Class downloadPanel
             removeFailedEntry.Image = ImageResources.GetBitmap20()
             menu.Items.Add(removeFailedEntry)
 
-            logEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleFormatClick))
+            logEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuFormat, New System.EventHandler(AddressOf Me.HandleLogClick))
             logEntry.Tag = selectedNode
             menu.Items.Add(logEntry)
 
@@ -443,7 +443,7 @@ Partial Public Class downloadPanel
             End If
 
             Dim openPageEntry As DevExpress.Utils.Menu.DXMenuItem
-            openPageEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemGroup))
+            openPageEntry = New DevExpress.Utils.Menu.DXMenuItem(Localization.MenuOpenGroup, New System.EventHandler(AddressOf Me.OpenItemPage))
             openPageEntry.Tag = selectedNode
             openPageEntry.Image = ImageResources.GetBitmap67()
             menu.Items.Add(openPageEntry)
@@ -483,7 +483,7 @@ Partial Public Class downloadPanel
 
     End Sub
 
-    Private Sub OpenItemGroup(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OpenItemPage(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim entry As DevExpress.Utils.Menu.DXMenuItem
         Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
         Dim i As Integer = 0
@@ -609,8 +609,8 @@ Partial Public Class downloadPanel
             For i = 0 To NativeNetwork.DownloadItems.Length - 1
                 ' Only the first selected node is used, and only the first matching item is shown.
                 If Not NativeNetwork.DownloadItems(i) Is Nothing AndAlso NativeNetwork.DownloadItems(i).RowId = DownloadTree.Selection.Item(0).Tag Then
-                    AppShell.Forms.TextViewForm.ContentTextBox.Text = NativeNetwork.DownloadItems(i).GetSummary()
-                    AppShell.Forms.TextViewForm.Show()
+                    AppShell.Forms.FFmpegLog.ContentTextBox.Text = NativeNetwork.DownloadItems(i).GetSummary()
+                    AppShell.Forms.FFmpegLog.Show()
                     Exit For
                 End If
             Next

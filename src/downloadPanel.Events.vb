@@ -17,13 +17,13 @@ Partial Public Class downloadPanel
 
 #Region "THREADING"
 
-    Private Delegate Sub LinkResolvedHandler(ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String, ByRef item As DownloadItem)
+    Private Delegate Sub AddListItemHandler(ByVal pageUrl As String, ByVal title As String, ByVal mediaLink As String, ByRef item As DownloadItem)
 
     Private Delegate Sub FlagChangedHandler(ByVal value As Boolean)
 
     Private Delegate Sub ChangeUidCallback(ByVal oldRowId As String, ByVal newRowId As String)
 
-    Private Delegate Sub MessageHandler(ByVal rowId As String, ByVal title As String)
+    Private Delegate Sub ModifyTitleHandler(ByVal rowId As String, ByVal title As String)
 
 
 #End Region
@@ -155,24 +155,24 @@ Partial Public Class downloadPanel
     End Sub
 
 
-    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles FormatCombo.SelectedIndexChanged, FormatCombo.TextChanged
+    Private Sub UpdateFormatState(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityCombo.SelectedIndexChanged, QualityCombo.TextChanged
         ' NativeNetwork.IsUpdating stops the window from opening while an update is in progress. This
         ' branch returns before the setting is saved.
-        If Not NativeNetwork.IsUpdating And FormatCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
-            FormatCombo.Text = StringTable.wl(2053699443)
+        If Not NativeNetwork.IsUpdating And QualityCombo.Text.ToUpper() = StringTable.wl(2053697805) Then
+            QualityCombo.Text = StringTable.wl(2053699443)
             MainApp.aus().avg().Show()
             Return
         End If
         ' Only an exact match is copied into AppGlobals.ChosenFormat and disables FormatOptionsButton. Any other
         ' value fetches the format instead.
-        If FormatCombo.Text = StringTable.wl(2053699138) Then
-            AppGlobals.ChosenFormat = FormatCombo.Text
+        If QualityCombo.Text = StringTable.wl(2053699138) Then
+            AppGlobals.ChosenFormat = QualityCombo.Text
             FormatOptionsButton.Enabled = False
         Else
             FormatOptionsButton.Enabled = True
             retrieveFormat()
         End If
-        If FormatCombo.Text = StringTable.wl(2053697903) Then
+        If QualityCombo.Text = StringTable.wl(2053697903) Then
             AppGlobals.KeepIntermediateFiles = True
         Else
             AppGlobals.KeepIntermediateFiles = False

@@ -4,7 +4,7 @@ Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' The main window's status item that RefreshTimerTick writes the item counts into.
+    ''' The main window's status item that OnQueueTimerTick writes the item counts into.
     ''' </summary>
     Friend StatusItem As DevExpress.XtraBars.BarStaticItem
 
@@ -30,7 +30,7 @@ Partial Public Class downloadPanel
         RemoveFailedItems()
     End Sub
 
-    Private Sub HandleFormatClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleLogClick(ByVal sender As Object, ByVal e As System.EventArgs)
         ShowItemSummary()
     End Sub
 

@@ -7,15 +7,15 @@ Partial Public Class downloadPanel
     Inherits System.Windows.Forms.UserControl
     Implements Interfaces.IHost
     Private _queueThread As Threading.Thread
-    Private _cancelRequested As Boolean
+    Private _showLinkErrors As Boolean
 
     Sub retrieveFormat()
         ' One combo value is swapped for another before anything else. The swapped text is then
         ' the one saved and used as the INI section prefix below.
-        If FormatCombo.Text = StringTable.wl(2053695130) Then
-            FormatCombo.Text = StringTable.wl(2053699443)
+        If QualityCombo.Text = StringTable.wl(2053695130) Then
+            QualityCombo.Text = StringTable.wl(2053699443)
         End If
-        AppGlobals.ChosenFormat = FormatCombo.Text
+        AppGlobals.ChosenFormat = QualityCombo.Text
         ' The text is upper-cased before matching, so each table entry must be upper-case to be
         ' chosen. Text that matches no entry applies no preset and leaves the current settings in
         ' place.
@@ -55,15 +55,15 @@ Partial Public Class downloadPanel
             Case StringTable.wl(2053697822)
                 AppGlobals.ApplyFormatPreset4()
         End Select
-        Dim formatExtension As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
-        Dim audioCodec As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
-        Dim videoBitRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
-        Dim audioBitRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
-        Dim sampleRate As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
-        Dim videoCodec As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
-        Dim extraOptions As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
-        Dim frameSize As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
-        Dim audioChannels As String = AppDataPaths.ReadIniString(FormatCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
+        Dim formatExtension As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701438), String.Empty)
+        Dim audioCodec As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701389), String.Empty)
+        Dim videoBitRate As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701405), String.Empty)
+        Dim audioBitRate As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701475), String.Empty)
+        Dim sampleRate As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701500), String.Empty)
+        Dim videoCodec As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701441), String.Empty)
+        Dim extraOptions As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701456), String.Empty)
+        Dim frameSize As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701563), String.Empty)
+        Dim audioChannels As String = AppDataPaths.ReadIniString(QualityCombo.Text & StringTable.wl(2053696777), StringTable.wl(2053701512), String.Empty)
         ' An empty INI value means the key is unset. In that case the current global value is kept
         ' rather than cleared.
         If formatExtension <> String.Empty Then
@@ -95,13 +95,13 @@ Partial Public Class downloadPanel
         If audioChannels <> String.Empty Then
             AppGlobals.AudioChannels = CLng(Val(audioChannels))
         End If
-        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), FormatCombo.Text)
+        AppDataPaths.ReadIniObject(StringTable.wl(2053696777), StringTable.wl(2053699424), QualityCombo.Text)
     End Sub
 
     Sub launchMultipleDownload()
         ' Cleared on each launch. While it is True, QueueDownload shows a message for every
         ' rejected page URL.
-        _cancelRequested = False
+        _showLinkErrors = False
         Dim linkDialog As Form = AppShell.Forms.MultiLinkForm
         ' ShowDialog blocks until the dialog closes. MultiLinkUrls is read only after that, so it must
         ' be filled by the time the dialog returns.
@@ -114,9 +114,9 @@ Partial Public Class downloadPanel
             ' started.
             If Not NativeNetwork.IsUpdating Then
                 NativeNetwork.MultiLinkUrls = RemoveExcludedUrls(NativeNetwork.MultiLinkUrls)
-                If _activeCount > 0 Then
-                    MsgBox(_activeCount.ToString & StringTable.wl(2053693600) & Localization.ExcludedLinksText, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, StringTable.wl(2053695034))
-                    _activeCount = 0
+                If _excludedCount > 0 Then
+                    MsgBox(_excludedCount.ToString & StringTable.wl(2053693600) & Localization.ExcludedLinksText, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, StringTable.wl(2053695034))
+                    _excludedCount = 0
                 End If
             End If
             ' Queuing runs on its own named thread so the dialog's UI thread is not held during
@@ -161,7 +161,7 @@ Partial Public Class downloadPanel
             lastPos = NativeNetwork.FailedLinks.Length
             ReDim Preserve NativeNetwork.FailedLinks(CInt(lastPos))
             NativeNetwork.FailedLinks(CInt(lastPos)) = pageUrl
-            If _cancelRequested Then
+            If _showLinkErrors Then
                 MsgBox(Localization.LinkErrorText & StringTable.wl(2053693600) & pageUrl)
             End If
         End If
@@ -549,7 +549,7 @@ Partial Public Class downloadPanel
                 ' Excluded links are only counted here. The caller reads the total and sets it
                 ' back to zero after it shows the message. For example, 5 links with 2 matches
                 ' return 3 links and add 2 to the count.
-                Me._activeCount = Me._activeCount + 1
+                Me._excludedCount = Me._excludedCount + 1
             Else
                 ' kept starts as Nothing and grows by one per kept URL. If the input is empty or
                 ' every URL is excluded, the function returns Nothing, not an empty array.

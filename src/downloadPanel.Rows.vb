@@ -40,7 +40,7 @@ Partial Public Class downloadPanel
     Private Sub AddListItem(ByVal pageUrl As String, ByVal title As String, ByVal link As String, ByRef item As DownloadItem)
         Try
             If Me.InvokeRequired Then
-                Dim d As LinkResolvedHandler = New LinkResolvedHandler(AddressOf AddListItem)
+                Dim d As AddListItemHandler = New AddListItemHandler(AddressOf AddListItem)
                 Me.Invoke(d, New Object() {pageUrl, title, link, item})
             Else
                 DownloadTree.BeginUnboundLoad()
@@ -113,7 +113,7 @@ Partial Public Class downloadPanel
     End Function
     Public Sub modifyListItemTitle(ByVal uid As String, ByVal title As String)
         If Me.InvokeRequired Then
-            Dim d As MessageHandler = New MessageHandler(AddressOf modifyListItemTitle)
+            Dim d As ModifyTitleHandler = New ModifyTitleHandler(AddressOf modifyListItemTitle)
             Me.Invoke(d, New Object() {uid, title})
         Else
             For i As Integer = 0 To DownloadTree.Nodes.Count - 1
@@ -257,7 +257,7 @@ L0:
                                     Else
                                         modifyListItem(NativeNetwork.DownloadItems(itemIndex).RowId, 3, Localization.ConvertWaitingText, String.Empty, 0, _accentColor, String.Empty, String.Empty)
                                     End If
-                                    If convertingCount < NativeNetwork.ParallelConversions AndAlso (NativeNetwork.DownloadItems(itemIndex).ConversionState = 0 And Not AppShell.MainWindow.ConvertWindow.Visible) Then
+                                    If convertingCount < NativeNetwork.ParallelConversions AndAlso (NativeNetwork.DownloadItems(itemIndex).ConversionState = 0 And Not AppShell.Forms.FFmpegLog.Visible) Then
                                         NativeNetwork.DownloadItems(itemIndex).ConversionState = 1
                                         NativeNetwork.DownloadItems(itemIndex).StartConversion()
                                         Exit Sub
@@ -451,14 +451,14 @@ L0:
             Dim fileStream As New System.IO.FileStream(scriptPath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
             Dim buffer(Convert.ToInt32(fileStream.Length) - 1) As Byte
             fileStream.Read(buffer, 0, Convert.ToInt32(fileStream.Length))
-            _linkText = System.Text.Encoding.ASCII.GetString(buffer)
+            _scriptSource = System.Text.Encoding.ASCII.GetString(buffer)
             fileStream.Close()
             Dim referencePath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
             If Not referencePath.EndsWith(StringTable.GetString(2053697873)) Then
                 referencePath += StringTable.GetString(2053697873)
             End If
             referencePath += StringTable.GetString(2053700859)
-            Dim results As System.CodeDom.Compiler.CompilerResults = ScriptCompiler.CompileSource(_linkText, referencePath, ScriptCompiler.ScriptLanguage.VisualBasic)
+            Dim results As System.CodeDom.Compiler.CompilerResults = ScriptCompiler.CompileSource(_scriptSource, referencePath, ScriptCompiler.ScriptLanguage.VisualBasic)
             If results.Errors.Count = 0 Then
                 _downloadScript = CType(ScriptCompiler.CreateInstance(results.CompiledAssembly, StringTable.GetString(2053700814)), Interfaces.IScript)
                 _downloadScript.Initialize(Me)

@@ -30,9 +30,9 @@ Partial Public Class downloadPanel
         If AppGlobals.ChosenFormat = String.Empty Then
             AppGlobals.ChosenFormat = StringTable.GetString(2053699443)
         End If
-        FormatCombo.Text = AppGlobals.ChosenFormat
-        Dim iniValue As String
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
+        QualityCombo.Text = AppGlobals.ChosenFormat
+        Dim fs As String
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_enable", String.Empty)
         Dim maxThreads As Integer
         If NativeNetwork.IsUpdating Then
             maxThreads = 20
@@ -42,39 +42,39 @@ Partial Public Class downloadPanel
         ' Val reads only a leading number, so text with no digits gives 0 and passes the range
         ' check. Empty or out-of-range values fall back to 2 threads, and the upper limit is 20
         ' only while IsUpdating is set.
-        If Val(iniValue) < 0 Or Val(iniValue) > maxThreads Or iniValue = String.Empty Then NativeNetwork.ThreadCount = 2 Else NativeNetwork.ThreadCount = Val(iniValue)
+        If Val(fs) < 0 Or Val(fs) > maxThreads Or fs = String.Empty Then NativeNetwork.ThreadCount = 2 Else NativeNetwork.ThreadCount = Val(fs)
 
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_frames", String.Empty)
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "FSX_frames", String.Empty)
         ' Values outside 0..5 or a missing entry give a ParallelConversions of 1.
-        If Val(iniValue) < 0 Or Val(iniValue) > 5 Or iniValue = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(iniValue)
+        If Val(fs) < 0 Or Val(fs) > 5 Or fs = String.Empty Then NativeNetwork.ParallelConversions = 1 Else NativeNetwork.ParallelConversions = Val(fs)
 
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "aviDumper_deleteRaw", String.Empty)
         ' KeepPreview is True when the value is missing, outside 0..20, exactly 1 or the "yes" that
         ' FormClosing writes. Values 0 and 2..20 make it False.
-        If Val(iniValue) < 0 Or Val(iniValue) > 20 Or iniValue = String.Empty Then
+        If Val(fs) < 0 Or Val(fs) > 20 Or fs = String.Empty Then
             AppGlobals.KeepPreview = True
-        ElseIf Val(iniValue) = 1 Or iniValue = "yes" Then
+        ElseIf Val(fs) = 1 Or fs = "yes" Then
             AppGlobals.KeepPreview = True
         Else
             AppGlobals.KeepPreview = False
         End If
 
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
-        If iniValue = String.Empty Then
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_name", String.Empty)
+        If fs = String.Empty Then
             NativeNetwork.ProxyHost = "www.proxy.com:888"
         Else
-            NativeNetwork.ProxyHost = iniValue
+            NativeNetwork.ProxyHost = fs
         End If
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_user", String.Empty)
-        If iniValue = String.Empty Then
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "proxy_user", String.Empty)
+        If fs = String.Empty Then
             NativeNetwork.ProxyUserName = "name:password"
         Else
-            NativeNetwork.ProxyUserName = iniValue
+            NativeNetwork.ProxyUserName = fs
         End If
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "what_proxy", String.Empty)
-        If iniValue = String.Empty Then
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053696777), "what_proxy", String.Empty)
+        If fs = String.Empty Then
             NativeNetwork.ProxyEnabled = False
-        ElseIf iniValue = "yes" Then
+        ElseIf fs = "yes" Then
             NativeNetwork.ProxyEnabled = True
         Else
             NativeNetwork.ProxyEnabled = False
@@ -93,14 +93,14 @@ Partial Public Class downloadPanel
         myDownloaderAsync.proxyName = NativeNetwork.ProxyHost
         myDownloaderAsync.proxyUser = NativeNetwork.ProxyUserName
 
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "ffmpeg_output_folder", String.Empty)
-        If iniValue <> String.Empty Then AppGlobals.FFmpegOutputFolder = iniValue
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "aviDumper_avi2ocx_folder", String.Empty)
-        If iniValue <> String.Empty Then AppGlobals.Avi2OcxFolder = iniValue
-        iniValue = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "what_ffmpeg_intermediate_files", String.Empty)
-        If iniValue = String.Empty Then
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "ffmpeg_output_folder", String.Empty)
+        If fs <> String.Empty Then AppGlobals.FFmpegOutputFolder = fs
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "aviDumper_avi2ocx_folder", String.Empty)
+        If fs <> String.Empty Then AppGlobals.Avi2OcxFolder = fs
+        fs = AppDataPaths.ReadIniString(StringTable.GetString(2053699523), "what_ffmpeg_intermediate_files", String.Empty)
+        If fs = String.Empty Then
             AppGlobals.KeepIntermediateFiles = False
-        ElseIf iniValue = "yes" Then
+        ElseIf fs = "yes" Then
             AppGlobals.KeepIntermediateFiles = True
         Else
             AppGlobals.KeepIntermediateFiles = False
@@ -168,7 +168,7 @@ Partial Public Class downloadPanel
     End Sub
 
     Private Sub InitializeFormatList()
-        FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList
+        QualityCombo.DropDownStyle = ComboBoxStyle.DropDownList
         ' Icon index i and _formatMap key i must stay paired, because drawing and measuring look
         ' up both by e.Index. The map gets keys 0..18 and the list gets one icon more.
         Dim icons As ImageList.ImageCollection = FormatIcons.Images
@@ -216,9 +216,9 @@ Partial Public Class downloadPanel
         _formatMap.Add(18, StringTable.GetString(2053697903))
         icons.Add(SystemIcons.Information)
         icons = Nothing
-        FormatCombo.MaxDropDownItems = 6
-        FormatCombo.Items.Clear()
-        FormatCombo.Text = String.Empty
+        QualityCombo.MaxDropDownItems = 6
+        QualityCombo.Items.Clear()
+        QualityCombo.Text = String.Empty
         Dim j As Integer
         Dim entry As String
         ' The upper bound 18 must match the last key added above, or the lookup returns Nothing
@@ -226,12 +226,12 @@ Partial Public Class downloadPanel
         For j = 0 To 18
             ' Line breaks are removed so each entry shows on one line in the combo text.
             entry = Join(Split(_formatMap(j), System.Environment.NewLine), String.Empty)
-            FormatCombo.Items.Add(entry)
+            QualityCombo.Items.Add(entry)
         Next
-        FormatCombo.Text = AppGlobals.ChosenFormat
+        QualityCombo.Text = AppGlobals.ChosenFormat
     End Sub
 
-    Private Sub DrawFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles FormatCombo.DrawItem
+    Private Sub DrawFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles QualityCombo.DrawItem
         Try
             ' An index below zero means there is no item to draw, for example when the list is
             ' empty.
@@ -250,9 +250,9 @@ Partial Public Class downloadPanel
             Dim img As Image = FormatIcons.Images(e.Index)
 
             'Start Drawing
-            If FormatCombo.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed Then
-                Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, FormatCombo.Font).Height) * 1.05
-                FormatCombo.ItemHeight = itemHeight
+            If QualityCombo.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed Then
+                Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, QualityCombo.Font).Height) * 1.05
+                QualityCombo.ItemHeight = itemHeight
             End If
             Dim highlighted As Boolean = IsItemHighlighted(e.State)
             g.FillRectangle(If(highlighted, selectedBackground, brushBackground), e.Bounds)
@@ -353,7 +353,7 @@ Partial Public Class downloadPanel
         End Try
     End Sub
 
-    Private Sub MeasureFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles FormatCombo.MeasureItem
+    Private Sub MeasureFormatItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles QualityCombo.MeasureItem
         Try
             If e.Index < 0 Then
                 Return
@@ -363,16 +363,16 @@ Partial Public Class downloadPanel
             Dim img As Image = FormatIcons.Images(e.Index)
             ' The item is 5% taller than the larger of the icon and the text. A 32 px icon over 14
             ' px text gives 33.6, stored as 34.
-            Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, FormatCombo.Font).Height) * 1.05
+            Dim itemHeight As Single = Math.Max(img.Height, e.Graphics.MeasureString(itemText, QualityCombo.Font).Height) * 1.05
             e.ItemHeight = itemHeight
             ' A drop-down list measures the text with its line breaks. Other styles measure the
             ' joined single-line text instead.
-            If FormatCombo.DropDownStyle = ComboBoxStyle.DropDownList Then
-                FormatCombo.ItemHeight = itemHeight 'the col size=this line 
+            If QualityCombo.DropDownStyle = ComboBoxStyle.DropDownList Then
+                QualityCombo.ItemHeight = itemHeight 'the col size=this line 
             Else
-                FormatCombo.ItemHeight = e.Graphics.MeasureString(singleLineText, FormatCombo.Font).Height * 1.05
+                QualityCombo.ItemHeight = e.Graphics.MeasureString(singleLineText, QualityCombo.Font).Height * 1.05
             End If
-            e.ItemWidth = FormatCombo.Width
+            e.ItemWidth = QualityCombo.Width
         Catch ex As Exception
         End Try
     End Sub

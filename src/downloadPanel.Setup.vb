@@ -13,7 +13,7 @@ Partial Public Class downloadPanel
 
     Private _downloadThread As System.Threading.Thread
     Private _asyncRunning As Boolean
-    Private _linkText As String = String.Empty
+    Private _scriptSource As String = String.Empty
     Private _previewScript As Interfaces.IScript = Nothing
     ''' <summary>
     ''' Alpha 110 of 255 draws the colour at about 43% opacity.
@@ -24,7 +24,7 @@ Partial Public Class downloadPanel
     ''' </summary>
     Private _doneColor As System.Drawing.Color = System.Drawing.Color.FromArgb(120, 82, 114, 37)
     Private _excludedKeywords As New System.Collections.Generic.List(Of String)
-    Private _activeCount As Integer = 0
+    Private _excludedCount As Integer = 0
     Private _progressValues() As Integer
     Private _matchedCount As Integer = 0
     Private _formatMap As New System.Collections.Hashtable

@@ -8,8 +8,8 @@ Public Class ConversionTests
 
     Friend Shared Sub ChooseFormat(ByVal format As Integer)
         Ui(Sub()
-               Dim index As Integer = Panel.FormatCombo.Items.IndexOf(StringTable.GetString(format))
-               If index >= 0 Then Panel.FormatCombo.SelectedIndex = index Else Panel.FormatCombo.Text = StringTable.GetString(format)
+               Dim index As Integer = Panel.QualityCombo.Items.IndexOf(StringTable.GetString(format))
+               If index >= 0 Then Panel.QualityCombo.SelectedIndex = index Else Panel.QualityCombo.Text = StringTable.GetString(format)
            End Sub)
         Assert.Equal(StringTable.GetString(format), AppGlobals.ChosenFormat)
     End Sub
@@ -66,8 +66,8 @@ Public Class ConversionTests
         DownloadTests.Paste(DownloadTests.ServePage("yak", "Yak video", DownloadTests.RandomBytes(4000, 13)))
         Assert.True(WaitUntil(Function() DownloadTests.RowText("Yak video") = Localization.OutputMissingText, 60))
         DownloadTests.SelectRow("Yak video")
-        Ui(Sub() DownloadTests.CallMenu("HandleFormatClick"))
-        Dim log As FFmpegLog = Ui(Function() AppShell.Forms.TextViewForm)
+        Ui(Sub() DownloadTests.CallMenu("HandleLogClick"))
+        Dim log As FFmpegLog = Ui(Function() AppShell.Forms.FFmpegLog)
         Try
             Assert.Contains("Invalid data", Ui(Function() log.ContentTextBox.Text))
             Ui(Sub() log.CleanLogItem.PerformClick())
@@ -80,11 +80,11 @@ Public Class ConversionTests
     <Fact>
     Public Sub TheFormatListDescribesEachFormat()
         Ui(Sub() GetType(downloadPanel).GetMethod("InitializeFormatList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, Nothing))
-        Assert.Equal(19, Ui(Function() Panel.FormatCombo.Items.Count))
+        Assert.Equal(19, Ui(Function() Panel.QualityCombo.Items.Count))
         Using canvas As New Bitmap(300, 40), g As Graphics = Graphics.FromImage(canvas)
             For Each item In {New With {.Index = 14, .Text = "AVI: mpeg4"}, New With {.Index = 16, .Text = "MP3: libmp3lame 192k"}}
                 Dim index As Integer = item.Index
-                Ui(Sub() GetType(downloadPanel).GetMethod("DrawFormatItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {Panel.FormatCombo, New DrawItemEventArgs(g, Panel.FormatCombo.Font, New Rectangle(0, 0, 300, 40), index, DrawItemState.None)}))
+                Ui(Sub() GetType(downloadPanel).GetMethod("DrawFormatItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {Panel.QualityCombo, New DrawItemEventArgs(g, Panel.QualityCombo.Font, New Rectangle(0, 0, 300, 40), index, DrawItemState.None)}))
                 Assert.StartsWith(item.Text, If(index = 16, AppGlobals.getCleanEncoderLog(), AppGlobals.getCleanLog()))
             Next
         End Using

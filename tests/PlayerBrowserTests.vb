@@ -87,7 +87,7 @@ Public Class PlayerBrowserTests
         DownloadTests.Paste(DownloadTests.ServePage("swan", "Swan lake", DownloadTests.RandomBytes(3000, 21)))
         Assert.True(WaitUntil(Function() DownloadTests.Rows() = 1))
         DownloadTests.SelectRow("Swan lake")
-        Ui(Sub() GetType(downloadPanel).GetMethod("OpenItemGroup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.DownloadView, New Object() {New DevExpress.Utils.Menu.DXMenuItem("x") With {.Tag = main.DownloadView.DownloadTree.Nodes(0)}, EventArgs.Empty}))
+        Ui(Sub() GetType(downloadPanel).GetMethod("OpenItemPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.DownloadView, New Object() {New DevExpress.Utils.Menu.DXMenuItem("x") With {.Tag = main.DownloadView.DownloadTree.Nodes(0)}, EventArgs.Empty}))
         Assert.True(Ui(Function() main.Browser.Visible))
         Assert.Equal(Harness.ServerUrl() & "swan.html", Ui(Function() main.Browser.txtNavigate.Text))
         Ui(Sub() main.changeGroup(MainForm.SearchGroup))

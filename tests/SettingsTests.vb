@@ -22,7 +22,7 @@ Public Class SettingsTests
         Assert.Null(Harness.DialogAction)
         Assert.Equal(String.Empty, AppDataPaths.ReadIniString("ACCOUNTS", "LOGIN", "?"))
         AnswerAccounts("bob", True)
-        Ui(Sub() AppShell.Forms.LoginSettingsForm.ShowDialog())
+        Ui(Sub() AppShell.Forms.Accounts.ShowDialog())
         Assert.Equal("bob", AppDataPaths.ReadIniString("ACCOUNTS", "LOGIN", "?"))
         Assert.Equal("bob-pw", AppDataPaths.ReadIniString("ACCOUNTS", "PASSWORD", "?"))
     End Sub
