@@ -9,10 +9,10 @@ Partial Class downloadPanel
         Me._components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(downloadPanel))
         Me.MainPanel = New System.Windows.Forms.TableLayoutPanel()
-        Me.ButtonLayout = New System.Windows.Forms.TableLayoutPanel()
-        Me.FooterLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.BottomLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.PictureLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.PreviewPicture = New System.Windows.Forms.PictureBox()
-        Me.HeaderLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.FormatAndFolderLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FormatLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.FormatLabel = New System.Windows.Forms.Label()
         Me.QualityCombo = New System.Windows.Forms.ComboBox()
@@ -32,17 +32,17 @@ Partial Class downloadPanel
         Me.IdleEditor = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
         Me.EtaEditor = New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar()
         Me.IconList = New System.Windows.Forms.ImageList(Me._components)
-        Me.FilterLayout = New System.Windows.Forms.TableLayoutPanel()
+        Me.AddressLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.InputTextBox = New System.Windows.Forms.TextBox()
-        Me.StatusLabel = New System.Windows.Forms.Label()
+        Me.AddressLabel = New System.Windows.Forms.Label()
         Me.StartButton = New DevExpress.XtraEditors.SimpleButton()
         Me.ItemContextMenu = New System.Windows.Forms.ContextMenuStrip(Me._components)
-        Me.OpenMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RenameMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FirstSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.DeleteMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CopyUrlMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SecondSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.RenameMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HeadersMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ThirdSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.PropertiesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FolderDialog = New System.Windows.Forms.FolderBrowserDialog()
@@ -59,17 +59,17 @@ Partial Class downloadPanel
         Me.SubscribeCheck = New System.Windows.Forms.CheckBox()
         Me.SizeLabel = New System.Windows.Forms.Label()
         Me.MainPanel.SuspendLayout()
-        Me.ButtonLayout.SuspendLayout()
-        Me.FooterLayout.SuspendLayout()
+        Me.BottomLayout.SuspendLayout()
+        Me.PictureLayout.SuspendLayout()
         CType(Me.PreviewPicture, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.HeaderLayout.SuspendLayout()
+        Me.FormatAndFolderLayout.SuspendLayout()
         Me.FormatLayout.SuspendLayout()
         Me.SettingsLayout.SuspendLayout()
         CType(Me.DownloadTree, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ProgressEditor, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.IdleEditor, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.EtaEditor, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.FilterLayout.SuspendLayout()
+        Me.AddressLayout.SuspendLayout()
         Me.ItemContextMenu.SuspendLayout()
         Me.UrlLayout.SuspendLayout()
         Me.PreviewLayout.SuspendLayout()
@@ -79,9 +79,9 @@ Partial Class downloadPanel
         '
         Me.MainPanel.ColumnCount = 1
         Me.MainPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.MainPanel.Controls.Add(Me.ButtonLayout, 0, 2)
+        Me.MainPanel.Controls.Add(Me.BottomLayout, 0, 2)
         Me.MainPanel.Controls.Add(Me.DownloadTree, 0, 1)
-        Me.MainPanel.Controls.Add(Me.FilterLayout, 0, 0)
+        Me.MainPanel.Controls.Add(Me.AddressLayout, 0, 0)
         Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainPanel.Location = New System.Drawing.Point(0, 0)
         Me.MainPanel.Margin = New System.Windows.Forms.Padding(0)
@@ -96,38 +96,38 @@ Partial Class downloadPanel
         Me.MainPanel.Size = New System.Drawing.Size(622, 463)
         Me.MainPanel.TabIndex = 24
         '
-        'ButtonLayout
+        'BottomLayout
         '
-        Me.ButtonLayout.ColumnCount = 2
-        Me.ButtonLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 168.0!))
-        Me.ButtonLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.ButtonLayout.Controls.Add(Me.FooterLayout, 0, 0)
-        Me.ButtonLayout.Controls.Add(Me.HeaderLayout, 1, 0)
-        Me.ButtonLayout.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.ButtonLayout.Location = New System.Drawing.Point(0, 353)
-        Me.ButtonLayout.Margin = New System.Windows.Forms.Padding(0)
-        Me.ButtonLayout.Name = "TableLayoutPanel7"
-        Me.ButtonLayout.RowCount = 1
-        Me.ButtonLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.ButtonLayout.Size = New System.Drawing.Size(622, 110)
-        Me.ButtonLayout.TabIndex = 33
+        Me.BottomLayout.ColumnCount = 2
+        Me.BottomLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 168.0!))
+        Me.BottomLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.BottomLayout.Controls.Add(Me.PictureLayout, 0, 0)
+        Me.BottomLayout.Controls.Add(Me.FormatAndFolderLayout, 1, 0)
+        Me.BottomLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.BottomLayout.Location = New System.Drawing.Point(0, 353)
+        Me.BottomLayout.Margin = New System.Windows.Forms.Padding(0)
+        Me.BottomLayout.Name = "TableLayoutPanel7"
+        Me.BottomLayout.RowCount = 1
+        Me.BottomLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.BottomLayout.Size = New System.Drawing.Size(622, 110)
+        Me.BottomLayout.TabIndex = 33
         '
-        'FooterLayout
+        'PictureLayout
         '
-        Me.FooterLayout.ColumnCount = 1
-        Me.FooterLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.FooterLayout.Controls.Add(Me.PreviewPicture, 0, 0)
-        Me.FooterLayout.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.FooterLayout.Location = New System.Drawing.Point(0, 0)
-        Me.FooterLayout.Margin = New System.Windows.Forms.Padding(0)
-        Me.FooterLayout.Name = "TableLayoutPanel9"
-        Me.FooterLayout.RowCount = 1
-        Me.FooterLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
-        Me.FooterLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.FooterLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
-        Me.FooterLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
-        Me.FooterLayout.Size = New System.Drawing.Size(168, 110)
-        Me.FooterLayout.TabIndex = 34
+        Me.PictureLayout.ColumnCount = 1
+        Me.PictureLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.PictureLayout.Controls.Add(Me.PreviewPicture, 0, 0)
+        Me.PictureLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PictureLayout.Location = New System.Drawing.Point(0, 0)
+        Me.PictureLayout.Margin = New System.Windows.Forms.Padding(0)
+        Me.PictureLayout.Name = "TableLayoutPanel9"
+        Me.PictureLayout.RowCount = 1
+        Me.PictureLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
+        Me.PictureLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.PictureLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
+        Me.PictureLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 113.0!))
+        Me.PictureLayout.Size = New System.Drawing.Size(168, 110)
+        Me.PictureLayout.TabIndex = 34
         '
         'PreviewPicture
         '
@@ -140,22 +140,22 @@ Partial Class downloadPanel
         Me.PreviewPicture.TabIndex = 0
         Me.PreviewPicture.TabStop = False
         '
-        'HeaderLayout
+        'FormatAndFolderLayout
         '
-        Me.HeaderLayout.ColumnCount = 1
-        Me.HeaderLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.HeaderLayout.Controls.Add(Me.FormatLayout, 0, 0)
-        Me.HeaderLayout.Controls.Add(Me.SettingsLayout, 0, 1)
-        Me.HeaderLayout.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.HeaderLayout.Location = New System.Drawing.Point(168, 0)
-        Me.HeaderLayout.Margin = New System.Windows.Forms.Padding(0)
-        Me.HeaderLayout.Name = "TableLayoutPanel3"
-        Me.HeaderLayout.RowCount = 2
-        Me.HeaderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 54.54546!))
-        Me.HeaderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 45.45454!))
-        Me.HeaderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
-        Me.HeaderLayout.Size = New System.Drawing.Size(454, 110)
-        Me.HeaderLayout.TabIndex = 0
+        Me.FormatAndFolderLayout.ColumnCount = 1
+        Me.FormatAndFolderLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.FormatAndFolderLayout.Controls.Add(Me.FormatLayout, 0, 0)
+        Me.FormatAndFolderLayout.Controls.Add(Me.SettingsLayout, 0, 1)
+        Me.FormatAndFolderLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.FormatAndFolderLayout.Location = New System.Drawing.Point(168, 0)
+        Me.FormatAndFolderLayout.Margin = New System.Windows.Forms.Padding(0)
+        Me.FormatAndFolderLayout.Name = "TableLayoutPanel3"
+        Me.FormatAndFolderLayout.RowCount = 2
+        Me.FormatAndFolderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 54.54546!))
+        Me.FormatAndFolderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 45.45454!))
+        Me.FormatAndFolderLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.FormatAndFolderLayout.Size = New System.Drawing.Size(454, 110)
+        Me.FormatAndFolderLayout.TabIndex = 0
         '
         'FormatLayout
         '
@@ -437,23 +437,23 @@ Partial Class downloadPanel
         Me.IconList.Images.SetKeyName(17, StringTable.wl(2053695505))
         Me.IconList.Images.SetKeyName(18, StringTable.wl(2053695585))
         '
-        'FilterLayout
+        'AddressLayout
         '
-        Me.FilterLayout.ColumnCount = 3
-        Me.FilterLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 45.0!))
-        Me.FilterLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.FilterLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 112.0!))
-        Me.FilterLayout.Controls.Add(Me.InputTextBox, 1, 0)
-        Me.FilterLayout.Controls.Add(Me.StatusLabel, 0, 0)
-        Me.FilterLayout.Controls.Add(Me.StartButton, 2, 0)
-        Me.FilterLayout.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.FilterLayout.Location = New System.Drawing.Point(0, 0)
-        Me.FilterLayout.Margin = New System.Windows.Forms.Padding(0)
-        Me.FilterLayout.Name = "TableLayoutPanel13"
-        Me.FilterLayout.RowCount = 1
-        Me.FilterLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.FilterLayout.Size = New System.Drawing.Size(622, 30)
-        Me.FilterLayout.TabIndex = 0
+        Me.AddressLayout.ColumnCount = 3
+        Me.AddressLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 45.0!))
+        Me.AddressLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.AddressLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 112.0!))
+        Me.AddressLayout.Controls.Add(Me.InputTextBox, 1, 0)
+        Me.AddressLayout.Controls.Add(Me.AddressLabel, 0, 0)
+        Me.AddressLayout.Controls.Add(Me.StartButton, 2, 0)
+        Me.AddressLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AddressLayout.Location = New System.Drawing.Point(0, 0)
+        Me.AddressLayout.Margin = New System.Windows.Forms.Padding(0)
+        Me.AddressLayout.Name = "TableLayoutPanel13"
+        Me.AddressLayout.RowCount = 1
+        Me.AddressLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.AddressLayout.Size = New System.Drawing.Size(622, 30)
+        Me.AddressLayout.TabIndex = 0
         '
         'InputTextBox
         '
@@ -465,15 +465,15 @@ Partial Class downloadPanel
         Me.InputTextBox.TabIndex = 14
         Me.HintToolTip.SetToolTip(Me.InputTextBox, "search keyword in '&URL' and '&File Name' fileds")
         '
-        'StatusLabel
+        'AddressLabel
         '
-        Me.StatusLabel.AutoSize = True
-        Me.StatusLabel.Location = New System.Drawing.Point(10, 8)
-        Me.StatusLabel.Margin = New System.Windows.Forms.Padding(10, 8, 3, 0)
-        Me.StatusLabel.Name = "Label9"
-        Me.StatusLabel.Size = New System.Drawing.Size(32, 13)
-        Me.StatusLabel.TabIndex = 15
-        Me.StatusLabel.Text = "Filter"
+        Me.AddressLabel.AutoSize = True
+        Me.AddressLabel.Location = New System.Drawing.Point(10, 8)
+        Me.AddressLabel.Margin = New System.Windows.Forms.Padding(10, 8, 3, 0)
+        Me.AddressLabel.Name = "Label9"
+        Me.AddressLabel.Size = New System.Drawing.Size(32, 13)
+        Me.AddressLabel.TabIndex = 15
+        Me.AddressLabel.Text = "Filter"
         '
         'StartButton
         '
@@ -488,16 +488,16 @@ Partial Class downloadPanel
         '
         'ItemContextMenu
         '
-        Me.ItemContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OpenMenuItem, Me.RemoveMenuItem, Me.FirstSeparator, Me.DeleteMenuItem, Me.SecondSeparator, Me.RenameMenuItem, Me.ThirdSeparator, Me.PropertiesMenuItem})
+        Me.ItemContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RenameMenuItem, Me.RemoveMenuItem, Me.FirstSeparator, Me.CopyUrlMenuItem, Me.SecondSeparator, Me.HeadersMenuItem, Me.ThirdSeparator, Me.PropertiesMenuItem})
         Me.ItemContextMenu.Name = "ContextMenuStrip1"
         Me.ItemContextMenu.Size = New System.Drawing.Size(236, 132)
         '
-        'OpenMenuItem
+        'RenameMenuItem
         '
-        Me.OpenMenuItem.Image = CType(resources.GetObject(StringTable.wl(2053695694)), System.Drawing.Image)
-        Me.OpenMenuItem.Name = "ToolStripMenuItem1"
-        Me.OpenMenuItem.Size = New System.Drawing.Size(235, 22)
-        Me.OpenMenuItem.Text = "Rename"
+        Me.RenameMenuItem.Image = CType(resources.GetObject(StringTable.wl(2053695694)), System.Drawing.Image)
+        Me.RenameMenuItem.Name = "ToolStripMenuItem1"
+        Me.RenameMenuItem.Size = New System.Drawing.Size(235, 22)
+        Me.RenameMenuItem.Text = "Rename"
         '
         'RemoveMenuItem
         '
@@ -511,23 +511,23 @@ Partial Class downloadPanel
         Me.FirstSeparator.Name = "ToolStripSeparator3"
         Me.FirstSeparator.Size = New System.Drawing.Size(232, 6)
         '
-        'DeleteMenuItem
+        'CopyUrlMenuItem
         '
-        Me.DeleteMenuItem.Image = CType(resources.GetObject(StringTable.wl(2053696442)), System.Drawing.Image)
-        Me.DeleteMenuItem.Name = "tlsm_CopyDownloadUrl"
-        Me.DeleteMenuItem.Size = New System.Drawing.Size(235, 22)
-        Me.DeleteMenuItem.Text = "Copy Download URL"
+        Me.CopyUrlMenuItem.Image = CType(resources.GetObject(StringTable.wl(2053696442)), System.Drawing.Image)
+        Me.CopyUrlMenuItem.Name = "tlsm_CopyDownloadUrl"
+        Me.CopyUrlMenuItem.Size = New System.Drawing.Size(235, 22)
+        Me.CopyUrlMenuItem.Text = "Copy Download URL"
         '
         'SecondSeparator
         '
         Me.SecondSeparator.Name = "tlsm_Sep1"
         Me.SecondSeparator.Size = New System.Drawing.Size(232, 6)
         '
-        'RenameMenuItem
+        'HeadersMenuItem
         '
-        Me.RenameMenuItem.Name = "tlsm_showReqHeaders"
-        Me.RenameMenuItem.Size = New System.Drawing.Size(235, 22)
-        Me.RenameMenuItem.Text = "Show Download ReqHeaders()"
+        Me.HeadersMenuItem.Name = "tlsm_showReqHeaders"
+        Me.HeadersMenuItem.Size = New System.Drawing.Size(235, 22)
+        Me.HeadersMenuItem.Text = "Show Download ReqHeaders()"
         '
         'ThirdSeparator
         '
@@ -680,10 +680,10 @@ Partial Class downloadPanel
         Me.Name = "downloadPanel"
         Me.Size = New System.Drawing.Size(622, 463)
         Me.MainPanel.ResumeLayout(False)
-        Me.ButtonLayout.ResumeLayout(False)
-        Me.FooterLayout.ResumeLayout(False)
+        Me.BottomLayout.ResumeLayout(False)
+        Me.PictureLayout.ResumeLayout(False)
         CType(Me.PreviewPicture, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.HeaderLayout.ResumeLayout(False)
+        Me.FormatAndFolderLayout.ResumeLayout(False)
         Me.FormatLayout.ResumeLayout(False)
         Me.FormatLayout.PerformLayout()
         Me.SettingsLayout.ResumeLayout(False)
@@ -692,8 +692,8 @@ Partial Class downloadPanel
         CType(Me.ProgressEditor, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.IdleEditor, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.EtaEditor, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.FilterLayout.ResumeLayout(False)
-        Me.FilterLayout.PerformLayout()
+        Me.AddressLayout.ResumeLayout(False)
+        Me.AddressLayout.PerformLayout()
         Me.ItemContextMenu.ResumeLayout(False)
         Me.UrlLayout.ResumeLayout(False)
         Me.PreviewLayout.ResumeLayout(False)
@@ -702,10 +702,10 @@ Partial Class downloadPanel
     End Sub
 
     Friend WithEvents MainPanel As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents ButtonLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents FooterLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents BottomLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents PictureLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents PreviewPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents HeaderLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents FormatAndFolderLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents FormatLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents FormatLabel As System.Windows.Forms.Label
     Friend WithEvents QualityCombo As System.Windows.Forms.ComboBox
@@ -724,16 +724,16 @@ Partial Class downloadPanel
     Friend WithEvents IdleEditor As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
     Friend WithEvents EtaEditor As DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
     Friend WithEvents IconList As System.Windows.Forms.ImageList
-    Friend WithEvents FilterLayout As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents AddressLayout As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents AddressLabel As System.Windows.Forms.Label
     Friend WithEvents StartButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents ItemContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents OpenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FirstSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents DeleteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyUrlMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SecondSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents RenameMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HeadersMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ThirdSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents PropertiesMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
