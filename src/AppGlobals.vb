@@ -50,8 +50,8 @@ Module AppGlobals
     Public FFmpegOutputFolder As String = StringTable.wl(2053689294)
     Public KeepIntermediateFiles As Boolean = False
 
-    Private _cleanLog As String = String.Empty
-    Private _encoderLog As String = String.Empty
+    Private _formatDescription As String = String.Empty
+    Private _audioDescription As String = String.Empty
 
     Public Sub Initialize()
         PendingQueue = New Collection
@@ -79,91 +79,91 @@ Module AppGlobals
         AppGlobals.AudioChannels = channels
     End Sub
 
-    Public Sub ApplyFormatPreset1()
+    Public Sub ApplyAviPreset()
         SetPreset("avi", "mpeg4", "libmp3lame", "1200k", "128k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset2()
+    Public Sub ApplyMpgPreset()
         SetPreset("mpg", "mpeg1video", "mp2", "1500k", "192k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset3()
+    Public Sub ApplyMp3Preset()
         SetPreset("mp3", String.Empty, "libmp3lame", String.Empty, "192k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset4()
+    Public Sub ApplyM4aPreset()
         SetPreset("m4a", String.Empty, "aac", String.Empty, "192k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset5()
+    Public Sub ApplyMp4Preset()
         SetPreset("mp4", "libx264", "aac", "1000k", "128k", "-pix_fmt yuv420p", String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset6()
+    Public Sub ApplyFlvPreset()
         SetPreset("flv", "flv", "libmp3lame", "800k", "128k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset7()
+    Public Sub ApplyMkvPreset()
         SetPreset("mkv", "libx264", "aac", "1500k", "160k", "-pix_fmt yuv420p", String.Empty, 48000, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset8()
+    Public Sub ApplyWebmPreset()
         SetPreset("webm", "libvpx", "libvorbis", "1000k", "128k", String.Empty, String.Empty, 48000, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset9()
+    Public Sub ApplyMovPreset()
         SetPreset("mov", "mpeg4", "aac", "1200k", "128k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset10()
+    Public Sub ApplyWmvPreset()
         SetPreset("wmv", "wmv2", "wmav2", "1000k", "128k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset11()
+    Public Sub Apply3gpPreset()
         SetPreset("3gp", "h263", "aac", "200k", "32k", String.Empty, "176x144", 22050, 1)
     End Sub
 
-    Public Sub ApplyFormatPreset12()
+    Public Sub ApplyOgvPreset()
         SetPreset("ogv", "libtheora", "libvorbis", "1000k", "128k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset13()
+    Public Sub ApplyVobPreset()
         SetPreset("vob", "mpeg2video", "ac3", "4000k", "192k", String.Empty, String.Empty, 48000, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset14()
+    Public Sub ApplyTsPreset()
         SetPreset("ts", "mpeg2video", "mp2", "3000k", "192k", String.Empty, String.Empty, 48000, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset15()
+    Public Sub ApplyGifPreset()
         SetPreset("gif", "gif", String.Empty, String.Empty, String.Empty, String.Empty, "320x240", 0, 0)
     End Sub
 
-    Public Sub ApplyFormatPreset16()
+    Public Sub ApplySwfPreset()
         SetPreset("swf", "flv", "libmp3lame", "600k", "96k", String.Empty, String.Empty, 22050, 2)
     End Sub
 
-    Public Sub ApplyFormatPreset17()
+    Public Sub ApplyAsfPreset()
         SetPreset("asf", "wmv1", "wmav1", "800k", "96k", String.Empty, String.Empty, 44100, 2)
     End Sub
 
     ''' <summary>
     ''' Writes the description of the format whose preset was applied last: its video and audio
-    ''' settings, read back by getCleanLog, or only the audio ones by getCleanEncoderLog.
+    ''' settings, read back by GetFormatDescription, or only the audio ones by GetAudioDescription.
     ''' </summary>
-    Public Sub writeCleanLog(ByVal formatName As String)
-        _encoderLog = FormatExtension.ToUpper() & ": " & AudioCodec & " " & AudioBitRate & ", " & SampleRate & " Hz"
-        _cleanLog = FormatExtension.ToUpper() & ": " & VideoCodec & " " & VideoBitRate
-        If FrameSize <> String.Empty Then _cleanLog &= " " & FrameSize
-        If AudioCodec <> String.Empty Then _cleanLog &= ", " & AudioCodec & " " & AudioBitRate
+    Public Sub DescribeFormat(ByVal formatName As String)
+        _audioDescription = FormatExtension.ToUpper() & ": " & AudioCodec & " " & AudioBitRate & ", " & SampleRate & " Hz"
+        _formatDescription = FormatExtension.ToUpper() & ": " & VideoCodec & " " & VideoBitRate
+        If FrameSize <> String.Empty Then _formatDescription &= " " & FrameSize
+        If AudioCodec <> String.Empty Then _formatDescription &= ", " & AudioCodec & " " & AudioBitRate
     End Sub
 
-    Public Function getCleanLog() As String
-        Return _cleanLog
+    Public Function GetFormatDescription() As String
+        Return _formatDescription
     End Function
 
-    Public Function getCleanEncoderLog() As String
-        Return _encoderLog
+    Public Function GetAudioDescription() As String
+        Return _audioDescription
     End Function
 
     ''' <summary>

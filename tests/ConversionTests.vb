@@ -85,7 +85,7 @@ Public Class ConversionTests
             For Each item In {New With {.Index = 14, .Text = "AVI: mpeg4"}, New With {.Index = 16, .Text = "MP3: libmp3lame 192k"}}
                 Dim index As Integer = item.Index
                 Ui(Sub() GetType(downloadPanel).GetMethod("DrawFormatItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, New Object() {Panel.QualityCombo, New DrawItemEventArgs(g, Panel.QualityCombo.Font, New Rectangle(0, 0, 300, 40), index, DrawItemState.None)}))
-                Assert.StartsWith(item.Text, If(index = 16, AppGlobals.getCleanEncoderLog(), AppGlobals.getCleanLog()))
+                Assert.StartsWith(item.Text, If(index = 16, AppGlobals.GetAudioDescription(), AppGlobals.GetFormatDescription()))
             Next
         End Using
     End Sub
