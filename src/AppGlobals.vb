@@ -2,7 +2,7 @@ Imports VideoShowerLib
 
 Module AppGlobals
 
-#Region "Global Delclarations"
+#Region "Global Declarations"
 
     'Define Forms
     '*************************************************
