@@ -4,9 +4,6 @@ Public Class DownloadItem
     Public Title As String
     Public TransferPath As String
     Public Size As Long
-    ''' <summary>
-    ''' Byte counts are Long so files over 2 GB (2,147,483,647 bytes) do not overflow.
-    ''' </summary>
     Public State As Long = 0
     Public IsStopped As Boolean = False
     Public StatusText As String
