@@ -158,7 +158,7 @@ Partial Public NotInheritable Class DashboardControl
         Me._splitMain.Panel2.Controls.Add(Me._panelDetails)
         Me._splitMain.SplitterPosition = 520
         '
-        'details: preview on top, then title, duration, published, description and the actions
+        'details: preview on top, then title, duration, published, description and the actions (captions and actions hidden until a result is shown)
         '
         Me._pictureBoxPreview.Dock = DockStyle.Fill
         Me._pictureBoxPreview.SizeMode = PictureBoxSizeMode.Zoom
@@ -173,6 +173,9 @@ Partial Public NotInheritable Class DashboardControl
         For Each control As Control In New Control() {Me._layoutPlayerBar, Me._labelDetailDescription, Me._layoutDetailRow2, Me._layoutDetailRow1, Me._labelDetailTitle}
             control.Dock = DockStyle.Top
             Me._splitDetails.Panel2.Controls.Add(control)
+        Next
+        For Each control As Control In New Control() {Me._labelDurationText, Me._labelPublishedText, Me._buttonOpenPage, Me._buttonDownloadCurrent, Me._buttonPlay}
+            control.Visible = False
         Next
         Me._labelDetailTitle.Appearance.Font = New Font(Me.Font, FontStyle.Bold)
         Me._splitDetails.Horizontal = False

@@ -54,8 +54,14 @@ Public Class SearchTests
     <Fact>
     Public Sub SelectingAResultShowsItsDetailsAndThumbnail()
         ServeResult("lynx", "Lynx in snow", "A wild cat", "2023-03-03")
+        Dim hiddenAtStart As Boolean = Ui(Function()
+                                              Using fresh As New DashboardControl
+                                                  Return Not fresh._buttonDownloadCurrent.Visible
+                                              End Using
+                                          End Function)
         Assert.Equal(1, Search("lynx"))
         Ui(Sub() Dashboard._treeVideos.FocusedNode = Dashboard._treeVideos.Nodes(0))
+        Assert.Equal({True, True}, {hiddenAtStart, Ui(Function() Dashboard._buttonDownloadCurrent.Visible)})
         Assert.Equal("Lynx in snow", Ui(Function() Dashboard._labelDetailTitle.Text))
         Assert.Equal("A wild cat", Ui(Function() Dashboard._labelDetailDescription.Text))
         Assert.True(WaitUntil(Function() Dashboard._pictureBoxPreview.Image IsNot Nothing))
